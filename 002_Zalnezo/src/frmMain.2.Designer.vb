@@ -1,0 +1,55 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents MainMenu As System.Windows.Forms.MenuStrip
+    Friend WithEvents ToolStrip As System.Windows.Forms.ToolStrip
+    Friend WithEvents StatusBar As System.Windows.Forms.StatusStrip
+    Friend WithEvents lblStatus As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents btnProperties As System.Windows.Forms.ToolStripButton
+    Friend WithEvents lnkStatusBarSendFeedback As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents pnlDetail As GradientPanel
+    Friend WithEvents TreeView As TreeViewEx
+    Friend WithEvents pbOperationProgress As System.Windows.Forms.ToolStripProgressBar
+    Friend WithEvents btnAutoCompleteRecord As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnNewVaultFile As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnOpenVaultFile As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnSaveVaultFile As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents InformationBar As InformationBar
+    Friend WithEvents Option1ToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Option2ToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents headTools As ToolStripMenuItemEx
+    Friend WithEvents itmWipeKeyIV As ToolStripMenuItemEx
+    Friend WithEvents itmClearClipboard As ToolStripMenuItemEx
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents itmManageUsers As ToolStripMenuItemEx
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents itmOptions As ToolStripMenuItemEx
+    Friend WithEvents headPassword As ToolStripMenuItemEx
+    Friend WithEvents itmAutoCompletePassword As ToolStripMenuItemEx
+    Friend WithEvents CopyRecordToolStripMenuItem As ToolStripMenuItemEx
+    Friend WithEvents itmCopyUsernameField As ToolStripMenuItemEx
+    Friend WithEvents itmCopyCustom4Field As ToolStripMenuItemEx
+    Friend WithEvents itmCopyEmailField As ToolStripMenuItemEx
+    Friend WithEvents ToolStripMenuItem10 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripMenuItem8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents headFile As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents itmNewVaultFile As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents itmOpenVaultFile As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents itmCloseVaultFile As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents itmSaveVaultFile As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents itmSaveVaultFileAs As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents itmSyncVaultFile As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents itmSyncVaultFilePlaceholder As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents sepSyncVaultFile As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents itmSyncVaultFileExternalFile As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripMenuItem4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents itmPrint As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents ToolStripMenuItem2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents itmExit As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents headEdit As Zalnezo.ToolStripMenuItemEx
+End Class

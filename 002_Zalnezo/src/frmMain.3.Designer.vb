@@ -1,0 +1,54 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents itmAddGroup As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents itmAddPassword As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents itmAddIdentity As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents ToolStripMenuItem11 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents itmCut As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents itmCopy As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents itmPaste As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents ToolStripMenuItem12 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents headGroup As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents itmGroupProperties As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents ToolStripMenuItem9 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents itmDeleteGroup As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents itmCopyPasswordField As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents itmCopyUrlField As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents itmCopyCustom1Field As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents itmCopyCustom2Field As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents itmCopyCustom3Field As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents itmCopyCommentsField As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents itmPasswordProperties As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents itmDeletePassword As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents headHelp As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents itmHelp As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents sepUpdate As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents itmCheckUpdates As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents ToolStripSeparator9 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents itmAbout As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents headDebug As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents BreakExecutionToolStripMenuItem As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents ToolStripMenuItem6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents GetDialogControlIdToolStripMenuItem As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents itmShowSpecialFolders As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents itmShowOperatingSystem As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents UpdateContextMenu As Zalnezo.ContextMenuStripEx
+    Friend WithEvents ToolStripMenuItem14 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents itmHideUpdateContextMenu As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents ToolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents itmAutoCheckUpdates As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents itmAutoDownloadUpdates As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents headIdentity As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents itmAutoCompleteIdentity As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents ToolStripSeparator10 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents itmIdentityProperties As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents ToolStripMenuItem15 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents itmDeleteIdentity As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents itmCommandLinksSample As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents itmLaunchUrl As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents itmBackUpVaultFile As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents ToolStripSeparator11 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator12 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents DragContextMenu As Zalnezo.ContextMenuStripEx
+End Class

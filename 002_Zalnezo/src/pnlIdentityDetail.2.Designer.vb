@@ -1,0 +1,52 @@
+Partial Class pnlIdentityDetail
+    Inherits Zalnezo.TransparentUserControl
+
+    Friend WithEvents pnlBase As Zalnezo.TransparentFlowLayoutPanel
+    Friend WithEvents pnlHeader As System.Windows.Forms.FlowLayoutPanel
+    Friend WithEvents picIcon As System.Windows.Forms.PictureBox
+    Friend WithEvents lblDescription As System.Windows.Forms.Label
+    Friend WithEvents pnlSpacer As System.Windows.Forms.Panel
+    Friend WithEvents tblIdentity As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents lblNameDescriptor As System.Windows.Forms.Label
+    Friend WithEvents lblBirthdateDescriptor As System.Windows.Forms.Label
+    Friend WithEvents lblGenderDescriptor As System.Windows.Forms.Label
+    Friend WithEvents lblCompanyNameDescriptor As System.Windows.Forms.Label
+    Friend WithEvents lblCustom1Descriptor As System.Windows.Forms.Label
+    Friend WithEvents lblCustom2Descriptor As System.Windows.Forms.Label
+    Friend WithEvents lblCustom3Descriptor As System.Windows.Forms.Label
+    Friend WithEvents lblNotesDescriptor As System.Windows.Forms.Label
+    Friend WithEvents lblNameValue As System.Windows.Forms.Label
+    Friend WithEvents lblBirthdateValue As System.Windows.Forms.Label
+    Friend WithEvents lblGenderValue As System.Windows.Forms.Label
+    Friend WithEvents lblCompanyNameValue As System.Windows.Forms.Label
+    Friend WithEvents lblCustom1Value As System.Windows.Forms.Label
+    Friend WithEvents lblCustom2Value As System.Windows.Forms.Label
+    Friend WithEvents lblCustom3Value As System.Windows.Forms.Label
+    Friend WithEvents lblNotesValue As System.Windows.Forms.Label
+    Friend WithEvents lblCreditCard1Descriptor As System.Windows.Forms.Label
+    Friend WithEvents lblCreditCard2Descriptor As System.Windows.Forms.Label
+    Friend WithEvents lblCreditCard3Descriptor As System.Windows.Forms.Label
+    Friend WithEvents lblCreditCard1NumberValue As System.Windows.Forms.Label
+    Friend WithEvents lblCreditCard2NumberValue As System.Windows.Forms.Label
+    Friend WithEvents lblCreditCard3NumberValue As System.Windows.Forms.Label
+    Friend WithEvents lblTelephoneHomeDescriptor As System.Windows.Forms.Label
+    Friend WithEvents lblTelephoneWorkDescriptor As System.Windows.Forms.Label
+    Friend WithEvents lblTelephoneMobileDescriptor As System.Windows.Forms.Label
+    Friend WithEvents lblTelephoneFaxDescriptor As System.Windows.Forms.Label
+    Friend WithEvents lblTelephonePagerDescriptor As System.Windows.Forms.Label
+    Friend WithEvents lblTelephoneMobileValue As System.Windows.Forms.Label
+    Friend WithEvents lblTelephoneHomeValue As System.Windows.Forms.Label
+    Friend WithEvents lblTelephoneWorkValue As System.Windows.Forms.Label
+    Friend WithEvents lblTelephoneFaxValue As System.Windows.Forms.Label
+    Friend WithEvents lblTelephonePagerValue As System.Windows.Forms.Label
+    Friend WithEvents lblEmail3Descriptor As System.Windows.Forms.Label
+    Friend WithEvents lblEmail1Descriptor As System.Windows.Forms.Label
+    Friend WithEvents lblEmail2Descriptor As System.Windows.Forms.Label
+    Friend WithEvents lblEmail1Value As System.Windows.Forms.Label
+    Friend WithEvents lblEmail2Value As System.Windows.Forms.Label
+    Friend WithEvents lblEmail3Value As System.Windows.Forms.Label
+    Friend WithEvents lblAddressMailing2Value As System.Windows.Forms.Label
+    Friend WithEvents lblAddressMailingCityValue As System.Windows.Forms.Label
+    Friend WithEvents lblAddressMailingRegionValue As System.Windows.Forms.Label
+    Friend WithEvents lblAddressMailingPostalValue As System.Windows.Forms.Label
+End Class

@@ -1,0 +1,51 @@
+Partial Class pnlIdentityDetail
+    Inherits Zalnezo.TransparentUserControl
+
+    Friend WithEvents lblAddressMailingCountryValue As System.Windows.Forms.Label
+    Friend WithEvents lblAddressBilling2Value As System.Windows.Forms.Label
+    Friend WithEvents lblAddressBillingCityValue As System.Windows.Forms.Label
+    Friend WithEvents lblAddressBillingRegionValue As System.Windows.Forms.Label
+    Friend WithEvents lblAddressBillingPostalValue As System.Windows.Forms.Label
+    Friend WithEvents lblAddressBillingCountryValue As System.Windows.Forms.Label
+    Friend WithEvents ToolTip As System.Windows.Forms.ToolTip
+    Friend WithEvents lblCustom4Descriptor As System.Windows.Forms.Label
+    Friend WithEvents lblCustom4Value As System.Windows.Forms.Label
+    Friend WithEvents CopyFieldContextMenu As Zalnezo.ContextMenuStripEx
+    Friend WithEvents itmCopyField As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents lnkEditName As Zalnezo.LinkLabelEx
+    Friend WithEvents pnlSpacerTelephone As System.Windows.Forms.Panel
+    Friend WithEvents tblTelephone As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents lblTelephoneDescriptor As System.Windows.Forms.Label
+    Friend WithEvents lnkTelephoneValue As Zalnezo.LinkLabelEx
+    Friend WithEvents lnkEditTelephone As Zalnezo.LinkLabelEx
+    Friend WithEvents pnlSpacerEmail As System.Windows.Forms.Panel
+    Friend WithEvents tblEmail As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents lnkEmailValue As Zalnezo.LinkLabelEx
+    Friend WithEvents lnkEditEmail As Zalnezo.LinkLabelEx
+    Friend WithEvents lblEmailDescriptor As System.Windows.Forms.Label
+    Friend WithEvents pnlSpacerAddress As System.Windows.Forms.Panel
+    Friend WithEvents tblAddress As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents lblAddressDescriptor As System.Windows.Forms.Label
+    Friend WithEvents lnkAddressValue As Zalnezo.LinkLabelEx
+    Friend WithEvents lnkEditAddress As Zalnezo.LinkLabelEx
+    Friend WithEvents lblAddressMailingDescriptor As System.Windows.Forms.Label
+    Friend WithEvents lblAddressMailing1Value As System.Windows.Forms.Label
+    Friend WithEvents lblAddressBillingDescriptor As System.Windows.Forms.Label
+    Friend WithEvents lblAddressBilling1Value As System.Windows.Forms.Label
+    Friend WithEvents CopyAddressFieldContextMenu As Zalnezo.ContextMenuStripEx
+    Friend WithEvents itmCopyAddressField As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents itmCopyAddress As Zalnezo.ToolStripMenuItemEx
+    Friend WithEvents pnlSpacerCreditCard As System.Windows.Forms.Panel
+    Friend WithEvents tblCreditCard As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents lblCreditCardDescriptor As System.Windows.Forms.Label
+    Friend WithEvents lnkCreditCardValue As Zalnezo.LinkLabelEx
+    Friend WithEvents lnkEditCreditCard As Zalnezo.LinkLabelEx
+    Friend WithEvents lblCreditCard1ChvValue As System.Windows.Forms.Label
+    Friend WithEvents lblCreditCard2ChvValue As System.Windows.Forms.Label
+    Friend WithEvents lblCreditCard3ChvValue As System.Windows.Forms.Label
+    Friend WithEvents lblCreditCard1TypeValue As System.Windows.Forms.Label
+    Friend WithEvents lblCreditCard2TypeValue As System.Windows.Forms.Label
+    Friend WithEvents lblCreditCard3TypeValue As System.Windows.Forms.Label
+    Friend WithEvents lblCreditCard1ExpiryValue As System.Windows.Forms.Label
+    Friend WithEvents lblCreditCard2ExpiryValue As System.Windows.Forms.Label
+End Class
