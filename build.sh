@@ -3,6 +3,7 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 
+make -s -C stubs/win32
 dotnet build 001_gpedit/tests/gpedit.Tests.csproj -nologo -v:q
 dotnet build 002_Zalnezo/tests/Zalnezo.Tests.vbproj -nologo -v:q
 
