@@ -135,9 +135,9 @@ Public Class CustomScrollBarControlHost
 
         If Control IsNot Nothing Then
             ' cbSize must be set before GetScrollBarInfo will fill the structure.
-            Dim vsbi As New Win32.ScrollBarInfo With {.cbSize = Marshal.SizeOf(GetType(Win32.ScrollBarInfo))}
+            Dim vsbi As New Win32.ScrollBarInfo With {.cbSize = System.Runtime.InteropServices.Marshal.SizeOf(GetType(Win32.ScrollBarInfo))}
             Dim vsi As New Win32.ScrollInfo(Win32.ScrollInfoFlag.All, 0, 0, 0, 0, 0)
-            Dim hsbi As New Win32.ScrollBarInfo With {.cbSize = Marshal.SizeOf(GetType(Win32.ScrollBarInfo))}
+            Dim hsbi As New Win32.ScrollBarInfo With {.cbSize = System.Runtime.InteropServices.Marshal.SizeOf(GetType(Win32.ScrollBarInfo))}
             Dim hsi As New Win32.ScrollInfo(Win32.ScrollInfoFlag.All, 0, 0, 0, 0, 0)
 
             With DirectCast(Control, Control)

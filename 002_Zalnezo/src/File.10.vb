@@ -22,7 +22,7 @@ Partial Public Class File
             ' Gets the path to the file being (to be) imported
             ReadOnly Property Path As String
 
-            Function Import(ByVal file As File.FileData, ByVal user As Users.User, ByVal progressCallback As ImportProgressCallback) As ImportFileResult
+            Function Import(ByVal file As File.VaultFile, ByVal user As Users.User, ByVal progressCallback As ImportProgressCallback) As ImportFileResult
         End Interface
 #End Region
 
@@ -37,7 +37,7 @@ Partial Public Class File
 
             Function CheckKeys(ByVal credentials As Object) As Boolean
 
-            Function ImportVaultFile(ByVal file As File.FileData, ByVal user As Users.User, ByVal progressCallback As ImportProgressCallback) As ImportVaultFileResult
+            Function ImportVaultFile(ByVal file As File.VaultFile, ByVal user As Users.User, ByVal progressCallback As ImportProgressCallback) As ImportVaultFileResult
         End Interface
 #End Region
 
@@ -108,7 +108,7 @@ Partial Public Class File
                 End Get
             End Property
 
-            Public Function Export(ByVal file As File.FileData, ByVal user As Users.User, ByVal progressCallback As ExportProgressCallback) As ExportFileResult Implements IExportableTextFile.Export
+            Public Function Export(ByVal file As File.VaultFile, ByVal user As Users.User, ByVal progressCallback As ExportProgressCallback) As ExportFileResult Implements IExportableTextFile.Export
                 Dim sw As StreamWriter = Nothing
                 Dim cPasswords As Integer = 0 '(used to keep track of how many passwords have been processed, so we can report progress back to the form)
                 ' Counted before anything is written, and used as the denominator for every
@@ -127,59 +127,59 @@ Partial Public Class File
                         Dim resMan As New System.Resources.ResourceManager("Zalnezo.frmImportExportWizard.Strings", GetType(frmImportExportWizard).Assembly)
                         For i As Integer = 0 To Me.Fields.Count - 1
                             Select Case Me.Fields(i)
-                                Case File.CharacterDelimitedFile.PasswordFields.Description
+                                Case Zalnezo.File.CharacterDelimitedFile.PasswordFields.Description
                                     sw.Write(""""c)
                                     sw.Write(resMan.GetString("FieldDescriptionDisplayText"))
                                     sw.Write(""""c)
-                                Case File.CharacterDelimitedFile.PasswordFields.Username
+                                Case Zalnezo.File.CharacterDelimitedFile.PasswordFields.Username
                                     sw.Write(""""c)
                                     sw.Write(resMan.GetString("FieldUsernameDisplayText"))
                                     sw.Write(""""c)
-                                Case File.CharacterDelimitedFile.PasswordFields.Email
+                                Case Zalnezo.File.CharacterDelimitedFile.PasswordFields.Email
                                     sw.Write(""""c)
                                     sw.Write(resMan.GetString("FieldEmailDisplayText"))
                                     sw.Write(""""c)
-                                Case File.CharacterDelimitedFile.PasswordFields.Password
+                                Case Zalnezo.File.CharacterDelimitedFile.PasswordFields.Password
                                     sw.Write(""""c)
                                     sw.Write(resMan.GetString("FieldPasswordDisplayText"))
                                     sw.Write(""""c)
-                                Case File.CharacterDelimitedFile.PasswordFields.Url
+                                Case Zalnezo.File.CharacterDelimitedFile.PasswordFields.Url
                                     sw.Write(""""c)
                                     sw.Write(resMan.GetString("FieldUrlDisplayText"))
                                     sw.Write(""""c)
-                                Case File.CharacterDelimitedFile.PasswordFields.Custom1Descriptor
+                                Case Zalnezo.File.CharacterDelimitedFile.PasswordFields.Custom1Descriptor
                                     sw.Write(""""c)
                                     sw.Write(resMan.GetString("FieldCustom1DescriptorDisplayText"))
                                     sw.Write(""""c)
-                                Case File.CharacterDelimitedFile.PasswordFields.Custom1
+                                Case Zalnezo.File.CharacterDelimitedFile.PasswordFields.Custom1
                                     sw.Write(""""c)
                                     sw.Write(resMan.GetString("FieldCustom1DisplayText"))
                                     sw.Write(""""c)
-                                Case File.CharacterDelimitedFile.PasswordFields.Custom2Descriptor
+                                Case Zalnezo.File.CharacterDelimitedFile.PasswordFields.Custom2Descriptor
                                     sw.Write(""""c)
                                     sw.Write(resMan.GetString("FieldCustom2DescriptorDisplayText"))
                                     sw.Write(""""c)
-                                Case File.CharacterDelimitedFile.PasswordFields.Custom2
+                                Case Zalnezo.File.CharacterDelimitedFile.PasswordFields.Custom2
                                     sw.Write(""""c)
                                     sw.Write(resMan.GetString("FieldCustom2DisplayText"))
                                     sw.Write(""""c)
-                                Case File.CharacterDelimitedFile.PasswordFields.Custom3Descriptor
+                                Case Zalnezo.File.CharacterDelimitedFile.PasswordFields.Custom3Descriptor
                                     sw.Write(""""c)
                                     sw.Write(resMan.GetString("FieldCustom3DescriptorDisplayText"))
                                     sw.Write(""""c)
-                                Case File.CharacterDelimitedFile.PasswordFields.Custom3
+                                Case Zalnezo.File.CharacterDelimitedFile.PasswordFields.Custom3
                                     sw.Write(""""c)
                                     sw.Write(resMan.GetString("FieldCustom3DisplayText"))
                                     sw.Write(""""c)
-                                Case File.CharacterDelimitedFile.PasswordFields.Custom4Descriptor
+                                Case Zalnezo.File.CharacterDelimitedFile.PasswordFields.Custom4Descriptor
                                     sw.Write(""""c)
                                     sw.Write(resMan.GetString("FieldCustom4DescriptorDisplayText"))
                                     sw.Write(""""c)
-                                Case File.CharacterDelimitedFile.PasswordFields.Custom4
+                                Case Zalnezo.File.CharacterDelimitedFile.PasswordFields.Custom4
                                     sw.Write(""""c)
                                     sw.Write(resMan.GetString("FieldCustom4DisplayText"))
                                     sw.Write(""""c)
-                                Case File.CharacterDelimitedFile.PasswordFields.Comments
+                                Case Zalnezo.File.CharacterDelimitedFile.PasswordFields.Comments
                                     sw.Write(""""c)
                                     sw.Write(resMan.GetString("FieldCommentsDisplayText"))
                                     sw.Write(""""c)
@@ -215,7 +215,7 @@ Partial Public Class File
             ''' recursion. Passed ByVal, each group would restart from its parent's value and the
             ''' reported progress would jump backwards.
             ''' </summary>
-            Private Sub ExportIterateChildren(ByVal sw As StreamWriter, ByVal groupParent As List.ListItem.Group, ByVal file As File.FileData, ByVal user As Users.User, ByVal progressCallback As ExportProgressCallback, ByRef cPasswords As Integer, ByVal totalPasswords As Integer)
+            Private Sub ExportIterateChildren(ByVal sw As StreamWriter, ByVal groupParent As List.ListItem.Group, ByVal file As File.VaultFile, ByVal user As Users.User, ByVal progressCallback As ExportProgressCallback, ByRef cPasswords As Integer, ByVal totalPasswords As Integer)
                 Try
                     ' Records are exported in the user's current sort order, not in storage order.
                     Dim items() As List.ListItem = groupParent.Items.ItemsSorted(user, user.SortKey)
@@ -235,7 +235,7 @@ Partial Public Class File
                             With sw
                                 For i As Integer = 0 To Me.Fields.Count - 1
                                     Select Case Me.Fields(i)
-                                        Case File.CharacterDelimitedFile.PasswordFields.Description
+                                        Case Zalnezo.File.CharacterDelimitedFile.PasswordFields.Description
                                             .Write(""""c)
                                             ' Every field is wrapped in quotes and embedded quotes
                                             ' are doubled, so a"b is written as "a""b". Delimiters
@@ -243,55 +243,55 @@ Partial Public Class File
                                             ' that one field.
                                             .Write(pwd.DescriptionCached(user).Replace("""", """"""))
                                             .Write(""""c)
-                                        Case File.CharacterDelimitedFile.PasswordFields.Username
+                                        Case Zalnezo.File.CharacterDelimitedFile.PasswordFields.Username
                                             .Write(""""c)
                                             .Write(pwd.Username(keyCache).Replace("""", """"""))
                                             .Write(""""c)
-                                        Case File.CharacterDelimitedFile.PasswordFields.Email
+                                        Case Zalnezo.File.CharacterDelimitedFile.PasswordFields.Email
                                             .Write(""""c)
                                             .Write(pwd.Email(keyCache).Replace("""", """"""))
                                             .Write(""""c)
-                                        Case File.CharacterDelimitedFile.PasswordFields.Password
+                                        Case Zalnezo.File.CharacterDelimitedFile.PasswordFields.Password
                                             .Write(""""c)
                                             .Write(pwd.Password(keyCache).Replace("""", """"""))
                                             .Write(""""c)
-                                        Case File.CharacterDelimitedFile.PasswordFields.Url
+                                        Case Zalnezo.File.CharacterDelimitedFile.PasswordFields.Url
                                             .Write(""""c)
                                             .Write(pwd.Url(keyCache).Replace("""", """"""))
                                             .Write(""""c)
-                                        Case File.CharacterDelimitedFile.PasswordFields.Custom1Descriptor
+                                        Case Zalnezo.File.CharacterDelimitedFile.PasswordFields.Custom1Descriptor
                                             .Write(""""c)
                                             .Write(pwd.Custom1Descriptor(keyCache).Replace("""", """"""))
                                             .Write(""""c)
-                                        Case File.CharacterDelimitedFile.PasswordFields.Custom1
+                                        Case Zalnezo.File.CharacterDelimitedFile.PasswordFields.Custom1
                                             .Write(""""c)
                                             .Write(pwd.Custom1(keyCache).Replace("""", """"""))
                                             .Write(""""c)
-                                        Case File.CharacterDelimitedFile.PasswordFields.Custom2Descriptor
+                                        Case Zalnezo.File.CharacterDelimitedFile.PasswordFields.Custom2Descriptor
                                             .Write(""""c)
                                             .Write(pwd.Custom2Descriptor(keyCache).Replace("""", """"""))
                                             .Write(""""c)
-                                        Case File.CharacterDelimitedFile.PasswordFields.Custom2
+                                        Case Zalnezo.File.CharacterDelimitedFile.PasswordFields.Custom2
                                             .Write(""""c)
                                             .Write(pwd.Custom2(keyCache).Replace("""", """"""))
                                             .Write(""""c)
-                                        Case File.CharacterDelimitedFile.PasswordFields.Custom3Descriptor
+                                        Case Zalnezo.File.CharacterDelimitedFile.PasswordFields.Custom3Descriptor
                                             .Write(""""c)
                                             .Write(pwd.Custom3Descriptor(keyCache).Replace("""", """"""))
                                             .Write(""""c)
-                                        Case File.CharacterDelimitedFile.PasswordFields.Custom3
+                                        Case Zalnezo.File.CharacterDelimitedFile.PasswordFields.Custom3
                                             .Write(""""c)
                                             .Write(pwd.Custom3(keyCache).Replace("""", """"""))
                                             .Write(""""c)
-                                        Case File.CharacterDelimitedFile.PasswordFields.Custom4Descriptor
+                                        Case Zalnezo.File.CharacterDelimitedFile.PasswordFields.Custom4Descriptor
                                             .Write(""""c)
                                             .Write(pwd.Custom4Descriptor(keyCache).Replace("""", """"""))
                                             .Write(""""c)
-                                        Case File.CharacterDelimitedFile.PasswordFields.Custom4
+                                        Case Zalnezo.File.CharacterDelimitedFile.PasswordFields.Custom4
                                             .Write(""""c)
                                             .Write(pwd.Custom4(keyCache).Replace("""", """"""))
                                             .Write(""""c)
-                                        Case File.CharacterDelimitedFile.PasswordFields.Comments
+                                        Case Zalnezo.File.CharacterDelimitedFile.PasswordFields.Comments
                                             .Write(""""c)
                                             .Write(pwd.Comments(keyCache).Replace("""", """"""))
                                             .Write(""""c)
@@ -362,7 +362,7 @@ Partial Public Class File
             Private ReadOnly DateFormat As String = "yyyy\-MM\-dd\THH\:mm\:ss"   '(an ISO 8601 format string)
             Private m_Path As String
 
-            Public Function Export(ByVal file As File.FileData, ByVal user As Users.User, ByVal progressCallback As ExportProgressCallback) As ExportFileResult Implements IExportableTextFile.Export
+            Public Function Export(ByVal file As File.VaultFile, ByVal user As Users.User, ByVal progressCallback As ExportProgressCallback) As ExportFileResult Implements IExportableTextFile.Export
                 Dim xw As XmlWriter = Nothing
                 Dim xws As New XmlWriterSettings()
                 Dim cPasswords As Integer = 0 '(used to keep track of how many passwords have been processed, so we can report progress back to the form)
@@ -409,7 +409,7 @@ Partial Public Class File
             ''' cPasswords is ByRef so that one running count is shared across all nested groups.
             ''' Without it, progress would drop back after each group returns.
             ''' </summary>
-            Private Sub ExportIterateChildren(ByVal xw As XmlWriter, ByVal groupParent As List.ListItem.Group, ByVal file As File.FileData, ByVal user As Users.User, ByVal progressCallback As ExportProgressCallback, ByRef cPasswords As Integer, ByVal totalPasswords As Integer)
+            Private Sub ExportIterateChildren(ByVal xw As XmlWriter, ByVal groupParent As List.ListItem.Group, ByVal file As File.VaultFile, ByVal user As Users.User, ByVal progressCallback As ExportProgressCallback, ByRef cPasswords As Integer, ByVal totalPasswords As Integer)
                 Try
                     Dim items() As List.ListItem = groupParent.Items.ItemsSorted(user, user.SortKey)
                     For Each item As List.ListItem In items
@@ -517,7 +517,7 @@ Partial Public Class File
 
             Private m_Path As String
 
-            Public Function Export(ByVal file As File.FileData, ByVal user As Users.User, ByVal progressCallback As ExportProgressCallback) As ExportFileResult Implements IExportableTextFile.Export
+            Public Function Export(ByVal file As File.VaultFile, ByVal user As Users.User, ByVal progressCallback As ExportProgressCallback) As ExportFileResult Implements IExportableTextFile.Export
                 Dim xw As XmlWriter = Nothing
                 Dim xws As New XmlWriterSettings()
                 Dim cPasswords As Integer = 0 '(used to keep track of how many passwords have been processed, so we can report progress back to the form)
@@ -536,7 +536,7 @@ Partial Public Class File
                         .WriteDocType("PASSWORDVAULT_XML", Nothing, Nothing, Nothing)
                         .WriteStartElement("file")    'open root element
                         ' The root element records the version that wrote the file.
-                        .WriteAttributeString("version", Version.Current.ToString())
+                        .WriteAttributeString("version", Version.CurrentVersion.ToString())
                         ExportIterateChildren(xw, file.Items, file, user, progressCallback, cPasswords, totalPasswords)
                         .WriteEndElement()           'close root element
                         .WriteEndDocument()

@@ -190,7 +190,7 @@ Partial Public Class File
                 Return Nothing
             End Function
 
-            Public Shared Function GetBackupParams(ByVal file As PasswordFile) As BackupParams
+            Public Shared Function GetBackupParams(ByVal file As VaultFile) As BackupParams
                 Return GetBackupParams(file.Path)
             End Function
 
@@ -319,21 +319,21 @@ Partial Public Class File
     Public Class FileCollection
         Inherits System.Collections.CollectionBase
 
-        Default Public ReadOnly Property Files(ByVal index As Integer) As PasswordFile
+        Default Public ReadOnly Property Item(ByVal index As Integer) As VaultFile
             Get
-                Return DirectCast(List(index), PasswordFile)
+                Return DirectCast(List(index), VaultFile)
             End Get
         End Property
 
-        Public Function Add(ByVal file As PasswordFile) As Integer
+        Public Function Add(ByVal file As VaultFile) As Integer
             Return List.Add(file)
         End Function
 
-        Public Sub Insert(ByVal index As Integer, ByVal file As PasswordFile)
+        Public Sub Insert(ByVal index As Integer, ByVal file As VaultFile)
             List.Insert(index, file)
         End Sub
 
-        Public Sub Remove(ByVal file As PasswordFile)
+        Public Sub Remove(ByVal file As VaultFile)
             List.Remove(file)
         End Sub
 
@@ -342,11 +342,11 @@ Partial Public Class File
         End Sub
 
         ''' <summary>
-        ''' Matching goes through PasswordFile.Equals. The returned index is that of the first item
+        ''' Matching goes through VaultFile.Equals. The returned index is that of the first item
         ''' List.IndexOf finds for the match.
         ''' </summary>
-        Public Function IndexOf(ByVal file As PasswordFile) As Integer
-            For Each item As PasswordFile In List
+        Public Function IndexOf(ByVal file As VaultFile) As Integer
+            For Each item As VaultFile In List
                 If item.Equals(file) Then
                     Return List.IndexOf(item)
                 End If
@@ -360,11 +360,11 @@ Partial Public Class File
             End Get
         End Property
 
-        Public Function ToArray() As PasswordFile()
+        Public Function ToArray() As VaultFile()
             ' With an empty collection the bound is -1, which gives a zero-length array.
-            Dim fileArray(List.Count - 1) As PasswordFile
+            Dim fileArray(List.Count - 1) As VaultFile
             For i As Integer = 0 To fileArray.GetUpperBound(0)
-                fileArray(i) = CType(List(i), PasswordFile)
+                fileArray(i) = CType(List(i), VaultFile)
             Next
             Return fileArray
         End Function
@@ -374,9 +374,9 @@ Partial Public Class File
     Public Class FileModifiedEventArgs
         Inherits EventArgs
 
-        Public File As PasswordFile
+        Public File As VaultFile
 
-        Public Sub New(ByVal file As PasswordFile)
+        Public Sub New(ByVal file As VaultFile)
             Me.File = file
         End Sub
 
@@ -385,9 +385,9 @@ Partial Public Class File
     Public Class FileSavedEventArgs
         Inherits EventArgs
 
-        Public File As PasswordFile
+        Public File As VaultFile
 
-        Public Sub New(ByVal file As PasswordFile)
+        Public Sub New(ByVal file As VaultFile)
             Me.File = file
         End Sub
 
@@ -396,9 +396,9 @@ Partial Public Class File
     Public Class FileReadOnlyChangedEventArgs
         Inherits EventArgs
 
-        Public File As PasswordFile
+        Public File As VaultFile
 
-        Public Sub New(ByVal file As PasswordFile)
+        Public Sub New(ByVal file As VaultFile)
             Me.File = file
         End Sub
 
@@ -510,7 +510,7 @@ Partial Public Class File
             End If
         End Sub
 
-        Public Shared Sub SetMfuFile(ByVal file As PasswordFile)
+        Public Shared Sub SetMfuFile(ByVal file As VaultFile)
             SetMfuFile(file.Path)
         End Sub
 
@@ -520,8 +520,8 @@ Partial Public Class File
             Next
         End Sub
 
-        Public Shared Sub SetMfuFileRange(ByVal ParamArray files() As PasswordFile)
-            For Each file As PasswordFile In files
+        Public Shared Sub SetMfuFileRange(ByVal ParamArray files() As VaultFile)
+            For Each file As VaultFile In files
                 SetMfuFile(file)
             Next
         End Sub

@@ -12,6 +12,7 @@ Imports Microsoft.VisualBasic.ApplicationServices
 Imports Microsoft.Win32
 Imports Zalnezo.List.ListItem
 Imports Zalnezo.UI.Sorting
+Imports Zalnezo.Users
 
 Partial Public Class File
     Partial Public Class FileOperations
@@ -121,7 +122,7 @@ Partial Public Class File
                     Dim releaseType = CType(binaryReader.ReadInt32(), Version.ReleaseType)
                     ' A file from a newer format only raises a warning, and reading carries on
                     ' with this layout.
-                    If fileFormatVersion.CompareTo(Version.Current) > 0 Then
+                    If fileFormatVersion.CompareTo(Version.CurrentVersion) > 0 Then
                         Dim resourceManager = New ResourceManager("Zalnezo.Strings", Assembly.GetExecutingAssembly)
                         MsgBox(resourceManager.GetString("OpenVaultFileForwardVersionMessage"), MsgBoxStyle.Exclamation, Application.ProductName)
                     End If
@@ -171,7 +172,7 @@ Partial Public Class File
                         user.RequireAuthenticationAutoComplete = binaryReader.ReadBoolean
                         user.RequireAuthenticationRestore = binaryReader.ReadBoolean
                         user.RequireAuthenticationUnmaskSensitiveFields = binaryReader.ReadBoolean
-                        user.SortKey = CType(binaryReader.ReadInt32, SortKey)
+                        user.SortKey = CType(binaryReader.ReadInt32, UI.Sorting.SortKey)
                         user.WipeKeyIVOnLockWorkstation = binaryReader.ReadBoolean
                         user.WipeKeyIVTimerInterval = binaryReader.ReadInt32
                         ' Each of the four hotkeys is stored as modifiers, key and flag. Modifiers
@@ -183,7 +184,7 @@ Partial Public Class File
                                 binaryReader.ReadInt32()
                                 binaryReader.ReadBoolean()
                             Case Else
-                                user.GlobalPasswordAutoHotKey = New UI.HotKeys.HotKey(hotKeyModifiers, binaryReader.ReadInt32(), binaryReader.ReadBoolean(), UI.HotKeys.HotKeyMode.GlobalPasswordAuto, Nothing)
+                                user.GlobalPasswordAutoHotKey = New UI.HotKeys.HotKey(hotKeyModifiers, binaryReader.ReadInt32(), binaryReader.ReadBoolean(), UI.HotKeys.HotKeyMode.GlobalPasswordAutoSelect, Nothing)
                         End Select
                         hotKeyModifiers = binaryReader.ReadInt32()
                         Select Case hotKeyModifiers
@@ -191,7 +192,7 @@ Partial Public Class File
                                 binaryReader.ReadInt32()
                                 binaryReader.ReadBoolean()
                             Case Else
-                                user.GlobalPasswordManualHotKey = New UI.HotKeys.HotKey(hotKeyModifiers, binaryReader.ReadInt32(), binaryReader.ReadBoolean(), UI.HotKeys.HotKeyMode.GlobalPasswordManual, Nothing)
+                                user.GlobalPasswordManualHotKey = New UI.HotKeys.HotKey(hotKeyModifiers, binaryReader.ReadInt32(), binaryReader.ReadBoolean(), UI.HotKeys.HotKeyMode.GlobalPasswordManualSelect, Nothing)
                         End Select
                         hotKeyModifiers = binaryReader.ReadInt32()
                         Select Case hotKeyModifiers
@@ -244,6 +245,42 @@ Partial Public Class File
             End Try
             Return True
         End Function
+
+        ''' <summary>
+        ''' Reads back what VaultFile.SaveIterateChildren writes for group: the child count, then for
+        ''' each child its Int32 kind flag (0 group, 1 password, 2 identity) and its fields in the
+        ''' written order. A group's children follow its own fields, so they are read recursively.
+        ''' </summary>
+        Private Shared Sub OpenVersion5IterateChildren(ByVal file As VaultFile, ByVal group As Group, ByVal binaryReader As BinaryReader)
+            Dim hotKeys As New List(Of UI.HotKeys.HotKey)
+            For index As Integer = 1 To binaryReader.ReadInt32
+                Select Case binaryReader.ReadInt32
+                    Case 0
+                        Dim childGroup As New Group(file)
+                        childGroup.Description = binaryReader.ReadString
+                        childGroup.ImageIndex = binaryReader.ReadInt32
+                        If childGroup.ImageIndex = -1 Then
+                            Dim bitmap As New Bitmap(binaryReader.ReadInt32, binaryReader.ReadInt32)
+                            For y As Integer = 0 To bitmap.Height - 1
+                                For x As Integer = 0 To bitmap.Width - 1
+                                    bitmap.SetPixel(x, y, Color.FromArgb(binaryReader.ReadInt32))
+                                Next
+                            Next
+                            childGroup.Image = bitmap
+                        End If
+                        childGroup.Expanded = binaryReader.ReadBoolean
+                        group.Items.Add(childGroup)
+                        OpenVersion5IterateChildren(file, childGroup, binaryReader)
+                    Case 1
+                        group.Items.Add(Marshal.Serialization.DeserializePassword(binaryReader, file, Nothing, file.Users, hotKeys))
+                    Case 2
+                        group.Items.Add(Marshal.Serialization.DeserializeIdentity(binaryReader, file, Nothing, file.Users, hotKeys))
+                End Select
+            Next
+            For Each hotKey As UI.HotKeys.HotKey In hotKeys
+                AutoComplete.HotKey.HotKeys.Add(hotKey)
+            Next
+        End Sub
 
 #End Region
 
@@ -483,8 +520,8 @@ Partial Public Class File
                 CurrentUser.SortKey = user.SortKey
                 CurrentUser.WipeKeyIVOnLockWorkstation = user.WipeKeyIVOnLockWorkstation
                 CurrentUser.WipeKeyIVTimerInterval = user.WipeKeyIVTimerInterval
-                CurrentUser.GlobalPasswordAutoHotKey = New UI.HotKeys.HotKey(user.GlobalPasswordAutoHotKey.Modifiers, user.GlobalPasswordAutoHotKey.Key, user.GlobalPasswordAutoHotKey.ExtendedFlag, UI.HotKeys.HotKeyMode.GlobalPasswordAuto, Nothing)
-                CurrentUser.GlobalPasswordManualHotKey = New UI.HotKeys.HotKey(user.GlobalPasswordManualHotKey.Modifiers, user.GlobalPasswordManualHotKey.Key, user.GlobalPasswordManualHotKey.ExtendedFlag, UI.HotKeys.HotKeyMode.GlobalPasswordManual, Nothing)
+                CurrentUser.GlobalPasswordAutoHotKey = New UI.HotKeys.HotKey(user.GlobalPasswordAutoHotKey.Modifiers, user.GlobalPasswordAutoHotKey.Key, user.GlobalPasswordAutoHotKey.ExtendedFlag, UI.HotKeys.HotKeyMode.GlobalPasswordAutoSelect, Nothing)
+                CurrentUser.GlobalPasswordManualHotKey = New UI.HotKeys.HotKey(user.GlobalPasswordManualHotKey.Modifiers, user.GlobalPasswordManualHotKey.Key, user.GlobalPasswordManualHotKey.ExtendedFlag, UI.HotKeys.HotKeyMode.GlobalPasswordManualSelect, Nothing)
                 CurrentUser.LaunchUrlHotKey = New UI.HotKeys.HotKey(user.LaunchUrlHotKey.Modifiers, user.LaunchUrlHotKey.Key, user.LaunchUrlHotKey.ExtendedFlag, UI.HotKeys.HotKeyMode.LaunchUrl, Nothing)
                 CurrentUser.CreatePasswordHotKey = New UI.HotKeys.HotKey(user.CreatePasswordHotKey.Modifiers, user.CreatePasswordHotKey.Key, user.CreatePasswordHotKey.ExtendedFlag, UI.HotKeys.HotKeyMode.CreatePassword, Nothing)
                 AutoComplete.HotKey.HotKeys.Add(user.GlobalPasswordAutoHotKey)

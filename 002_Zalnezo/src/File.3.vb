@@ -10,8 +10,8 @@ Partial Public Class File
         ''' True lets the caller go on closing. False aborts the close. A missing or unmodified file
         ''' needs no prompt.
         ''' </summary>
-        Public Shared Function AskSave(Optional ByVal file As File = Nothing) As Boolean
-            If file Is Nothing Then file = File.CurrentFile
+        Public Shared Function AskSave(Optional ByVal file As VaultFile = Nothing) As Boolean
+            If file Is Nothing Then file = Zalnezo.File.CurrentFile
             If file Is Nothing Then Return True
             If Not file.Modified Then Return True
 
@@ -42,7 +42,7 @@ Partial Public Class File
 
         End Function
 
-        Public Shared Function AskSaveExternalChanges(ByVal file As File, ByVal showDiscardOption As Boolean) As Boolean
+        Public Shared Function AskSaveExternalChanges(ByVal file As VaultFile, ByVal showDiscardOption As Boolean) As Boolean
             ' With no external change, or a read-only file, this saves directly with no prompt.
             If file.ModifiedExternal AndAlso Not file.IsReadOnly Then
                 Dim resourceManager As New System.Resources.ResourceManager("Zalnezo.Strings", Reflection.Assembly.GetExecutingAssembly)
@@ -130,7 +130,7 @@ Partial Public Class File
             ''' The lock on the user serializes merges for one user. Only a failed key check returns
             ''' Cancelled. Any other path returns Success.
             ''' </summary>
-            Public Shared Function SyncMergeFiles(ByVal filePrimary As File, ByVal fileSecondary As File, ByVal user As User, ByRef anyConflictsIgnored As Boolean) As SyncFilesResult
+            Public Shared Function SyncMergeFiles(ByVal filePrimary As VaultFile, ByVal fileSecondary As VaultFile, ByVal user As User, ByRef anyConflictsIgnored As Boolean) As SyncFilesResult
                 SyncLock user
                     Dim userCollection As UserCollection = Nothing
                     If Not Marshal.Security.CheckKeys(user, userCollection, False) Then
@@ -166,11 +166,11 @@ Partial Public Class File
             ''' disk. When both paths are the same, this reconciles the in-memory vault with its own
             ''' changed file.
             ''' </summary>
-            Public Shared Function SyncMergeFileInFilePrimary(ByVal filePrimary As File, ByVal fileSecondaryPath As String, ByVal user As User) As SyncFilesResult
+            Public Shared Function SyncMergeFileInFilePrimary(ByVal filePrimary As VaultFile, ByVal fileSecondaryPath As String, ByVal user As User) As SyncFilesResult
                 Dim backupOnSave As Boolean = False
                 Dim passwordPreviouslySaved As Boolean = False
                 Dim anyConflictsIgnored As Boolean
-                Dim fileSecondary As File = Nothing
+                Dim fileSecondary As VaultFile = Nothing
                 Dim readFileStreamSecondary As FileStream = Nothing
                 Dim readBinaryReaderSecondary As BinaryReader = Nothing
 
@@ -181,7 +181,7 @@ Partial Public Class File
                     ' cleanup.
                     passwordPreviouslySaved = filePrimary.PathEquals(fileSecondaryPath)
 
-                    fileSecondary = New File(fileSecondaryPath)
+                    fileSecondary = New VaultFile(fileSecondaryPath)
                     'If operating on current file, use the active FileStream, otherwise open separate FileStream for file only reading, not to change last modifified date
                     If passwordPreviouslySaved AndAlso filePrimary.FileStream IsNot Nothing Then
                         ' The primary's open stream is reused, so it must not be closed in the

@@ -217,7 +217,7 @@ Partial Public Class File
 
                 ' log the sync
 
-                passwordOld.File.Logging.Log(Logging.LogEntryAction.Password_Edited, user, passwordOld)
+                passwordOld.File.Logging.Log(Logging.LogEntryAction.PasswordModified, user, passwordOld)
 
 
                 ' Both files are flagged, not only the one that received the data.
@@ -584,7 +584,7 @@ Partial Public Class File
 
                 ' log the sync
 
-                identityOld.File.Logging.Log(Logging.LogEntryAction.Identity_Edited, user, identityOld)
+                identityOld.File.Logging.Log(Logging.LogEntryAction.IdentityModified, user, identityOld)
 
 
                 ' Both files are flagged, as in SyncPasswords.
@@ -606,10 +606,10 @@ Partial Public Class File
             ''' file.
             ''' </summary>
             Public Structure FilePair
-                Public File1 As File
-                Public File2 As File
+                Public File1 As VaultFile
+                Public File2 As VaultFile
 
-                Public Sub New(ByVal firstFile As File, ByVal secondFile As File)
+                Public Sub New(ByVal firstFile As VaultFile, ByVal secondFile As VaultFile)
                     Me.File1 = firstFile
                     Me.File2 = secondFile
                 End Sub
@@ -697,7 +697,7 @@ Partial Public Class File
 
 #Region " Classes, Methods "
 
-    Partial Public Class File
+    Partial Public Class VaultFile
 
         Public Path As String
         Public Closed As Boolean

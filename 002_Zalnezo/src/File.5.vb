@@ -4,13 +4,7 @@ Imports Zalnezo.AutoComplete
 
 Partial Public Class File
 
-    Partial Public Class a
-        Public Path As String
-        Friend Watcher As System.IO.FileSystemWatcher
-        Public Users As Users.UserCollection
-        Public Items As List.ListItem.Group
-        Public FileStream As System.IO.FileStream
-        Private _IsReadOnly As Boolean
+    Partial Public Class VaultFile
 
         ''' <summary>
         ''' Writes every child of group depth-first in one fixed byte layout, so the order of the

@@ -7,9 +7,7 @@ Partial Public Class File
     ''' <summary>
     ''' Contains information about a vault.
     ''' </summary>
-    Partial Public Class a
-        Public Closed As Boolean
-        Public ModifiedExternal As Boolean
+    Partial Public Class VaultFile
 
         ''' <summary>
         ''' Counts the number of records of type "type" in all folders of the vault (recursive).
@@ -76,7 +74,7 @@ Partial Public Class File
         ''' <summary>
         ''' Gets a value indicating if this object represents the same vault file as another object.
         ''' </summary>
-        Public Function PathEquals(ByVal file As a) As Boolean
+        Public Function PathEquals(ByVal file As VaultFile) As Boolean
             ' The comparison is ordinal and ignores case, with no path normalization. Two
             ' spellings of the same file, such as a relative and an absolute path, compare
             ' unequal. Two Nothing paths compare equal. A Nothing argument throws.
@@ -199,7 +197,7 @@ Partial Public Class File
                 ''' <summary>
                 ''' Version of the vault file.
                 ''' </summary>
-                Dim Version As Version
+                Dim Version As System.Version
                 ''' <summary>
                 ''' The encryption mode: 1 = a single key, otherwise multiple keys.
                 ''' </summary>
@@ -228,7 +226,7 @@ Partial Public Class File
             ''' Parameters.Key1Hash to Key3Hash, which only a successful CheckKeys fills. The header
             ''' lines read here must match the layout the constructor reads.
             ''' </summary>
-            Public Function ImportVaultFile(ByVal file As File.a, ByVal user As Users.User, ByVal progressCallback As ImportProgressCallback) As ImportVaultFileResult Implements IImportableVaultFile.ImportVaultFile
+            Public Function ImportVaultFile(ByVal file As File.VaultFile, ByVal user As Users.User, ByVal progressCallback As ImportProgressCallback) As ImportVaultFileResult Implements IImportableVaultFile.ImportVaultFile
                 Dim curProgress As Integer
 
                 ' Report the start of the import.
@@ -265,7 +263,7 @@ Partial Public Class File
                     ' Read in the settings that were saved on a newer version vault file.
 
                     Dim requireAuthenticationAutoComplete As Boolean
-                    If Parameters.Version >= New Version(2, 1, 0, 0) Then
+                    If Parameters.Version >= New System.Version(2, 1, 0, 0) Then
                         ' The setting is true when the line starts with "1". Files older than 2.1
                         ' have no such line and take the application default.
                         requireAuthenticationAutoComplete = fileStream.ReadLine().StartsWith("1", StringComparison.InvariantCultureIgnoreCase)
@@ -620,7 +618,7 @@ Partial Public Class File
 
                 ' Files older than 2.1 compare the trimmed keys directly, and those unhashed keys
                 ' are what ends up in Parameters.
-                If Parameters.Version >= New Version(2, 1, 0, 0) Then
+                If Parameters.Version >= New System.Version(2, 1, 0, 0) Then
                     ' PasswordVault 2.1 and later hash the keys.
                     key1 = PasswordVault2.File.KeyHash(key1)
                     key2 = PasswordVault2.File.KeyHash(key2)
@@ -665,20 +663,20 @@ Partial Public Class File
                         ' This drops the first 8 characters, which is the length of "Version "
                         ' including its space. For example, "Version 2.1.3" becomes "2.1.3". New
                         ' Version throws if the rest has fewer than two numeric parts.
-                        Parameters.Version = New Version(Right(tmp, tmp.Length - 8))
+                        Parameters.Version = New System.Version(Right(tmp, tmp.Length - 8))
                         ' The mode is the first character of the third line, converted to Integer.
                         ' A non-numeric character throws.
                         Parameters.EncryptMode = Left(fileStream.ReadLine(), 1)
                     Else
                         ' Files without a version line are treated as 2.0.8. Their mode sits on
                         ' the second line, and no settings line for 2.1 follows.
-                        Parameters.Version = New Version(2, 0, 8, 0)
+                        Parameters.Version = New System.Version(2, 0, 8, 0)
                         Parameters.EncryptMode = Left(tmp, 1)
                     End If
 
                     ' Get the file content verification string.
                     ' See the File.CheckKeys function for more information.
-                    If Parameters.Version >= New Version(2, 1, 0, 0) Then
+                    If Parameters.Version >= New System.Version(2, 1, 0, 0) Then
                         ' Files from 2.1 on carry an extra settings line here; ImportVaultFile
                         ' reads it as requireAuthenticationAutoComplete.
                         fileStream.ReadLine()

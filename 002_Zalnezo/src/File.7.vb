@@ -30,7 +30,6 @@ Partial Public Class File
                 Dim SecurityCode As String
 
                 Public Sub New(ByVal password As String, Optional ByVal code As String = "")
-                    Me = New Version3Credentials()
                     Me.Password = password
                     Me.SecurityCode = code
                 End Sub
@@ -45,7 +44,7 @@ Partial Public Class File
                 Dim IV() As Byte
             End Structure
 
-            Public Function ImportVaultFile(ByVal file As File.a, ByVal user As Users.User, ByVal progressCallback As ImportOperations.ImportProgressCallback) As ImportOperations.ImportVaultFileResult Implements ImportOperations.IImportableVaultFile.ImportVaultFile
+            Public Function ImportVaultFile(ByVal file As File.VaultFile, ByVal user As Users.User, ByVal progressCallback As ImportOperations.ImportProgressCallback) As ImportOperations.ImportVaultFileResult Implements ImportOperations.IImportableVaultFile.ImportVaultFile
                 progressCallback.Invoke(0)
                 OnFileOpenProgress(0)
                 Dim rm As New Resources.ResourceManager("Zalnezo.Strings", Assembly.GetExecutingAssembly)
@@ -373,7 +372,7 @@ Partial Public Class File
             Public Parameters As New Version4Parameters
             Private m_Path As String
 
-            Public Function ImportVaultFile(ByVal file As File.a, ByVal _user As Users.User, ByVal progressCallback As ImportOperations.ImportProgressCallback) As ImportOperations.ImportVaultFileResult Implements ImportOperations.IImportableVaultFile.ImportVaultFile
+            Public Function ImportVaultFile(ByVal file As File.VaultFile, ByVal _user As Users.User, ByVal progressCallback As ImportOperations.ImportProgressCallback) As ImportOperations.ImportVaultFileResult Implements ImportOperations.IImportableVaultFile.ImportVaultFile
                 progressCallback.Invoke(0)
                 OnFileOpenProgress(0)
 
@@ -470,7 +469,7 @@ Partial Public Class File
                                 k = br.ReadInt32
                                 isKeyDown = br.ReadBoolean
 
-                                user.GlobalPasswordAutoHotKey = New UI.HotKeys.HotKey(m, k, isKeyDown, UI.HotKeys.HotKeyMode.GlobalPasswordAutoHotKey, Nothing)
+                                user.GlobalPasswordAutoHotKey = New UI.HotKeys.HotKey(m, k, isKeyDown, UI.HotKeys.HotKeyMode.GlobalPasswordAutoSelect, Nothing)
                         End Select
                         m = br.ReadInt32
                         Select Case m
@@ -482,7 +481,7 @@ Partial Public Class File
                                 k = br.ReadInt32
                                 isKeyDown = br.ReadBoolean
 
-                                user.GlobalPasswordManualHotKey = New UI.HotKeys.HotKey(m, k, isKeyDown, UI.HotKeys.HotKeyMode.GlobalPasswordManualHotKey, Nothing)
+                                user.GlobalPasswordManualHotKey = New UI.HotKeys.HotKey(m, k, isKeyDown, UI.HotKeys.HotKeyMode.GlobalPasswordManualSelect, Nothing)
                         End Select
                         m = br.ReadInt32
                         Select Case m
@@ -494,7 +493,7 @@ Partial Public Class File
                                 k = br.ReadInt32
                                 isKeyDown = br.ReadBoolean
 
-                                user.LaunchUrlHotKey = New UI.HotKeys.HotKey(m, k, isKeyDown, UI.HotKeys.HotKeyMode.LaunchUrlHotKey, Nothing)
+                                user.LaunchUrlHotKey = New UI.HotKeys.HotKey(m, k, isKeyDown, UI.HotKeys.HotKeyMode.LaunchUrl, Nothing)
                         End Select
                         m = br.ReadInt32
                         Select Case m
@@ -506,7 +505,7 @@ Partial Public Class File
                                 k = br.ReadInt32
                                 isKeyDown = br.ReadBoolean
 
-                                user.CreatePasswordHotKey = New UI.HotKeys.HotKey(m, k, isKeyDown, UI.HotKeys.HotKeyMode.CreatePasswordHotkey, Nothing)
+                                user.CreatePasswordHotKey = New UI.HotKeys.HotKey(m, k, isKeyDown, UI.HotKeys.HotKeyMode.CreatePassword, Nothing)
                         End Select
 
                         file.Users.Add(user)

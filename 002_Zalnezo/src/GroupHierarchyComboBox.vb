@@ -59,7 +59,7 @@ Public Class GroupHierarchyComboBox
         Me.Items.Clear()
 
         ' 1. Iterate over files, adding their root folders to array
-        For Each File As Zalnezo.File.a In Zalnezo.File.Files
+        For Each File As Zalnezo.File.VaultFile In Zalnezo.File.Files
             afolders.Add(File.Items)
         Next File
 

@@ -23,7 +23,7 @@ Partial Public Class HotKeys
     <SecurityPermission(SecurityAction.LinkDemand, Flags:=SecurityPermissionFlag.UnmanagedCode)> _
     <SecurityPermission(SecurityAction.InheritanceDemand, Flags:=SecurityPermissionFlag.UnmanagedCode)> _
     Protected Overrides Sub WndProc(ByRef m As Message)
-      Dim registerHotKeyModifiers As UInteger
+      Dim registerHotKeyModifiers As Win32.RegisterHotKeyModifier
       Dim alreadyRegistered As Boolean
       Select Case m.Msg
         Case 273 'WM_COMMAND (http://msdn.microsoft.com/library/default.asp?url=/library/en-us/winui/winui/windowsuserinterface/windowing/menus/menureference/menumessages/wm_command.asp)

@@ -160,10 +160,10 @@ Public Class Icons
             [extension], _
             Win32.FileAttributeFlag.Normal, _
             fi, _
-            Marshal.SizeOf(fi), _
-            Win32.ShGetFileInfoFlag.SHGFI_SMALLICON Or _
-            Win32.ShGetFileInfoFlag.SHGFI_USEFILEATTRIBUTES Or _
-            Win32.ShGetFileInfoFlag.SHGFI_ICON _
+            System.Runtime.InteropServices.Marshal.SizeOf(fi), _
+            Win32.ShGetFileInfoFlag.SmallIcon Or _
+            Win32.ShGetFileInfoFlag.UseFileAttributes Or _
+            Win32.ShGetFileInfoFlag.Icon _
             )
 
         ' Check for throwing exception.
@@ -279,8 +279,8 @@ Public Class Icons
 
                 ' A failed delete is ignored, and the temp file may then remain.
                 Try
-                    If Not String.IsNullOrEmpty(tempname) AndAlso File.Exists(tempname) Then
-                        File.Delete(tempname)
+                    If Not String.IsNullOrEmpty(tempname) AndAlso System.IO.File.Exists(tempname) Then
+                        System.IO.File.Delete(tempname)
                     End If
                 Catch
                 End Try

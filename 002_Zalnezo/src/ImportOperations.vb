@@ -17,7 +17,7 @@ Partial Public Class File
             ''' <param name="user">The password vault user.</param>
             ''' <param name="progressCallback">The progress callback.</param>
             ''' <returns>An ImportFileResult.</returns>
-            Public Function Import(ByVal file As Zalnezo.File, ByVal user As Users.User, ByVal progressCallback As ImportProgressCallback) As ImportFileResult Implements IImportableTextFile.Import
+            Public Function Import(ByVal file As Zalnezo.File.VaultFile, ByVal user As Users.User, ByVal progressCallback As ImportProgressCallback) As ImportFileResult Implements IImportableTextFile.Import
 
                 Dim cPasswords As Integer = 0 ' Current password count.
                 Dim tPasswords As Integer ' Total number of passwords in all password vault files.
@@ -52,7 +52,7 @@ Partial Public Class File
                 End Try
 
                 ' Get the number of passwords in all open password vault files.
-                Dim openFile As Zalnezo.File
+                Dim openFile As Zalnezo.File.VaultFile
                 ' The trial cap is checked against passwords in every open vault file and for all
                 ' users, not just the target file and user.
                 For Each openFile In Zalnezo.File.Files
@@ -123,7 +123,7 @@ Partial Public Class File
             ''' <param name="file">The password vault file.</param>
             ''' <param name="user">The password vault user.</param>
             ''' <returns>A password or nothing if a problem occurred importing the password.</returns>
-            Private Function ImportPassword(tfp As Microsoft.VisualBasic.FileIO.TextFieldParser, ByVal file As Zalnezo.File, ByVal user As Zalnezo.Users.User) As List.ListItem.Password
+            Private Function ImportPassword(tfp As Microsoft.VisualBasic.FileIO.TextFieldParser, ByVal file As Zalnezo.File.VaultFile, ByVal user As Zalnezo.Users.User) As List.ListItem.Password
 
                 Dim strDescription As String = String.Empty
                 Dim strUsername As String = String.Empty
@@ -255,7 +255,7 @@ Partial Public Class File
             ''' <param name="user">The password vault user.</param>
             ''' <param name="progressCallback">The progress callback.</param>
             ''' <returns>An ImportFileResult.</returns>
-            Public Function Import(ByVal file As Zalnezo.File, ByVal user As Users.User, ByVal progressCallback As ImportProgressCallback) As ImportFileResult Implements IImportableTextFile.Import
+            Public Function Import(ByVal file As Zalnezo.File.VaultFile, ByVal user As Users.User, ByVal progressCallback As ImportProgressCallback) As ImportFileResult Implements IImportableTextFile.Import
                 Dim xrs As XmlReaderSettings = New XmlReaderSettings
                 Dim xr As XmlReader = Nothing
                 Dim cPasswords As Integer = 0 ' Stores the current number of passwords being examined.
@@ -286,7 +286,7 @@ Partial Public Class File
                 End Try
 
                 ' Get the number of passwords in all other open password vault files.
-                Dim openFile As Zalnezo.File
+                Dim openFile As Zalnezo.File.VaultFile
                 ' Counted once before the loop. Passwords added by this import are tracked in
                 ' cPasswords instead.
                 Dim nPasswords As Integer ' Stores the number of passwords in all open password vault files.
@@ -392,7 +392,7 @@ Partial Public Class File
             ''' <param name="user">The password vault user.</param>
             ''' <param name="progressCallback">The progress callback.</param>
             ''' <returns>The password group.</returns>
-            Private Function ImportGroup(ByVal xr As XmlReader, ByVal file As Zalnezo.File, _
+            Private Function ImportGroup(ByVal xr As XmlReader, ByVal file As Zalnezo.File.VaultFile, _
                 ByVal user As Zalnezo.Users.User, _
                 ByVal progressCallback As ImportProgressCallback, _
                 ByRef cPasswords As Integer, _
@@ -488,7 +488,7 @@ Partial Public Class File
             ''' <param name="file">The password vault file.</param>
             ''' <param name="user">The password vault user.</param>
             ''' <returns>The password.</returns>
-            Private Function ImportPassword(ByVal xr As XmlReader, ByVal file As Zalnezo.File, ByVal user As Zalnezo.Users.User) As List.ListItem.Password
+            Private Function ImportPassword(ByVal xr As XmlReader, ByVal file As Zalnezo.File.VaultFile, ByVal user As Zalnezo.Users.User) As List.ListItem.Password
 
                 Dim strDescription As String = String.Empty
                 Dim longDateCreated As Long
@@ -659,7 +659,7 @@ Partial Public Class File
             ''' <param name="user">The password vault user.</param>
             ''' <param name="progressCallback">The progress callback.</param>
             ''' <returns>An ImportFileResult.</returns>
-            Public Function Import(ByVal file As Zalnezo.File, ByVal user As Users.User, ByVal progressCallback As ImportProgressCallback) As ImportFileResult Implements IImportableTextFile.Import
+            Public Function Import(ByVal file As Zalnezo.File.VaultFile, ByVal user As Users.User, ByVal progressCallback As ImportProgressCallback) As ImportFileResult Implements IImportableTextFile.Import
                 Dim xrs As XmlReaderSettings = New XmlReaderSettings
                 Dim xr As XmlReader = Nothing
                 Dim cPasswords As Integer = 0 ' Stores the current number of passwords being examined.
@@ -689,7 +689,7 @@ Partial Public Class File
                 End Try
 
                 ' Get the number of passwords in all other open password vault files.
-                Dim openFile As Zalnezo.File
+                Dim openFile As Zalnezo.File.VaultFile
                 Dim nPasswords As Integer ' Stores the number of passwords in all open password vault files.
                 Dim nIdentities As Integer ' Stores the number of identities in all open password vault files.
                 For Each openFile In Zalnezo.File.Files

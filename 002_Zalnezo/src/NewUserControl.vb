@@ -229,7 +229,7 @@ Public Class NewUserControl
         ' Ensure that the specified username is unique
         If validateUsername <> UsernameValidation.None Then
             ' Uniqueness is checked only against the vault files that are open now.
-            For Each vaultFile As File.File In File.Files
+            For Each vaultFile As File.VaultFile In File.Files
                 For Each user As Users.User In vaultFile.Users
                     ' Names are compared ordinally and ignore case, so "Alice" and "ALICE" count
                     ' as the same name.

@@ -408,7 +408,7 @@ Class Options
                     hotKeyCode = .hkcAutoCompletePasswordAutoSelect.Key
                     hotKeyModifier = Win32.GetRegisterHotKeyModifiers(.hkcAutoCompletePasswordAutoSelect.HotKeyModifiers, hotKeyExtFlag)
                     If AutoCompletePasswordAutoSelectHotKeyCode = Keys.None AndAlso Not hotKeyCode = Keys.None Then
-                        hotKey = New UI.HotKeys.HotKey(hotKeyModifier, hotKeyCode, hotKeyExtFlag, UI.HotKeys.HotKeyMode.AutoCompletePasswordAutoSelect, Nothing)
+                        hotKey = New UI.HotKeys.HotKey(hotKeyModifier, hotKeyCode, hotKeyExtFlag, UI.HotKeys.HotKeyMode.GlobalPasswordAutoSelect, Nothing)
                         Users.CurrentUser.GlobalPasswordAutoHotKey = hotKey
                         Zalnezo.AutoComplete.HotKey.HotKeys.Add(hotKey)
 
@@ -419,7 +419,7 @@ Class Options
                         If Not Zalnezo.AutoComplete.HotKey.HotKeys.IsHotKeyQueued(Users.CurrentUser.GlobalPasswordAutoHotKey) Then
                             Zalnezo.AutoComplete.HotKey.HotKeys.Remove(Users.CurrentUser.GlobalPasswordAutoHotKey)
                         End If
-                        hotKey = New UI.HotKeys.HotKey(hotKeyModifier, hotKeyCode, hotKeyExtFlag, UI.HotKeys.HotKeyMode.AutoCompletePasswordAutoSelect, Nothing)
+                        hotKey = New UI.HotKeys.HotKey(hotKeyModifier, hotKeyCode, hotKeyExtFlag, UI.HotKeys.HotKeyMode.GlobalPasswordAutoSelect, Nothing)
                         Users.CurrentUser.GlobalPasswordAutoHotKey = hotKey
                         Zalnezo.AutoComplete.HotKey.HotKeys.Add(hotKey)
 
@@ -434,7 +434,7 @@ Class Options
                     hotKeyCode = .hkcAutoCompletePasswordManualSelect.Key
                     hotKeyModifier = Win32.GetRegisterHotKeyModifiers(.hkcAutoCompletePasswordManualSelect.HotKeyModifiers, hotKeyExtFlag)
                     If AutoCompletePasswordManualSelectHotKeyCode = Keys.None AndAlso Not hotKeyCode = Keys.None Then
-                        hotKey = New UI.HotKeys.HotKey(hotKeyModifier, hotKeyCode, hotKeyExtFlag, UI.HotKeys.HotKeyMode.AutoCompletePasswordManualSelect, Nothing)
+                        hotKey = New UI.HotKeys.HotKey(hotKeyModifier, hotKeyCode, hotKeyExtFlag, UI.HotKeys.HotKeyMode.GlobalPasswordManualSelect, Nothing)
                         Users.CurrentUser.GlobalPasswordManualHotKey = hotKey
                         Zalnezo.AutoComplete.HotKey.HotKeys.Add(hotKey)
 
@@ -442,7 +442,7 @@ Class Options
                         If Not Zalnezo.AutoComplete.HotKey.HotKeys.IsHotKeyQueued(Users.CurrentUser.GlobalPasswordManualHotKey) Then
                             Zalnezo.AutoComplete.HotKey.HotKeys.Remove(Users.CurrentUser.GlobalPasswordManualHotKey)
                         End If
-                        hotKey = New UI.HotKeys.HotKey(hotKeyModifier, hotKeyCode, hotKeyExtFlag, UI.HotKeys.HotKeyMode.AutoCompletePasswordManualSelect, Nothing)
+                        hotKey = New UI.HotKeys.HotKey(hotKeyModifier, hotKeyCode, hotKeyExtFlag, UI.HotKeys.HotKeyMode.GlobalPasswordManualSelect, Nothing)
                         Users.CurrentUser.GlobalPasswordManualHotKey = hotKey
                         Zalnezo.AutoComplete.HotKey.HotKeys.Add(hotKey)
 
@@ -568,11 +568,11 @@ Class Options
 
             ' Log config changes
             If Not File.CurrentFile Is Nothing Then
-                If Not Users.CurrentUser Is Nothing Then File.CurrentFile.Logging.Log(Logging.LogEntryAction.EditOptions, Users.CurrentUser, Nothing)
+                If Not Users.CurrentUser Is Nothing Then File.CurrentFile.Logging.Log(Logging.LogEntryAction.ApplicationOptionsModified, Users.CurrentUser, Nothing)
             End If
 
             ' Set modified flag to force update
-            For Each userFile As File.File In File.Files
+            For Each userFile As File.VaultFile In File.Files
                 ' Every open file is marked, not only the current one, so the next save writes
                 ' them all even when only options changed.
                 userFile.Modified = True
@@ -635,7 +635,7 @@ Class Options
                         Dim autoStartValues() As String = value.Split(CChar(""""))
                         ' Loop through autostart values for all current files; if all files exist within the autostart values, return AutoStartSettings.AutoStartSameFiles; otherwise return AutoStartSettings.AutoStartDifferentFiles
                         If File.Files.Count = (autoStartValues.Count - 1) \ 2 - 1 Then
-                            For Each Item As File.File In File.Files
+                            For Each Item As File.VaultFile In File.Files
                                 Dim found As Boolean = False
 
                                 ' Paths sit at the odd indexes from 3 on, because index 1 is the
@@ -712,7 +712,7 @@ Class Options
                             ' The list holds the files open at the moment of saving. Opening a
                             ' different set later makes the getter report AutoStartDifferentFiles,
                             ' and the dialog then shows the box as indeterminate.
-                            For Each Item As File.File In File.Files
+                            For Each Item As File.VaultFile In File.Files
                                 .Append(" """)
                                 .Append(Item.Path)
                                 .Append("""")
@@ -965,7 +965,7 @@ Class Options
                     .WriteStartElement("options")
 
                     ' Add version attribute
-                    .WriteAttributeString("version", Version.ProductVersion.ToString)
+                    .WriteAttributeString("version", Version.CurrentVersion.ToString)
 
                     ' Backup parameters ----------------------
 
@@ -1377,7 +1377,7 @@ Class Options
                     .WriteStartElement("options")
 
                     ' Write Version
-                    .WriteAttributeString("version", Version.ProductVersion.ToString)
+                    .WriteAttributeString("version", Version.CurrentVersion.ToString)
 
                     ' Write culture
                     .WriteStartElement("Culture")
@@ -1556,6 +1556,225 @@ Class Options
             Finally
                 If Not writer Is Nothing Then
                     writer.Close()
+                End If
+            End Try
+        End Function
+
+        ' Import user options
+        Public Shared Function ImportUserOptions() As Boolean
+            ' The counterpart of ExportUserOptions. Loads the defaults first, then overrides them
+            ' from the file. Element names match case-insensitively, and unknown elements are
+            ' ignored. A value that cannot be read keeps its default. Returns False when the file
+            ' cannot be opened or read.
+            Dim reader As XmlReader = Nothing
+            Dim settings As New XmlReaderSettings()
+
+            With settings
+                .CloseInput = True
+            End With
+
+            ' set defaults
+            m_AddIconInitialDirectory = Options.DefaultOptions.AddIconInitialDirectory
+            m_InitialDirectory = Options.DefaultOptions.InitialDirectory
+            m_CheckForUpdates = Options.DefaultOptions.CheckForUpdates
+            m_DownloadUpdates = Options.DefaultOptions.DownloadUpdates
+            _ShowSystemTrayIconNotification = Options.DefaultOptions.ShowSystemTrayIconNotification
+
+            If Not UseOptions Then Return True
+
+            Try
+                reader = XmlReader.Create(GlobalOptionFilePath.UserOptionsFile, settings)
+                With reader
+                    Do While .Read
+                        If .NodeType = XmlNodeType.Element Then
+                            Select Case .Name.ToLowerInvariant
+                                ' Culture: the name and UseUserOverride rebuild the culture of the
+                                ' current thread, as the options dialog does.
+                                Case "culture"
+                                    Dim cultureName As String = Nothing
+                                    Dim useUserOverride As Boolean = Options.DefaultOptions.UseUserOverride
+                                    Dim culture As XmlReader = Nothing
+                                    Try
+                                        culture = .ReadSubtree
+                                        Do While culture.Read
+                                            If culture.NodeType = XmlNodeType.Element Then
+                                                Select Case culture.Name.ToLowerInvariant
+                                                    Case "name"
+                                                        cultureName = culture.ReadElementContentAsString()
+                                                    Case "useuseroverride"
+                                                        useUserOverride = culture.ReadElementContentAsBoolean()
+                                                End Select
+                                            End If
+                                        Loop
+                                        If Not String.IsNullOrEmpty(cultureName) Then
+                                            Thread.CurrentThread.CurrentCulture = New CultureInfo(cultureName, useUserOverride)
+                                        End If
+                                    Catch ex As Exception
+                                        ' Do nothing here
+                                    Finally
+                                        If Not culture Is Nothing Then
+                                            culture.Close()
+                                        End If
+                                    End Try
+
+                                Case "addiconinitialdirectory"
+                                    m_AddIconInitialDirectory = .ReadElementContentAsString()
+
+                                Case "checkforupdates"
+                                    ' The fields are set directly, so a group policy (which the
+                                    ' getters obey) does not stop the import.
+                                    m_CheckForUpdates = .ReadElementContentAsBoolean()
+
+                                Case "downloadupdates"
+                                    m_DownloadUpdates = .ReadElementContentAsBoolean()
+
+                                Case "initialdirectory"
+                                    m_InitialDirectory = .ReadElementContentAsString()
+
+                                ' Window placement: positions were written with current-culture
+                                ' ToString, and are read back the same way.
+                                Case "mainwindowplacement"
+                                    Dim flags As Win32.WindowPlacementFlag
+                                    Dim showCmd As Win32.ShowWindowFlag
+                                    Dim minPosition As Win32.Point
+                                    Dim maxPosition As Win32.Point
+                                    Dim normalPosition As Win32.Rect
+                                    Dim placement As XmlReader = Nothing
+                                    Try
+                                        placement = .ReadSubtree
+                                        Do While placement.Read
+                                            If placement.NodeType = XmlNodeType.Element Then
+                                                Select Case placement.Name.ToLowerInvariant
+                                                    Case "flags"
+                                                        flags = CType(placement.ReadElementContentAsInt(), Win32.WindowPlacementFlag)
+                                                    Case "showcmd"
+                                                        showCmd = CType(placement.ReadElementContentAsInt(), Win32.ShowWindowFlag)
+                                                    Case "minposition"
+                                                        minPosition = New Win32.Point(Integer.Parse(placement.GetAttribute("x")), Integer.Parse(placement.GetAttribute("y")))
+                                                    Case "maxposition"
+                                                        maxPosition = New Win32.Point(Integer.Parse(placement.GetAttribute("x")), Integer.Parse(placement.GetAttribute("y")))
+                                                    Case "normalposition"
+                                                        normalPosition = New Win32.Rect(Integer.Parse(placement.GetAttribute("left")), Integer.Parse(placement.GetAttribute("top")), Integer.Parse(placement.GetAttribute("right")), Integer.Parse(placement.GetAttribute("bottom")))
+                                                End Select
+                                            End If
+                                        Loop
+                                        MainWindowPlacement = New Win32.WindowPlacement(flags, showCmd, minPosition, maxPosition, normalPosition)
+                                    Catch ex As Exception
+                                        ' Do nothing here
+                                    Finally
+                                        If Not placement Is Nothing Then
+                                            placement.Close()
+                                        End If
+                                    End Try
+
+                                ' MFU files: each entry is handed to the MFU list. The written
+                                ' MaxMFUFiles value is not read; the list has a fixed limit.
+                                Case "mfufiles"
+                                    Dim mfuFiles As XmlReader = Nothing
+                                    Try
+                                        mfuFiles = .ReadSubtree
+                                        Do While mfuFiles.Read
+                                            If mfuFiles.NodeType = XmlNodeType.Element AndAlso mfuFiles.Name.ToLowerInvariant = "mfufile" Then
+                                                Dim mfuFile As XmlReader = Nothing
+                                                Dim filePath As String = Nothing
+                                                Dim accessCount As Integer
+                                                Dim lastAccess As Long
+                                                Dim pinned As Boolean
+
+                                                ' A malformed entry is dropped on its own, and the
+                                                ' next MFUFile entry is still read.
+                                                Try
+                                                    mfuFile = mfuFiles.ReadSubtree
+                                                    With mfuFile
+                                                        Do While .Read
+                                                            If .NodeType = XmlNodeType.Element Then
+                                                                Select Case .Name.ToLowerInvariant
+                                                                    Case "filepath"
+                                                                        filePath = .ReadElementContentAsString()
+                                                                    Case "accesscount"
+                                                                        accessCount = .ReadElementContentAsInt()
+                                                                    Case "lastaccess"
+                                                                        lastAccess = .ReadElementContentAsLong()
+                                                                    Case "pinned"
+                                                                        pinned = .ReadElementContentAsBoolean()
+                                                                End Select
+                                                            End If
+                                                        Loop
+                                                    End With
+
+                                                    If Not String.IsNullOrEmpty(filePath) Then
+                                                        File.MfuFiles.ImportMfuFile(filePath, accessCount, lastAccess, pinned)
+                                                    End If
+                                                Catch ex As Exception
+                                                    ' Do nothing here
+                                                Finally
+                                                    If Not mfuFile Is Nothing Then
+                                                        mfuFile.Close()
+                                                    End If
+                                                End Try
+                                            End If
+                                        Loop
+                                    Catch ex As Exception
+                                        ' Do nothing here
+                                    Finally
+                                        If Not mfuFiles Is Nothing Then
+                                            mfuFiles.Close()
+                                        End If
+                                    End Try
+
+                                Case "showsystemtrayiconnotification"
+                                    _ShowSystemTrayIconNotification = .ReadElementContentAsBoolean()
+
+                                Case "theme"
+                                    Try
+                                        UI.Theming.CurrentTheme = CType([Enum].Parse(GetType(UI.Theming.Theme), .ReadElementContentAsString(), True), UI.Theming.Theme)
+                                    Catch ex As Exception
+                                        ' Do nothing here
+                                    End Try
+
+                                ' UI font: an empty FontName marks the default window font.
+                                Case "uifont"
+                                    Dim nameText As String = String.Empty
+                                    Dim sizeText As String = String.Empty
+                                    Dim styleText As String = String.Empty
+                                    Dim uiFont As XmlReader = Nothing
+                                    Try
+                                        uiFont = .ReadSubtree
+                                        Do While uiFont.Read
+                                            If uiFont.NodeType = XmlNodeType.Element Then
+                                                Select Case uiFont.Name.ToLowerInvariant
+                                                    Case "fontname"
+                                                        nameText = uiFont.ReadElementContentAsString()
+                                                    Case "fontsize"
+                                                        sizeText = uiFont.ReadElementContentAsString()
+                                                    Case "fontstyle"
+                                                        styleText = uiFont.ReadElementContentAsString()
+                                                End Select
+                                            End If
+                                        Loop
+                                        If String.IsNullOrEmpty(nameText) Then
+                                            UI.Fonts.WindowFont = Nothing
+                                        Else
+                                            UI.Fonts.WindowFont = New Font(nameText, Single.Parse(sizeText, CultureInfo.InvariantCulture), CType([Enum].Parse(GetType(FontStyle), styleText, True), FontStyle), GraphicsUnit.Point)
+                                        End If
+                                    Catch ex As Exception
+                                        ' Do nothing here
+                                    Finally
+                                        If Not uiFont Is Nothing Then
+                                            uiFont.Close()
+                                        End If
+                                    End Try
+                            End Select
+                        End If
+                    Loop
+                End With
+
+                Return True
+            Catch ex As Exception
+                Return False
+            Finally
+                If Not reader Is Nothing Then
+                    reader.Close()
                 End If
             End Try
         End Function

@@ -128,7 +128,7 @@ Public Class PrettyItemDetailHeader
 
 				Dim numBytes As Integer = bmpData.Stride * bmpData.Height
 				ReDim rgbValues(numBytes - 1)
-				Marshal.Copy(bmpData.Scan0, rgbValues, 0, numBytes)
+				System.Runtime.InteropServices.Marshal.Copy(bmpData.Scan0, rgbValues, 0, numBytes)
 
 				Dim index As Integer
 
@@ -153,7 +153,7 @@ Public Class PrettyItemDetailHeader
 					Next
 				Next
 
-				Marshal.Copy(rgbValues, 0, bmpData.Scan0, numBytes)
+				System.Runtime.InteropServices.Marshal.Copy(rgbValues, 0, bmpData.Scan0, numBytes)
 				b.UnlockBits(bmpData)
 
 				e.Graphics.DrawImage(b, 0, textSize.Height)

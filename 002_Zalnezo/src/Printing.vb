@@ -97,7 +97,7 @@ Public Class Printing
             PrintTime = Date.Now
 
             ' Decrypt the contents
-            For Each currentFile As File.FileImpl In File.Files
+            For Each currentFile As File.VaultFile In File.Files
                 PrintElements.Enqueue(New FileHeaderPrintElement(currentFile.Path))
                 Printing.DecryptFieldsIterateChildren(currentFile.Items, 0)
                 PrintElements.Enqueue(New FileFooterPrintElement)

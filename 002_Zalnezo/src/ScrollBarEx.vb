@@ -261,7 +261,7 @@ Public MustInherit Class ScrollBarEx
     ''' </summary>
     Private m_ScrollMode As ScrollArea = ScrollArea.None
     ' Derived class instructions in HitTest override
-    Protected MustOverride Function HitTest(ByVal ptClient As Point) As ScrollArea
+    Protected MustOverride Function HitTest(ByVal ptClient As System.Drawing.Point) As ScrollArea
     ' This is data-state to convert y to m_ScrollBoxPosition on non-click MouseMove event.
     Private m_MouseDelta As Integer = 0
 
@@ -386,7 +386,7 @@ Public MustInherit Class ScrollBarEx
 #End Region
 
 #Region "Context Menu"
-    Protected Sub DisplayContextMenu(ByVal ptClient As Point)
+    Protected Sub DisplayContextMenu(ByVal ptClient As System.Drawing.Point)
         ' A new menu and resource lookup are built on every right-click. Both orientations use
         ' the same item names and handlers, and only the text keys differ.
         Dim menu As New ContextMenuStripEx

@@ -1,4 +1,5 @@
 Imports Zalnezo.Icons
+Imports Zalnezo.Users
 
 Imports System.Security
 Imports System.Security.Permissions
@@ -16,9 +17,9 @@ Partial Public Class UI
 
 			' With no file open, the top and all-items submenus are left out and only the
 			' general commands remain.
-			If CurrentFile IsNot Nothing Then
+			If File.CurrentFile IsNot Nothing Then
 				Dim itmTopPasswords As New ToolStripMenuItemEx(rmStrings.GetString("MostUsedPasswordsText"), Nothing, Nothing, "itmTopPasswords")
-				itmTopPasswords.DropDownItems.AddRange(CompileTopPasswords(CurrentFile))
+				itmTopPasswords.DropDownItems.AddRange(CompileTopPasswords(File.CurrentFile))
 				' A disabled placeholder keeps an empty submenu visible instead of leaving it
 				' without entries.
 				If itmTopPasswords.DropDownItems.Count = 0 Then itmTopPasswords.DropDownItems.Add(New ToolStripMenuItemEx() With {
@@ -28,7 +29,7 @@ Partial Public Class UI
 				menu.Items.Add(itmTopPasswords)
 
 				Dim itmAllItems As New ToolStripMenuItemEx(rmStrings.GetString("AllItemsText"), Nothing, Nothing, "itmAllItems")
-				itmAllItems.DropDownItems.AddRange(BuildMenuIterateChildren(CurrentFile.Items))
+				itmAllItems.DropDownItems.AddRange(BuildMenuIterateChildren(File.CurrentFile.Items))
 				If itmAllItems.DropDownItems.Count = 0 Then itmAllItems.DropDownItems.Add(New ToolStripMenuItemEx() With {
 					.Text = rmStrings.GetString("EmptyPlaceholder"),
 					.Enabled = False
@@ -305,7 +306,7 @@ Partial Public Class UI
 
 			' The generator opens as a modeless, centred window with a taskbar entry, so it
 			' can be found again after the menu closes.
-			With New UI.frmPasswordGenerator(UI.frmPasswordGenerator.Modes.Standalone)
+			With New frmPasswordGenerator(frmPasswordGenerator.Modes.Standalone)
 				.ShowIcon = True
 				.ShowInTaskbar = True
 				.StartPosition = FormStartPosition.CenterScreen

@@ -3,7 +3,7 @@ Option Strict On
 Imports System.ComponentModel
 Imports System.Runtime.InteropServices
 
-Imports CustomScrollBarControlHost
+Imports Zalnezo.CustomScrollBarControlHost
 
 ''' <summary>
 ''' TreeView that can show a message in place of its nodes. It reports native scroll bar state
@@ -26,7 +26,7 @@ Public Class TreeViewEx
                 Dim cp As CreateParams = MyBase.CreateParams
                 ' Composited painting on Vista or later double-buffers the window and its
                 ' children.
-                cp.ExStyle = cp.ExStyle Or CInt(Win32.ExtendedWindowStyles.WS_EX_COMPOSITED)
+                cp.ExStyle = cp.ExStyle Or CInt(Win32.ExtendedWindowStyle.Composited)
                 Return cp
             Else
                 Return MyBase.CreateParams
@@ -38,11 +38,11 @@ Public Class TreeViewEx
 
         ' With check boxes shown, the native tree never receives the double-click, so no check
         ' or expand comes from it.
-        If m.Msg = Win32.Messages.WM_LBUTTONDBLCLK AndAlso Me.CheckBoxes Then
+        If m.Msg = Win32.Messages.LButtonDblClk AndAlso Me.CheckBoxes Then
 
             m.Result = IntPtr.Zero
 
-        ElseIf m.Msg = Win32.Messages.WM_PAINT Then
+        ElseIf m.Msg = Win32.Messages.Paint Then
             ' The native tree scrolls without managed events, so the state is sent on every
             ' paint. DeferWmPaint chooses whether listeners hear before or after the native
             ' paint.
@@ -148,11 +148,11 @@ Public Class TreeViewEx
         Dim vertinfo As New Win32.ScrollBarInfo
         Dim vertScroll As New Win32.ScrollInfo(Win32.ScrollInfoFlag.All, _
                               0, 0, 0, 0, 0)
-        vertinfo.cbSize = Marshal.SizeOf(GetType(Win32.ScrollBarInfo))
+        vertinfo.cbSize = System.Runtime.InteropServices.Marshal.SizeOf(GetType(Win32.ScrollBarInfo))
         Dim horinfo As New Win32.ScrollBarInfo
         Dim horiScroll As New Win32.ScrollInfo(Win32.ScrollInfoFlag.All, _
                            0, 0, 0, 0, 0)
-        horinfo.cbSize = Marshal.SizeOf(GetType(Win32.ScrollBarInfo))
+        horinfo.cbSize = System.Runtime.InteropServices.Marshal.SizeOf(GetType(Win32.ScrollBarInfo))
 
         Win32.GetScrollBarInfo(Me.Handle, Win32.SystemObjectId.VScroll, vertinfo)
         Win32.GetScrollInfo(Me.Handle, Win32.ScrollInfoBar.VScroll, vertScroll)

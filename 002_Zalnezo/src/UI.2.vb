@@ -81,7 +81,7 @@ Partial Public Class UI
 				' The bold font is set on the event args, so it also applies when the base
 				' renderer draws the text.
 				If TypeOf e.Item Is ToolStripMenuItemEx AndAlso DirectCast(e.Item, ToolStripMenuItemEx).DefaultItem Then
-					e.TextFont = Fonts.MakeBold(e.TextFont)
+					e.TextFont = UI.Fonts.MakeBold(e.TextFont)
 				End If
 
 

@@ -25,7 +25,7 @@ Partial Public Class UI
                     Dim Value As Int32
 
                     Value = Win32.SendMessage( _
-                        m_InnerHandle, Win32.Winmsg.WM_GETFONT, _
+                        m_InnerHandle, Win32.Messages.GetFont, _
                         0, 0)
                     ' WM_GETFONT returns zero while the control uses the system font, so
                     ' Nothing here means the default font, not a failure.
@@ -45,11 +45,11 @@ Partial Public Class UI
                         ' A zero handle sends the control back to the system font. The final 1
                         ' asks it to redraw at once.
                         Win32.SendMessage( _
-                            m_InnerHandle, Win32.Winmsg.WM_SETFONT, _
+                            m_InnerHandle, Win32.Messages.SetFont, _
                             0, 1)
                     Else
                         Win32.SendMessage( _
-                            m_InnerHandle, Win32.Winmsg.WM_SETFONT, _
+                            m_InnerHandle, Win32.Messages.SetFont, _
                             value.ToHfont.ToInt32, 1)
                     End If
                     ' This keeps the managed Font in step with the native one. Assigning
@@ -63,7 +63,7 @@ Partial Public Class UI
                     Dim Value As Int32
 
                     Value = Win32.SendMessage( _
-                        m_InnerHandle, Win32.Winmsg.WM_GETHOTKEY, _
+                        m_InnerHandle, Win32.Messages.GetHotKey, _
                         0, 0)
                     ' WM_GETHOTKEY packs the virtual-key code into the low byte and the
                     ' modifier flags into the high byte of the low word. For a result of
@@ -80,7 +80,7 @@ Partial Public Class UI
                     Dim Value As Int32
 
                     Value = Win32.SendMessage( _
-                        m_InnerHandle, Win32.Winmsg.WM_GETHOTKEY, _
+                        m_InnerHandle, Win32.Messages.GetHotKey, _
                         0, 0)
 
                     Return CType( _
@@ -97,7 +97,7 @@ Partial Public Class UI
                 ' checking the conversion to Byte throws OverflowException for them. Modifiers
                 ' travel separately in the high byte.
                 Win32.SendMessage( _
-                    m_InnerHandle, Win32.Winmsg.WM_SETHOTKEY, _
+                    m_InnerHandle, Win32.Messages.SetHotKey, _
                     Win32.MakeWord( _
                         CType(key, Byte), CType(modifiers, Byte)), 0)
             End Sub
@@ -109,7 +109,7 @@ Partial Public Class UI
                 ' modifiers the control substitutes when the user types a rejected
                 ' combination.
                 Win32.SendMessage( _
-                    m_InnerHandle, Win32.Winmsg.WM_SETHOTKEY_RULES, _
+                    m_InnerHandle, Win32.Messages.SetHotKeyRules, _
                     disallowedModifiers, defaultModifiers)
                 ' These keep copies of the last rules passed in; the control itself is not
                 ' queried for them.

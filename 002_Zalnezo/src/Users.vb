@@ -316,8 +316,8 @@ Public Class Users
                 SortKey = Options.DefaultOptions.SortKey
                 WipeKeyIVOnLockWorkstation = Options.DefaultOptions.WipeKeyIVOnLockWorkstation
                 WipeKeyIVTimerInterval = Options.DefaultOptions.WipeKeyIVTimerInterval
-                GlobalPasswordAutoHotKey = New UI.HotKeys.HotKey(Options.DefaultOptions.GlobalPasswordAutoHotKeyModifiers, Options.DefaultOptions.GlobalPasswordAutoHotKeyCode, False, UI.HotKeys.HotKeyMode.GlobalPasswordAuto, Nothing)
-                GlobalPasswordManualHotKey = New UI.HotKeys.HotKey(Options.DefaultOptions.GlobalPasswordManualHotKeyModifiers, Options.DefaultOptions.GlobalPasswordManualHotKeyCode, False, UI.HotKeys.HotKeyMode.GlobalPasswordManual, Nothing)
+                GlobalPasswordAutoHotKey = New UI.HotKeys.HotKey(Options.DefaultOptions.GlobalPasswordAutoHotKeyModifiers, Options.DefaultOptions.GlobalPasswordAutoHotKeyCode, False, UI.HotKeys.HotKeyMode.GlobalPasswordAutoSelect, Nothing)
+                GlobalPasswordManualHotKey = New UI.HotKeys.HotKey(Options.DefaultOptions.GlobalPasswordManualHotKeyModifiers, Options.DefaultOptions.GlobalPasswordManualHotKeyCode, False, UI.HotKeys.HotKeyMode.GlobalPasswordManualSelect, Nothing)
                 LaunchUrlHotKey = New UI.HotKeys.HotKey(Options.DefaultOptions.LaunchUrlHotKeyModifiers, Options.DefaultOptions.LaunchUrlHotKeyCode, False, UI.HotKeys.HotKeyMode.LaunchUrl, Nothing)
                 CreatePasswordHotKey = New UI.HotKeys.HotKey(Options.DefaultOptions.CreatePasswordHotKeyModifiers, Options.DefaultOptions.CreatePasswordHotKeyCode, False, UI.HotKeys.HotKeyMode.CreatePassword, Nothing)
 
@@ -607,7 +607,7 @@ Public Class Users
                     .WriteComment("Regex Password Vault user file")
                     .WriteComment("Do not modify.")
                     .WriteStartElement("user")
-                    .WriteAttributeString("version", Version.Current.ToString)
+                    .WriteAttributeString("version", Version.CurrentVersion.ToString)
                     .WriteAttributeString("guid", exportUser.Guid.ToString)
                     .WriteStartElement("name")
                     .WriteStartAttribute("lastModified")

@@ -10,20 +10,7 @@ Imports System.Security.Cryptography
 
 Partial Public Class File
 
-    Partial Public Class Vault
-
-        Public Path As String
-        Public Closed As Boolean = False
-        Public Modified As Boolean
-        Public ModifiedExternal As Boolean
-        Friend Watcher As FileSystemWatcher
-        Public ReadOnly Logging As Logging.LoggingProvider
-        Public SecondsSinceLastAutoSave As Integer = 0
-        Public Users As Users.UserCollection
-        Public Items As List.ListItem.Group
-        Public OpenExclusive As Boolean
-        Public FileStream As FileStream
-        Private _IsReadOnly As Boolean = False
+    Partial Public Class VaultFile
 
         ''' <summary>
         ''' Takes the root group's description from the file name. The watcher is configured here
@@ -187,12 +174,12 @@ Partial Public Class File
                     bw.Write(OpenExclusive)
 
                     'write the version
-                    bw.Write(Version.Current.Major)
+                    bw.Write(Version.CurrentVersion.Major)
                     ' Version parts are each written as a 32-bit integer after the Int16 format
                     ' version and the exclusive flag.
-                    bw.Write(Version.Current.Minor)
-                    bw.Write(Version.Current.Build)
-                    bw.Write(Version.Current.Revision)
+                    bw.Write(Version.CurrentVersion.Minor)
+                    bw.Write(Version.CurrentVersion.Build)
+                    bw.Write(Version.CurrentVersion.Revision)
                     bw.Write(CInt(Version.Release))
 
                     'write the userscount
@@ -312,7 +299,7 @@ Partial Public Class File
                     SaveIterateChildren(Items, bw)
 
                     'force flush the logging buffers
-                    Me.Logging.Log(Zalnezo.Logging.LogEntryAction.LogFileSaved, Zalnezo.Users.CurrentUser, Nothing, Path)
+                    Me.Logging.Log(Zalnezo.Logging.LogEntryAction.FileSaved, Zalnezo.Users.CurrentUser, Nothing, Path)
 
                     'write the number of log records
                     bw.Write(Me.Logging.Enabled)

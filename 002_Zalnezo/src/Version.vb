@@ -428,10 +428,10 @@ Public Class Version
                         If Not csp Is Nothing Then csp.Clear()
                     End Try
                 Catch ex As ThreadAbortException
-                    If File.Exists(installerPath) Then File.Delete(installerPath)
+                    If System.IO.File.Exists(installerPath) Then System.IO.File.Delete(installerPath)
                     Exit Sub
                 Catch ex As Exception
-                    If File.Exists(installerPath) Then File.Delete(installerPath)
+                    If System.IO.File.Exists(installerPath) Then System.IO.File.Delete(installerPath)
                     OnDownloadUpdateError(ex)
                     Exit Sub
                 End Try
@@ -449,7 +449,7 @@ Public Class Version
                     ' verified installer.
                     If MessageBox.Show(Strings.GetString("UpdateExportInstallerFileErrorMessage").Replace("{0}", ex.Message), Application.ProductName, MessageBoxButtons.RetryCancel, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, MessageBoxOptions.DefaultDesktopOnly) = DialogResult.Cancel Then
                         Try
-                            If File.Exists(installerPath) Then File.Delete(installerPath)
+                            If System.IO.File.Exists(installerPath) Then System.IO.File.Delete(installerPath)
                         Catch
                         End Try
                         OnDownloadUpdateError(ex)
@@ -531,7 +531,7 @@ Public Class Version
 
         Public Shared Function ImportInstallerPath(Optional ByRef accessCount As Integer = 0) As String
             ' Returns an empty string when the record is missing or unreadable.
-            If Not File.Exists(InstallerPathFile) Then Return String.Empty
+            If Not System.IO.File.Exists(InstallerPathFile) Then Return String.Empty
             Dim xr As XmlReader = Nothing
             Dim xrSettings As New XmlReaderSettings
             Dim result As String = String.Empty
@@ -564,11 +564,11 @@ Public Class Version
             ' be found. Failures on either delete are ignored.
             Dim installerPath As String = ImportInstallerPath()
             Try
-                If Not String.IsNullOrEmpty(installerPath) AndAlso File.Exists(installerPath) Then File.Delete(installerPath)
+                If Not String.IsNullOrEmpty(installerPath) AndAlso System.IO.File.Exists(installerPath) Then System.IO.File.Delete(installerPath)
             Catch
             End Try
             Try
-                If File.Exists(InstallerPathFile) Then File.Delete(InstallerPathFile)
+                If System.IO.File.Exists(InstallerPathFile) Then System.IO.File.Delete(InstallerPathFile)
             Catch
             End Try
         End Sub
@@ -891,7 +891,7 @@ Public Class Version
             Try
                 key = key.Replace("-", String.Empty)
                 For i As Integer = 0 To 15
-                    keyBytes(i) = Byte.Parse(key.Substring(i * 2, 2), Globalization.NumberStyles.AllowHexSpecifier)
+                    keyBytes(i) = Byte.Parse(key.Substring(i * 2, 2), System.Globalization.NumberStyles.AllowHexSpecifier)
                 Next
 
                 rm = New RijndaelManaged
@@ -1011,7 +1011,7 @@ Public Class Version
         End Sub
 
         Public Shared Function ImportProductKey() As String
-            If Not File.Exists(ProductKeyFilePath) Then Return String.Empty
+            If Not System.IO.File.Exists(ProductKeyFilePath) Then Return String.Empty
             Dim xr As XmlReader = Nothing
             Dim xrSettings As New XmlReaderSettings
             Dim result As String = String.Empty

@@ -199,6 +199,7 @@ Public Class Win32
 		GetFont = &H31
 		Command = &H111
 		MouseMove = &H200
+		LButtonDblClk = &H203
 		MouseWheel = &H20A
 		MouseHover = &H2A1
 		MouseLeave = &H2A3
@@ -304,9 +305,9 @@ Public Class Win32
 	''' <summary>
 	''' The StringBuilder is the receiving buffer, and its capacity must hold the whole reply.
 	''' </summary>
-	Public Declare Auto Function SendMessage Lib "user32.dll" (hWnd As IntPtr, Msg As Integer, ByRef wParam As Integer, lParam As Text.StringBuilder) As Integer
+	Public Declare Auto Function SendMessage Lib "user32.dll" (hWnd As IntPtr, Msg As Integer, ByRef wParam As Integer, lParam As System.Text.StringBuilder) As Integer
 	Public Declare Auto Function SendMessageTimeout Lib "user32.dll" (hWnd As IntPtr, Msg As Integer, wParam As Integer, lParam As Integer, fuFlags As Integer, uTimeout As Integer, ByRef lpdwResult As Integer) As Integer
-	Public Declare Auto Function GetClassName Lib "user32.dll" (hWnd As IntPtr, lpClassName As Text.StringBuilder, nMaxCount As Integer) As Integer
+	Public Declare Auto Function GetClassName Lib "user32.dll" (hWnd As IntPtr, lpClassName As System.Text.StringBuilder, nMaxCount As Integer) As Integer
 	Public Declare Auto Function AllowSetForegroundWindow Lib "user32.dll" (dwProcessId As Integer) As Boolean
 	Public Declare Auto Function CreateWindowEx Lib "user32.dll" (dwExStyle As Integer, ByVal lpClassName As String, ByVal lpWindowName As String, dwStyle As WindowStyle, x As Integer, y As Integer, nWidth As Integer, nHeight As Integer, hWndParent As IntPtr, hMenu As Integer, hInstance As Integer, lpParam As Integer) As IntPtr
 	Public Declare Auto Function DestroyWindow Lib "user32.dll" (hWnd As IntPtr) As Boolean
@@ -489,7 +490,7 @@ Public Class Win32
 					' GetProcessById throws when the process has already exited. The empty Catch
 					' then moves on to the next window.
 					If processName.ToLowerInvariant() = "iexplore" Then
-						Dim className As New Text.StringBuilder(100)
+						Dim className As New System.Text.StringBuilder(100)
 						' If the class name cannot be read, that window is taken as the target.
 						If GetClassName(nextHandle, className, className.Capacity) = 0 Then
 							Exit Do
@@ -528,7 +529,7 @@ Public Class Win32
 			Return False
 		End If
 
-		Dim className As New Text.StringBuilder(100)
+		Dim className As New System.Text.StringBuilder(100)
 		If GetClassName(ownerHandle, className, className.Capacity) = 0 Then
 			Return False
 		End If
@@ -553,7 +554,7 @@ Public Class Win32
 		Public FlashRate As Integer
 
 		Public Sub New(ByVal hWnd As IntPtr, ByVal flags As FlashWindowFlag, ByVal flashCount As Integer, ByVal flashRate As Integer)
-			Size = Marshal.SizeOf(Me)
+			Size = System.Runtime.InteropServices.Marshal.SizeOf(Me)
 			Handle = hWnd
 			Me.Flags = flags
 			Me.FlashCount = flashCount
@@ -592,7 +593,7 @@ Public Class Win32
 		Public nTrackPos As Integer
 
 		Public Sub New(ByVal fMask As ScrollInfoFlag, ByVal nMin As Integer, ByVal nMax As Integer, ByVal nPage As Integer, ByVal nPos As Integer, ByVal nTrackPos As Integer)
-			Me.cbSize = Marshal.SizeOf(Me)
+			Me.cbSize = System.Runtime.InteropServices.Marshal.SizeOf(Me)
 			Me.fMask = fMask
 			Me.nMin = nMin
 			Me.nMax = nMax
@@ -690,7 +691,7 @@ Public Class Win32
 
 		Public Sub New(ByVal flags As WindowPlacementFlag, ByVal showCmd As ShowWindowFlag, ByVal ptMinPosition As Point, ByVal ptMaxPosition As Point, rcNormalPosition As Rect)
 			' GetWindowPlacement and SetWindowPlacement need length set to the marshalled size.
-			Me.length = Marshal.SizeOf(GetType(WindowPlacement))
+			Me.length = System.Runtime.InteropServices.Marshal.SizeOf(GetType(WindowPlacement))
 			Me.flags = flags
 			Me.showCmd = showCmd
 			Me.ptMinPosition = ptMinPosition
@@ -766,14 +767,14 @@ Public Class Win32
 
 			' For a 1024-bit key the total is 8 + 12 + 128 (modulus) + 5 * 64 (P, Q, DP, DQ,
 			' InverseQ) + 128 (D), which is 596 bytes.
-			ReDim result(Marshal.SizeOf(Me.PublicKeyStruc) + Marshal.SizeOf(Me.RSAPubKey) + Me.Modulus.Length + Me.P.Length + _
+			ReDim result(System.Runtime.InteropServices.Marshal.SizeOf(Me.PublicKeyStruc) + System.Runtime.InteropServices.Marshal.SizeOf(Me.RSAPubKey) + Me.Modulus.Length + Me.P.Length + _
 					 Me.Q.Length + Me.DP.Length + Me.DQ.Length + Me.InverseQ.Length + Me.D.Length - 1)
 			' The copy order must match the blob layout. Moving any line here corrupts every field
 			' after it.
 			Me.PublicKeyStruc.ToBuffer.CopyTo(result, index)
-			index += Marshal.SizeOf(Me.PublicKeyStruc)
+			index += System.Runtime.InteropServices.Marshal.SizeOf(Me.PublicKeyStruc)
 			Me.RSAPubKey.ToBuffer.CopyTo(result, index)
-			index += Marshal.SizeOf(Me.RSAPubKey)
+			index += System.Runtime.InteropServices.Marshal.SizeOf(Me.RSAPubKey)
 			Me.Modulus.CopyTo(result, index)
 			index += Me.Modulus.Length
 			Me.P.CopyTo(result, index)
@@ -854,11 +855,11 @@ Public Class Win32
 			Dim result() As Byte
 			Dim index As Integer = 0
 
-			ReDim result(Marshal.SizeOf(Me.PublicKeyStruc) + Marshal.SizeOf(Me.RSAPubKey) + Me.Modulus.Length - 1)
+			ReDim result(System.Runtime.InteropServices.Marshal.SizeOf(Me.PublicKeyStruc) + System.Runtime.InteropServices.Marshal.SizeOf(Me.RSAPubKey) + Me.Modulus.Length - 1)
 			Me.PublicKeyStruc.ToBuffer.CopyTo(result, index)
-			index += Marshal.SizeOf(Me.PublicKeyStruc)
+			index += System.Runtime.InteropServices.Marshal.SizeOf(Me.PublicKeyStruc)
 			Me.RSAPubKey.ToBuffer.CopyTo(result, index)
-			index += Marshal.SizeOf(Me.RSAPubKey)
+			index += System.Runtime.InteropServices.Marshal.SizeOf(Me.RSAPubKey)
 			Me.Modulus.CopyTo(result, index)
 			index += Me.Modulus.Length
 

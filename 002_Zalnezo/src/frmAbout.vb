@@ -10,7 +10,7 @@ Public Class frmAbout
         Dim resources As New System.Resources.ResourceManager("Zalnezo.Strings", System.Reflection.Assembly.GetExecutingAssembly)
         lblProductName.Text = Application.ProductName
         ' The template holds the placeholders {0} for the number and {1} for the release.
-        lblProductVersion.Text = resources.GetString("VersionReleaseStringTemplate").Replace("{0}", Version.Number.ToString).Replace("{1}", Version.Release.ToString)
+        lblProductVersion.Text = resources.GetString("VersionReleaseStringTemplate").Replace("{0}", Version.CurrentVersion.ToString).Replace("{1}", Version.Release.ToString)
     End Sub
 
     Private Sub frmAbout_Layout(ByVal sender As Object, ByVal e As System.Windows.Forms.LayoutEventArgs) Handles Me.Layout

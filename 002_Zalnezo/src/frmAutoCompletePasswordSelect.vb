@@ -224,7 +224,7 @@ Public Class frmAutoCompletePasswordSelect
 
             ' Loop through all files
             SyncLock File.Files.SyncRoot
-                Dim passwordFile As File.PasswordFile
+                Dim passwordFile As File.VaultFile
                 Dim fileNode As TreeNode
                 For Each passwordFile In File.Files
                     ' Create node

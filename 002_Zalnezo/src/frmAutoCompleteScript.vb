@@ -151,6 +151,21 @@ Public Class frmAutoCompleteScript
         End If
     End Sub
 
+    Private Sub lvAutoCompleteScript_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        ' A left press on an item arms the drag with that item and a system drag-size rectangle
+        ' around the pointer. A press on empty space or with another button arms nothing.
+        DragItem = Nothing
+        DragRectangle = System.Drawing.Rectangle.Empty
+        If (e.Button And MouseButtons.Left) = MouseButtons.Left Then
+            Dim index As Integer = CType(sender, ListBox).IndexFromPoint(e.X, e.Y)
+            If index <> ListBox.NoMatches Then
+                DragItem = CType(sender, ListBox).Items(index)
+                Dim dragSize As Size = SystemInformation.DragSize
+                DragRectangle = New Rectangle(New Point(e.X - (dragSize.Width \ 2), e.Y - (dragSize.Height \ 2)), dragSize)
+            End If
+        End If
+    End Sub
+
     Private Sub lvAutoCompleteScript_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lvAutoCompleteScript.MouseMove
         ' A drag starts only after a left-button press armed DragRectangle and the pointer has
         ' left it. An empty rectangle means nothing is armed.

@@ -63,7 +63,7 @@ Public Class frmExpiredPasswords
 
         'Iterate through all passwords in all items in all files, looking for expired passwords
         Dim AllExpiredPasswords As New Generic.List(Of List.ListItem.Password)
-        For Each ZalnezoFile As File.ZalnezoFile In File.Files
+        For Each ZalnezoFile As File.VaultFile In File.Files
             RefreshExpiredPasswordsIterateChildren(ZalnezoFile.Items, AllExpiredPasswords)
         Next
 

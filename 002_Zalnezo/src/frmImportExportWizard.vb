@@ -895,6 +895,21 @@ Partial Public Class frmImportExportWizard
         End If
     End Sub
 
+    Private Sub lvFields_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        ' A left press on a row arms the drag with that row and a system drag-size rectangle
+        ' around the pointer. A press on empty space or with another button arms nothing.
+        Me.FieldDragItem = Nothing
+        Me.FieldDragRectangle = New Rectangle
+        If e.Button = Windows.Forms.MouseButtons.Left Then
+            Dim item As ListViewItem = DirectCast(sender, ListView).GetItemAt(e.X, e.Y)
+            If item IsNot Nothing Then
+                Me.FieldDragItem = item
+                Dim dragSize As Size = SystemInformation.DragSize
+                Me.FieldDragRectangle = New Rectangle(New Point(e.X - (dragSize.Width \ 2), e.Y - (dragSize.Height \ 2)), dragSize)
+            End If
+        End If
+    End Sub
+
     Private Sub lvFields_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lvFields.MouseMove
         If e.Button = Windows.Forms.MouseButtons.Left AndAlso
            Not Me.FieldDragRectangle.IsEmpty AndAlso
@@ -1145,7 +1160,7 @@ Partial Public Class frmImportExportWizard
     ''' <summary>
     ''' Nothing means no vault is open: an import will create one at txtVaultFilePath.
     ''' </summary>
-    Private m_VaultFile As File.Vault = Nothing
+    Private m_VaultFile As File.VaultFile = Nothing
 
 
     ' Import from file
@@ -1198,11 +1213,11 @@ Partial Public Class frmImportExportWizard
 
 
         ' Get the target file
-        Dim destinationFile As File.Vault = Nothing
+        Dim destinationFile As File.VaultFile = Nothing
 
         Try
             If Me.m_VaultFile Is Nothing Then
-                destinationFile = New File.Vault(Me.txtVaultFilePath.Text)
+                destinationFile = New File.VaultFile(Me.txtVaultFilePath.Text)
             Else
                 destinationFile = Me.m_VaultFile
             End If

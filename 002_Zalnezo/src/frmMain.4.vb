@@ -275,7 +275,7 @@ Partial Public Class frmMain
                                 ' to the new identity in application mode.
                                 Dim override As Boolean
                                 Dim modifier As RegisterHotKeyModifier = GetRegisterHotKeyModifiers(.hkcAutoComplete.HotKeyModifiers, override)
-                                HotKey.HotKeys.Add(modifier, .hkcAutoComplete.Key, override, HotKeyMode.Application, newIdentity)
+                                HotKey.HotKeys.Add(modifier, .hkcAutoComplete.Key, override, HotKeyMode.DedicatedRecord, newIdentity)
                             End If
 
                         End With
@@ -311,7 +311,7 @@ Partial Public Class frmMain
 
 
                         ' Log the add event
-                        newIdentity.File.Logging.Log(LogEntryAction.Add, Users.CurrentUser, newIdentity)
+                        newIdentity.File.Logging.Log(LogEntryAction.IdentityCreated, Users.CurrentUser, newIdentity)
 
                         ' Mark the file as modified
                         newIdentity.File.Modified = True

@@ -382,7 +382,7 @@ Partial Public Class frmMain
                         Dim passwordCount As Int32 = 0
                         Dim identityCount As Int32 = 0
                         Dim addCausesOverage As Boolean = False
-                        For Each vaultFile As Zalnezo.File.ZalnezoFile In Zalnezo.File.Files
+                        For Each vaultFile As Zalnezo.File.VaultFile In Zalnezo.File.Files
                             passwordCount += vaultFile.CountRecordsAllUsers(List.ListItemType.Password)
                             identityCount += vaultFile.CountRecordsAllUsers(List.ListItemType.Identity)
                         Next
@@ -486,8 +486,8 @@ Partial Public Class frmMain
         If selectedNode IsNot Nothing Then
             ' Paste the list item
             If selectedNode.Tag IsNot Nothing Then
-                If TypeOf selectedNode.Tag Is Zalnezo.File.ZalnezoFile Then
-                    PasteListItem(CType(selectedNode.Tag, Zalnezo.File.ZalnezoFile).Items)
+                If TypeOf selectedNode.Tag Is Zalnezo.File.VaultFile Then
+                    PasteListItem(CType(selectedNode.Tag, Zalnezo.File.VaultFile).Items)
                 ElseIf TypeOf selectedNode.Tag Is Zalnezo.List.ListItem.Group Then
                     PasteListItem(CType(selectedNode.Tag, Zalnezo.List.ListItem.Group))
                 ElseIf TypeOf selectedNode.Tag Is Zalnezo.List.ListItem.Record Then
@@ -495,7 +495,7 @@ Partial Public Class frmMain
                 End If
             End If
         ElseIf File.Files.Count = 1 Then
-            ' Paste the group onto the only ZalnezoFile
+            ' Paste the group onto the only VaultFile
             PasteListItem(File.Files(0).Items)
         End If
     End Sub
@@ -524,11 +524,11 @@ Partial Public Class frmMain
                 If Zalnezo.File.Files.Count = 1 Then
                     Return True
                 ElseIf Zalnezo.File.Files.Count > 1 Then
-                    ' Ensure the selected node is a ZalnezoFile or Group
+                    ' Ensure the selected node is a VaultFile or Group
                     Dim selectedNode As TreeNode = Me.TreeView.SelectedNode
                     If selectedNode IsNot Nothing Then
                         If selectedNode.Tag IsNot Nothing Then
-                            If TypeOf selectedNode.Tag Is Zalnezo.File.ZalnezoFile OrElse TypeOf selectedNode.Tag Is Zalnezo.List.ListItem Then
+                            If TypeOf selectedNode.Tag Is Zalnezo.File.VaultFile OrElse TypeOf selectedNode.Tag Is Zalnezo.List.ListItem Then
                                 ' Paste operation available!
                                 Return True
                             End If

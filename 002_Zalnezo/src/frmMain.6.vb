@@ -33,8 +33,8 @@ Partial Public Class frmMain
             .AlwaysShowKeyboardCues = True
 
             If selectednode IsNot Nothing AndAlso selectednode.Tag IsNot Nothing Then
-                If TypeOf selectednode.Tag Is File.FileItems Then
-                    If DirectCast(selectednode.Tag, File.FileItems).Items.Expanded Then
+                If TypeOf selectednode.Tag Is File.VaultFile Then
+                    If DirectCast(selectednode.Tag, File.VaultFile).Items.Expanded Then
                         .Items.Add(New ToolStripMenuItemEx(localization.GetString("ContextMenuCollapseTreeNode"), Nothing, AddressOf itmCollapseTreeNode, String.Empty) With {.DefaultItem = True})
                     Else
                         .Items.Add(New ToolStripMenuItemEx(localization.GetString("ContextMenuExpandTreeNode"), Nothing, AddressOf itmExpandTreeNode, String.Empty) With {.DefaultItem = True})
@@ -198,8 +198,8 @@ Partial Public Class frmMain
                     Exit Sub
                 End If
 
-                If TypeOf n.Tag Is File.FileItems Then
-                    g = DirectCast(n.Tag, File.FileItems).Items
+                If TypeOf n.Tag Is File.VaultFile Then
+                    g = DirectCast(n.Tag, File.VaultFile).Items
                 ElseIf TypeOf n.Tag Is List.ListItem.Group Then
                     g = DirectCast(n.Tag, List.ListItem.Group)
                 ElseIf TypeOf n.Tag Is List.ListItem.Record Then
@@ -265,7 +265,7 @@ Partial Public Class frmMain
                     Dim denied As Boolean = False
 
                     ' count records in other opened files
-                    For Each f As File.FileItems In File.Files
+                    For Each f As File.VaultFile In File.Files
                         pwcount += f.CountRecordsAllUsers(List.ListItemType.Password)
                         itcount += f.CountRecordsAllUsers(List.ListItemType.Identity)
                     Next
@@ -516,9 +516,9 @@ Partial Public Class frmMain
                             ' marked modified, and finally the record is closed.
                             rec.Parent.Items.Remove(rec)
                             If TypeOf rec Is List.ListItem.Password Then
-                                rec.File.Logging.Log(Logging.LogEntryAction.RemovePassword, Users.CurrentUser, rec)
+                                rec.File.Logging.Log(Logging.LogEntryAction.PasswordDeleted, Users.CurrentUser, rec)
                             ElseIf TypeOf rec Is List.ListItem.Identity Then
-                                rec.File.Logging.Log(Logging.LogEntryAction.RemoveIdentity, Users.CurrentUser, rec)
+                                rec.File.Logging.Log(Logging.LogEntryAction.IdentityDeleted, Users.CurrentUser, rec)
                             End If
                             rec.File.Modified = True
                             If TypeOf rec Is List.ListItem.Password Then

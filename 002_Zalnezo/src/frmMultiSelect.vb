@@ -125,7 +125,7 @@ Public Class frmMultiSelect
         ' The blank image must be index 0, because every Catch below falls back to index 0.
         ilIcons.Images.Add(My.Resources.blank_16_16_16M)
 
-        For Each vaultFile As File.File In File.Files
+        For Each vaultFile As File.VaultFile In File.Files
             Dim node As New TreeNode
             With node
                 .Text = vaultFile.Name

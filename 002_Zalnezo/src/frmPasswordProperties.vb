@@ -786,7 +786,7 @@ Public Class frmPasswordProperties
         With Me.btnIcon
             .Image = Nothing
             .ImageList = Icons.MasterImageList
-            .ImageIndex = Icons.ImageTypes.Password
+            .ImageIndex = Icons.DefaultPasswordImageIndex
             .ShowLoadingGraphic = False
         End With
         Me.ToolTip.SetToolTip(Me.btnIcon, Strings.GetString("Zalnezo.frmPasswordProperties.Strings", GetType(frmPasswordProperties).Assembly, "ChangeIconNormalToolTip"))

@@ -227,7 +227,7 @@ Public Class frmPrint
 
             'get names of files to be printed based on user's choice
             Dim docFiles As New List(Of String)
-            Dim fileItem As File.File
+            Dim fileItem As File.VaultFile
             ' With All chosen every file is named. With Selection chosen only files whose
             ' Items.Print is set are named.
             For Each fileItem In File.Files

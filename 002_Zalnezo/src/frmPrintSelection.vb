@@ -57,7 +57,7 @@ Public Class frmPrintSelection
                 .Images.Add(My.Resources.blank_16_16_16M)
             End With
 
-            For Each passwordFile As File.PasswordFile In File.Files
+            For Each passwordFile As File.VaultFile In File.Files
                 Dim nodeFile As New TreeNode
 
                 With nodeFile
@@ -378,8 +378,8 @@ Public Class frmPrintSelection
         ' clear a stored Print. Cancel writes nothing.
         For Each node As TreeNode In tvList.Nodes
             If node.Tag IsNot Nothing Then
-                If TypeOf node.Tag Is File.PasswordFile Then
-                    CType(node.Tag, File.PasswordFile).Items.Print = node.Checked
+                If TypeOf node.Tag Is File.VaultFile Then
+                    CType(node.Tag, File.VaultFile).Items.Print = node.Checked
                 ElseIf TypeOf node.Tag Is List.ListItem Then
                     CType(node.Tag, List.ListItem).Print = node.Checked
                 End If
@@ -396,8 +396,8 @@ Public Class frmPrintSelection
     Private Sub UpdatePrintFlagIterateChildren(ByVal nodeParent As TreeNode)
         For Each node As TreeNode In nodeParent.Nodes
             If node.Tag IsNot Nothing Then
-                If TypeOf node.Tag Is File.PasswordFile Then
-                    CType(node.Tag, File.PasswordFile).Items.Print = node.Checked
+                If TypeOf node.Tag Is File.VaultFile Then
+                    CType(node.Tag, File.VaultFile).Items.Print = node.Checked
                 ElseIf TypeOf node.Tag Is List.ListItem Then
                     CType(node.Tag, List.ListItem).Print = node.Checked
                 End If

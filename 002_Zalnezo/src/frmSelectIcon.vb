@@ -157,7 +157,7 @@ Public Class frmSelectIcon
 
     End Sub
 
-    Private Function IsImageInUse(ByVal localImageIndex As Integer, ByVal file As Zalnezo.File) As Boolean
+    Private Function IsImageInUse(ByVal localImageIndex As Integer, ByVal file As Zalnezo.File.VaultFile) As Boolean
 
         If file.Items.ImageIndex = localImageIndex Then Return True
         If IsImageInUseIterateChildren(localImageIndex, file.Items) = True Then Return True

@@ -136,7 +136,7 @@ Public Class frmSelectUser
                 ' fails.
                 Options.UserOptions.InitialDirectory = IO.Path.GetDirectoryName(ofd.FileName)
 
-                usr = Users.User.ImportXml(ofd.FileName)
+                usr = Zalnezo.Users.User.ImportXml(ofd.FileName)
                 ' A user already in the default file is closed and not added again.
                 If DefaultFile.Users.Contains(usr) Then
                     usr.Close()

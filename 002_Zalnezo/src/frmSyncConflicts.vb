@@ -3,8 +3,8 @@ Imports Zalnezo.File.FileOperations.SyncFiles
 
 Public Class frmSyncConflicts
 
-    Private FileInternal As File.ListFile
-    Private FileExternal As File.ListFile
+    Private FileInternal As File.VaultFile
+    Private FileExternal As File.VaultFile
     Private User As Users.User
 
     Private _AnyConflictsIgnored As Boolean
@@ -25,8 +25,8 @@ Public Class frmSyncConflicts
     ''' <param name="fileExternal">The file that is on the disk.</param>
     ''' <param name="user">The user logged into the list.</param>
     Public Sub New(ByVal syncConflicts() As File.FileOperations.SyncFiles.SyncConflict, _
-                   ByVal fileInternal As File.ListFile, _
-                   ByVal fileExternal As File.ListFile, _
+                   ByVal fileInternal As File.VaultFile, _
+                   ByVal fileExternal As File.VaultFile, _
                    ByVal user As Users.User)
 
         ' This call is required by the Windows Form Designer.
@@ -139,7 +139,7 @@ Public Class frmSyncConflicts
     ''' <summary>
     ''' Any record not owned by the open file is treated as belonging to the disk copy.
     ''' </summary>
-    Private Function GetAlternateFile(ByVal record As List.ListItem.Record) As File.ListFile
+    Private Function GetAlternateFile(ByVal record As List.ListItem.Record) As File.VaultFile
         If record.File Is Me.FileInternal Then
             Return Me.FileExternal
         Else
@@ -274,16 +274,16 @@ Public Class frmSyncConflicts
         Next
 
         ' Copy record over
-        Dim alternateFile As File.ListFile
+        Dim alternateFile As File.VaultFile
         If TypeOf record Is Zalnezo.List.ListItem.Password Then
 
             alternateFile = Me.GetAlternateFile(record)
             ' Creates an empty item owned by the other file. SyncPasswords then fills it from the
             ' source record; the first argument is the one that gets updated.
-            Dim passwordNew As New List.ListItem.Password(Me.User, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, AutoComplete.AutoCompleteMode.Default, False, 0, 0, 0, 0, -1, -1, -1, -1, -1, String.Empty, alternateFile)
+            Dim passwordNew As New List.ListItem.Password(Me.User, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, AutoComplete.AutoCompleteMode.Smart, False, 0, 0, 0, 0, -1, -1, -1, -1, -1, String.Empty, alternateFile)
             parentGroup.Items.Add(passwordNew)
             ' The log entry is written to the file that receives the copy.
-            GetAlternateFile(record).Logging.Log(Logging.LogEntryAction.ItemCopiedFromPvuFile, User, record)
+            GetAlternateFile(record).Logging.Log(Logging.LogEntryAction.PasswordCopy, User, record)
             File.FileOperations.SyncFiles.SyncPasswords(passwordNew, DirectCast(record, List.ListItem.Password), Me.User)
 
         ElseIf TypeOf record Is Zalnezo.List.ListItem.Identity Then
@@ -291,9 +291,9 @@ Public Class frmSyncConflicts
             alternateFile = Me.GetAlternateFile(record)
             ' Same pattern as for passwords: an empty identity in the other file, filled from the
             ' source by SyncIdentities.
-            Dim identityNew As New List.ListItem.Identity(Me.User, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, Globalization.DisplayName.DisplayNames.Default, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, Globalization.ApplicationDefaultLanguage, True, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, Globalization.ApplicationDefaultLanguage, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, alternateFile)
+            Dim identityNew As New List.ListItem.Identity(Me.User, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, Globalization.DisplayName.DisplayNames.TitleFirstMiddleLastSuffix, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, Globalization.ApplicationDefaultLanguage, True, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, Globalization.ApplicationDefaultLanguage, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, alternateFile)
             parentGroup.Items.Add(identityNew)
-            GetAlternateFile(record).Logging.Log(Logging.LogEntryAction.IdentityCopiedFromPvuFile, User, record)
+            GetAlternateFile(record).Logging.Log(Logging.LogEntryAction.IdentityCopy, User, record)
             File.FileOperations.SyncFiles.SyncIdentities(identityNew, DirectCast(record, List.ListItem.Identity), Me.User)
 
         End If
@@ -347,7 +347,7 @@ Public Class frmSyncConflicts
             ' not delete.
             conflict.Record.Parent.Items.Remove(conflict.Record)
             If TypeOf conflict.Record Is List.ListItem.Password Then
-                conflict.Record.File.Logging.Log(Logging.LogEntryAction.ItemDeleted, Me.User, conflict.Record)
+                conflict.Record.File.Logging.Log(Logging.LogEntryAction.PasswordDeleted, Me.User, conflict.Record)
             ElseIf TypeOf conflict.Record Is List.ListItem.Identity Then
                 conflict.Record.File.Logging.Log(Logging.LogEntryAction.IdentityDeleted, Me.User, conflict.Record)
             End If

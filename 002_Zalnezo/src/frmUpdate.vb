@@ -3,7 +3,7 @@ Public Class frmUpdate
     ''' <summary>
     ''' Each delegate mirrors the signature of the handler it marshals through Invoke.
     ''' </summary>
-    Private Delegate Sub UpdatesAvailableCallback(updates As List(Of Version.Update.d))
+    Private Delegate Sub UpdatesAvailableCallback(updates As List(Of Version.Update.UpdateInfo))
     Private Delegate Sub ErrorHandlerCallback(ex As Exception)
     Private Delegate Sub DownloadUpdateProgressCallback(percent As Double)
     Private Delegate Sub DownloadUpdateCompleteCallback()
@@ -64,7 +64,7 @@ Public Class frmUpdate
 
     ' This constructor is called when the 'New Update Found' dialog is executed. The
     ' newUpdate parameter holds the new update information
-    Public Sub New(ByVal newUpdate As Version.Update.d)
+    Public Sub New(ByVal newUpdate As Version.Update.UpdateInfo)
         ' This call is required by the designer.
         InitializeComponent()
 
@@ -278,9 +278,9 @@ Public Class frmUpdate
         If DirectCast(sender, ListBox).SelectedIndex > -1 Then
             ' A multiline TextBox breaks lines only on CRLF, so bare line feeds in Description are
             ' converted.
-            txtUpdateDescription.Text = DirectCast(DirectCast(sender, ListBox).SelectedItem, Version.Update.d).Description.Replace(vbLf, vbCrLf)
+            txtUpdateDescription.Text = DirectCast(DirectCast(sender, ListBox).SelectedItem, Version.Update.UpdateInfo).Description.Replace(vbLf, vbCrLf)
             ' Disable the action button if the InstallerLocation is blank
-            If String.IsNullOrEmpty(DirectCast(DirectCast(sender, ListBox).SelectedItem, Version.Update.d).InstallerLocation) Then
+            If String.IsNullOrEmpty(DirectCast(DirectCast(sender, ListBox).SelectedItem, Version.Update.UpdateInfo).InstallerLocation) Then
                 btnAction.Enabled = False
             Else
                 btnAction.Enabled = True
@@ -302,10 +302,10 @@ Public Class frmUpdate
                     ' Worker events are marshalled with Invoke, so they cannot run on the UI
                     ' thread until this handler returns. Setting Mode and AvailableUpdate around
                     ' Start cannot race with them.
-                    DownloadUpdateAsync = New Version.Update.DownloadUpdateAsync(DirectCast(lbAvailableUpdates.SelectedItem, Version.Update.d), Version.Update.GetRandomInstallerPath())
+                    DownloadUpdateAsync = New Version.Update.DownloadUpdateAsync(DirectCast(lbAvailableUpdates.SelectedItem, Version.Update.UpdateInfo), Version.Update.GetRandomInstallerPath())
                     DownloadUpdateAsync.Start()
                     ' Set AvailableUpdate
-                    Version.Update.AvailableUpdate = DirectCast(lbAvailableUpdates.SelectedItem, Version.Update.d)
+                    Version.Update.AvailableUpdate = DirectCast(lbAvailableUpdates.SelectedItem, Version.Update.UpdateInfo)
                 End If
             Case Modes.RestartRequired
                 ' First check for any open password databases
@@ -330,7 +330,7 @@ Public Class frmUpdate
     End Sub
 
     ' Occurs when CheckUpdatesAsync finishes checking for new updates
-    Private Sub UpdatesAvailable(ByVal updates As List(Of Version.Update.d))
+    Private Sub UpdatesAvailable(ByVal updates As List(Of Version.Update.UpdateInfo))
         ' Update events arrive on worker threads. Invoke runs the same method synchronously on the
         ' UI thread, where the controls may be touched.
         If Me.InvokeRequired Then

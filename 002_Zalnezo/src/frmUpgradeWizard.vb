@@ -14,7 +14,7 @@ Public Class frmUpgradeWizard
     Private m_ImportInProgress As Boolean = False
 
     Private m_SuppressFileNameOverwriteWarning As Boolean = False ' Don't prompt for name overwrite if this is true.
-    Private m_NewFile As File
+    Private m_NewFile As File.VaultFile
     Private m_UserName, m_UserPassword, m_UserCode As String      ' Buffers that hold the new user credentials
     Private m_CurrentStep As WizardSteps ' Buffers the current step of the wizard
 
@@ -111,11 +111,11 @@ Public Class frmUpgradeWizard
     ''' Set only when the import succeeds or ends on an incomplete version 2 file; otherwise it
     ''' stays Nothing.
     ''' </summary>
-    Public Property NewFile() As File
+    Public Property NewFile() As File.VaultFile
         Get
             Return m_NewFile
         End Get
-        Set(ByVal value As File)
+        Set(ByVal value As File.VaultFile)
             m_NewFile = value
         End Set
     End Property
@@ -485,14 +485,14 @@ Public Class frmUpgradeWizard
         End Try
 
         ' Set up the new file object
-        Dim NewFile As File = Nothing
+        Dim NewFile As File.VaultFile = Nothing
         Dim newUser As Users.User = Nothing
         Try
 
             If Me.rbCreateNewFile.Checked Then
-                NewFile = New File(txtFileName.Text)
+                NewFile = New File.VaultFile(txtFileName.Text)
             ElseIf Me.rbOverwriteFile.Checked Then
-                NewFile = New File(m_File.Path)
+                NewFile = New File.VaultFile(m_File.Path)
             End If
 
             ' Only version 2 and 3 files get a new user from the UserAccount step. A version 4

@@ -104,7 +104,7 @@ Partial Public Class pnlIdentityDetail
                 Me.lnkAddressValue.Hide()
             Else
                 ' ... Category doesn't contain any values to display.  Not we expand the block category and leave it there.
-                lnkAddressValue.Text = Strings.GetString(Util.Reflection.GetNamespace, "DetailPaneCategoryEmptyPlaceholder")
+                lnkAddressValue.Text = Strings.GetString("Zalnezo.frmMain.Strings", GetType(frmMain).Assembly, "DetailPaneCategoryEmptyPlaceholder")
                 ' With nothing to show, the link becomes a plain placeholder. Clearing its links
                 ' means a further click cannot raise LinkClicked and decrypt again.
                 lnkAddressValue.Links.Clear()
@@ -183,7 +183,7 @@ Partial Public Class pnlIdentityDetail
                 Me.lnkCreditCardValue.Hide()
             Else
                 ' ... Category doesn't contain any values to display.  Not we expand the block category and leave it there.
-                Me.lnkCreditCardValue.Text = Strings.GetString(Util.Reflection.GetNamespace, "DetailPaneCategoryEmptyPlaceholder")
+                Me.lnkCreditCardValue.Text = Strings.GetString("Zalnezo.frmMain.Strings", GetType(frmMain).Assembly, "DetailPaneCategoryEmptyPlaceholder")
                 ' Same placeholder handling as for addresses. With no links left, the card details
                 ' are not decrypted again.
                 Me.lnkCreditCardValue.Links.Clear()

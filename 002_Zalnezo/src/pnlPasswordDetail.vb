@@ -358,6 +358,15 @@ Public Class pnlPasswordDetail : Inherits Zalnezo.TransparentUserControl
         End If
     End Sub
 
+    Private Sub lnkUrlValue_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        ' A press with the left button sets a system drag-size rectangle around the pointer; the
+        ' drag starts once the pointer leaves it.
+        If (e.Button And Windows.Forms.MouseButtons.Left) = Windows.Forms.MouseButtons.Left Then
+            Dim dragSize As Size = SystemInformation.DragSize
+            dragRectangle = New Rectangle(New Point(e.X - (dragSize.Width \ 2), e.Y - (dragSize.Height \ 2)), dragSize)
+        End If
+    End Sub
+
     Private Sub lnkUrlValue_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         ' A drag starts only while the left button is held and the pointer has left a non-empty
         ' dragRectangle.

@@ -1,5 +1,6 @@
 Imports System.ComponentModel
 Imports Microsoft.Win32
+Imports Zalnezo.Users
 
 Partial Public Class UI
     Partial Public Class SystemTrayIcon
@@ -330,7 +331,7 @@ Partial Public Class UI
         End Sub
 
         Private Shared Sub CheckExpiredPasswords(ByVal state As Object)
-            For Each FileReference As File.Reference In File.Files
+            For Each FileReference As File.VaultFile In File.Files
                 ' The search stops at the first hit in any file and shows the window once; the
                 ' window builds its own list in RefreshExpiredPasswords.
                 If CheckExpiredPasswordsIterateChildren(FileReference.Items) Then
@@ -481,11 +482,11 @@ Partial Public Class UI
                 ''' <exception cref="System.ArgumentException">The value of <paramref name="x"/> or <paramref name="y"/> is not an instance of the Zalnezo.List.ListItem class.</exception>
                 Public Overloads Shared Function Compare(ByVal x As Object, ByVal y As Object, ByVal sortKey As SortKey) As Integer
 
-                    If TypeOf x IsNot File.Reference AndAlso _
+                    If TypeOf x IsNot File.VaultFile AndAlso _
                        TypeOf x IsNot List.ListItem Then _
                        Throw New ArgumentException(New Resources.ResourceManager("Zalnezo.Strings", Reflection.Assembly.GetExecutingAssembly).GetString("ListItemComparerInvalidArgumentTypeMessage"), _
                                                    "x")
-                    If TypeOf y IsNot Zalnezo.File.Reference AndAlso _
+                    If TypeOf y IsNot Zalnezo.File.VaultFile AndAlso _
                        TypeOf y IsNot List.ListItem Then _
                        Throw New ArgumentException(New Resources.ResourceManager("Zalnezo.Strings", Reflection.Assembly.GetExecutingAssembly).GetString("ListItemComparerInvalidArgumentTypeMessage"), _
                                                    "y")
@@ -513,13 +514,13 @@ Partial Public Class UI
                     ' File references sort ahead of every list item and keep their order in
                     ' File.Files whatever the direction, so a descending sort never reverses the
                     ' open files.
-                    If TypeOf x Is File.Reference AndAlso _
-                       TypeOf y Is File.Reference Then Return Collections.Comparer.Default.Compare(File.Files.IndexOf(CType(x, File.Reference)), _
-                                                                                                   File.Files.IndexOf(CType(y, File.Reference)))
-                    If TypeOf x Is File.Reference AndAlso _
-                       TypeOf y IsNot File.Reference Then Return -1
-                    If TypeOf x IsNot File.Reference AndAlso _
-                       TypeOf y Is File.Reference Then Return 1
+                    If TypeOf x Is File.VaultFile AndAlso _
+                       TypeOf y Is File.VaultFile Then Return Collections.Comparer.Default.Compare(File.Files.IndexOf(CType(x, File.VaultFile)), _
+                                                                                                   File.Files.IndexOf(CType(y, File.VaultFile)))
+                    If TypeOf x Is File.VaultFile AndAlso _
+                       TypeOf y IsNot File.VaultFile Then Return -1
+                    If TypeOf x IsNot File.VaultFile AndAlso _
+                       TypeOf y Is File.VaultFile Then Return 1
                     ' Two groups are always compared by Description, case-insensitively, even when
                     ' the sort key is a date.
                     If TypeOf x Is List.ListItem.Group AndAlso _
@@ -631,7 +632,7 @@ Partial Public Class UI
                     If TypeOf x IsNot TreeNode Then Throw New ArgumentException
                     If TypeOf y IsNot TreeNode Then Throw New ArgumentException
                     ' The TreeNode comparers sort by the nodes' Tag values, so every node's Tag
-                    ' must be a File.Reference or a List.ListItem.
+                    ' must be a File.VaultFile or a List.ListItem.
                     Return ListItemComparer.Compare(CType(x, TreeNode).Tag, CType(y, TreeNode).Tag, SortKey.DescriptionAscending)
                 End Function
 

@@ -231,6 +231,19 @@ Namespace AutoComplete
                 End If
             End Function
 
+            Public Property OuterHTML As String Implements IHTMLElement.OuterHTML
+                Get
+                    Try
+                        Return FirefoxInterface.WriteString(FirefoxInterface.WriteFromMasterIndex(m_MasterIndex) & ".outerHTML")
+                    Catch ex As FirefoxInterface.FirefoxJavaScriptEvalException
+                        Return String.Empty
+                    End Try
+                End Get
+                Set(ByVal value As String)
+
+                End Set
+            End Property
+
             Public ReadOnly Property Parent As IHTMLElement Implements IHTMLElement.Parent
                 Get
                     Try

@@ -621,7 +621,7 @@ Public Class SimpleAutoComplete
                             ' The value is walked by text element, not by Char, so a base
                             ' character with combining marks or a surrogate pair is handled as one
                             ' step.
-                            Dim te As Globalization.TextElementEnumerator = Globalization.StringInfo.GetTextElementEnumerator(value)
+                            Dim te As System.Globalization.TextElementEnumerator = System.Globalization.StringInfo.GetTextElementEnumerator(value)
                             While te.MoveNext
                                 ' The check is repeated per character because a long value takes
                                 ' time to type, and focus can change partway through it.

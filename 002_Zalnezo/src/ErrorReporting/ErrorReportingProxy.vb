@@ -99,6 +99,15 @@ Namespace ErrorReporting
   End Class
   
   '''<remarks/>
+  <System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "3.0.0.0"),  _
+   System.ServiceModel.ServiceContractAttribute([Namespace]:="http://zalnezo.com/", ConfigurationName:="ErrorReporting.ErrorReportingSoap")>  _
+  Public Interface ErrorReportingSoap
+    
+    <System.ServiceModel.OperationContractAttribute(Action:="http://zalnezo.com/SendErrorReport", ReplyAction:="*")>  _
+    Function SendErrorReport(ByVal request As Zalnezo.ErrorReporting.SendErrorReportRequest) As Zalnezo.ErrorReporting.SendErrorReportResponse
+  End Interface
+  
+  '''<remarks/>
   <System.Diagnostics.DebuggerStepThroughAttribute(),  _
    System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "3.0.0.0")>  _
   Partial Public Class ErrorReportingSoapClient

@@ -104,6 +104,15 @@ Namespace Feedback
   End Class
   
   '''<remarks/>
+  <System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "3.0.0.0"),  _
+   System.ServiceModel.ServiceContractAttribute([Namespace]:="http://zalnezo.com/", ConfigurationName:="Feedback.FeedbackSoap")>  _
+  Public Interface FeedbackSoap
+    
+    <System.ServiceModel.OperationContractAttribute(Action:="http://zalnezo.com/SendFeedback", ReplyAction:="*")>  _
+    Function SendFeedback(ByVal request As Zalnezo.Feedback.SendFeedbackRequest) As Zalnezo.Feedback.SendFeedbackResponse
+  End Interface
+  
+  '''<remarks/>
   <System.Diagnostics.DebuggerStepThroughAttribute(),  _
    System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "3.0.0.0")>  _
   Partial Public Class FeedbackSoapClient

@@ -253,7 +253,7 @@ Namespace Marshal
 			' The wipe timer applies only to the current user. It fires once, its period being
 			' Infinite, a negative interval disables it, and any earlier timer is disposed so only
 			' one wipe is ever pending.
-			If ReferenceEquals(user, Users.CurrentUser) Then
+			If ReferenceEquals(user, Zalnezo.Users.CurrentUser) Then
 				If user.WipeKeyIVTimer IsNot Nothing Then user.WipeKeyIVTimer.Dispose()
 				If user.WipeKeyIVTimerInterval >= 0 Then
 					user.WipeKeyIVTimer = New Threading.Timer(AddressOf WipeKeyIV, user, user.WipeKeyIVTimerInterval, Threading.Timeout.Infinite)

@@ -29,7 +29,7 @@ Namespace Marshal
                     ' Every file user with access to the record is included. The caller's own
                     ' access is checked only when the body is written below.
                     For Each u As User In listItem.File.Users
-                        If DirectCast(listItem, ListItem.Record).IsUserAuthorized(u) Then
+                        If DirectCast(listItem, ListItem.Record).Item(u) Then
                             If Not users.Contains(u) Then users.Add(u)
                         End If
                     Next
@@ -46,11 +46,11 @@ Namespace Marshal
                     ' When user may not see this record, nothing follows the user list.
                     ' DeserializeListItem then runs out of bytes reading the tag and returns
                     ' Nothing.
-                    If DirectCast(listItem, ListItem.Password).IsUserAuthorized(user) Then
+                    If DirectCast(listItem, ListItem.Password).Item(user) Then
                         SerializePassword(DirectCast(listItem, ListItem.Password), user, bw)
                     End If
                 ElseIf TypeOf (listItem) Is ListItem.Identity Then
-                    If DirectCast(listItem, ListItem.Identity).IsUserAuthorized(user) Then
+                    If DirectCast(listItem, ListItem.Identity).Item(user) Then
                         SerializeIdentity(DirectCast(listItem, ListItem.Identity), user, bw)
                     End If
                 End If
@@ -71,9 +71,9 @@ Namespace Marshal
                 If TypeOf (child) Is ListItem.Group Then
                     GetAllAuthorizedUsersIterateChildren(DirectCast(child, ListItem.Group), user, users)
                 ElseIf TypeOf (child) Is ListItem.Record Then
-                    If DirectCast(child, ListItem.Record).IsUserAuthorized(user) Then
+                    If DirectCast(child, ListItem.Record).Item(user) Then
                         For Each u As User In parentGroup.File.Users
-                            If DirectCast(child, ListItem.Record).IsUserAuthorized(u) And Not users.Contains(u) Then
+                            If DirectCast(child, ListItem.Record).Item(u) And Not users.Contains(u) Then
                                 users.Add(u)
                             End If
                         Next
@@ -191,7 +191,7 @@ Namespace Marshal
                         If TypeOf (childItem) Is ListItem.Group Then
                             itemCount += 1
                         ElseIf TypeOf (childItem) Is ListItem.Record Then
-                            If DirectCast(childItem, ListItem.Record).IsUserAuthorized(user) Then
+                            If DirectCast(childItem, ListItem.Record).Item(user) Then
                                 itemCount += 1
                             End If
                         End If
@@ -203,11 +203,11 @@ Namespace Marshal
                         If TypeOf (childItem) Is ListItem.Group Then
                             SerializeGroup(DirectCast(childItem, ListItem.Group), user, bw)
                         ElseIf TypeOf (childItem) Is ListItem.Password Then
-                            If DirectCast(childItem, ListItem.Password).IsUserAuthorized(user) Then
+                            If DirectCast(childItem, ListItem.Password).Item(user) Then
                                 SerializePassword(DirectCast(childItem, ListItem.Password), user, bw)
                             End If
                         ElseIf TypeOf (childItem) Is ListItem.Identity Then
-                            If DirectCast(childItem, ListItem.Identity).IsUserAuthorized(user) Then
+                            If DirectCast(childItem, ListItem.Identity).Item(user) Then
                                 SerializeIdentity(DirectCast(childItem, ListItem.Identity), user, bw)
                             End If
                         End If
@@ -736,7 +736,7 @@ Namespace Marshal
         ''' passed down to the reader of each item. Returns Nothing on any error or an unknown tag;
         ''' users may already hold entries added before the failure.
         ''' </summary>
-        Public Shared Function DeserializeListItem(ByVal buffer As Byte(), ByVal file As File, ByVal user As User, ByRef users As UserCollection, ByRef hotKeys As List(Of UI.HotKeys.HotKey)) As ListItem
+        Public Shared Function DeserializeListItem(ByVal buffer As Byte(), ByVal file As File.VaultFile, ByVal user As User, ByRef users As UserCollection, ByRef hotKeys As List(Of UI.HotKeys.HotKey)) As ListItem
             Dim ms As MemoryStream = Nothing
             Dim br As BinaryReader = Nothing
             Try
@@ -809,14 +809,14 @@ Namespace Marshal
                         ' Arguments are evaluated in order, so the key is read before the extended
                         ' flag. This mirrors the Modifiers, Key, ExtendedFlag order written by
                         ' SerializeUser.
-                        .GlobalPasswordAutoHotKey = New UI.HotKeys.HotKey(CType(modifiers, Win32.RegisterHotKeyModifier), CType(br.ReadInt32, Keys), br.ReadBoolean, UI.HotKeys.HotKeyMode.GlobalPasswordAuto, Nothing)
+                        .GlobalPasswordAutoHotKey = New UI.HotKeys.HotKey(CType(modifiers, Win32.RegisterHotKeyModifier), CType(br.ReadInt32, Keys), br.ReadBoolean, UI.HotKeys.HotKeyMode.GlobalPasswordAutoSelect, Nothing)
                     End If
                     modifiers = br.ReadInt32
                     If modifiers = -1 Then
                         key = br.ReadInt32
                         extendedFlag = br.ReadBoolean
                     Else
-                        .GlobalPasswordManualHotKey = New UI.HotKeys.HotKey(CType(modifiers, Win32.RegisterHotKeyModifier), CType(br.ReadInt32, Keys), br.ReadBoolean, UI.HotKeys.HotKeyMode.GlobalPasswordManual, Nothing)
+                        .GlobalPasswordManualHotKey = New UI.HotKeys.HotKey(CType(modifiers, Win32.RegisterHotKeyModifier), CType(br.ReadInt32, Keys), br.ReadBoolean, UI.HotKeys.HotKeyMode.GlobalPasswordManualSelect, Nothing)
                     End If
                     modifiers = br.ReadInt32
                     If modifiers = -1 Then
@@ -843,7 +843,7 @@ Namespace Marshal
         ''' Expects the reader positioned just after the 0 tag. The group is created for the target
         ''' file. Children are read recursively with the same file, user, users and hotKeys.
         ''' </summary>
-        Private Shared Function DeserializeGroup(ByRef br As BinaryReader, ByVal file As File, ByVal user As User, ByVal users As UserCollection, ByRef hotKeys As List(Of UI.HotKeys.HotKey)) As ListItem.Group
+        Private Shared Function DeserializeGroup(ByRef br As BinaryReader, ByVal file As File.VaultFile, ByVal user As User, ByVal users As UserCollection, ByRef hotKeys As List(Of UI.HotKeys.HotKey)) As ListItem.Group
             Try
                 Dim g As New ListItem.Group(file)
                 With g
@@ -886,6 +886,200 @@ Namespace Marshal
         End Function
 
         ''' <summary>
+        ''' Expects the reader positioned just after the 1 tag and reads back, in the same order,
+        ''' what SerializePassword wrote. Access-list entries are matched by Guid to the users read
+        ''' from the buffer, and the encrypted fields are kept as they are, still under the record
+        ''' key. A saved hotkey is added to hotKeys, bound to the new password, for
+        ''' CommitDeserializedListItem to register.
+        ''' </summary>
+        Friend Shared Function DeserializePassword(ByRef br As BinaryReader, ByVal file As File.VaultFile, ByVal user As User, ByVal users As UserCollection, ByRef hotKeys As List(Of UI.HotKeys.HotKey)) As ListItem.Password
+            Try
+                Dim p As New ListItem.Password(file)
+                With p
+                    .Guid = New Guid(br.ReadBytes(16))
+                    ' Each entry is the user Guid, then the length-prefixed key and IV, read in that order.
+                    For i As Integer = 1 To br.ReadInt32
+                        .AccessControlList.Add(New AccessControlListEntry(users(New Guid(br.ReadBytes(16))), New SecureKey(br.ReadBytes(br.ReadInt32)), New SecureKey(br.ReadBytes(br.ReadInt32))))
+                    Next
+                    .ImageIndex = br.ReadInt32
+                    If .ImageIndex = -1 Then
+                        Dim b As New Bitmap(br.ReadInt32, br.ReadInt32)
+                        For y As Integer = 0 To b.Height - 1
+                            For x As Integer = 0 To b.Width - 1
+                                b.SetPixel(x, y, Color.FromArgb(br.ReadInt32))
+                            Next
+                        Next
+                        .Image = b
+                    Else
+                        .Image = Nothing
+                    End If
+                    ' A bare 0 length reads back as an empty field.
+                    .m_Description = New SecureData(p, br.ReadBytes(br.ReadInt32))
+                    .m_Username = New SecureData(p, br.ReadBytes(br.ReadInt32))
+                    .m_Email = New SecureData(p, br.ReadBytes(br.ReadInt32))
+                    .m_Password = New SecureData(p, br.ReadBytes(br.ReadInt32))
+                    ' Each URL is its secure data followed by its domain hash.
+                    For i As Integer = 1 To br.ReadInt32
+                        .Urls.AddSecure(New SecureData(p, br.ReadBytes(br.ReadInt32)), br.ReadString)
+                    Next
+                    For i As Integer = 1 To br.ReadInt32
+                        .CustomFields.AddSecure(New SecureData(p, br.ReadBytes(br.ReadInt32)), New SecureData(p, br.ReadBytes(br.ReadInt32)))
+                    Next
+                    .m_Comments = New SecureData(p, br.ReadBytes(br.ReadInt32))
+                    For i As Integer = 1 To br.ReadInt32
+                        .Files.Add(br.ReadString, New SecureData(p, br.ReadBytes(br.ReadInt32)))
+                    Next
+                    .AutoCompleteMode = CType(br.ReadInt32, AutoComplete.AutoCompleteMode)
+                    For i As Integer = 1 To br.ReadInt32
+                        .SimpleAutoCompleteScript.Add(New AutoComplete.SimpleAutoComplete.AutoCompleteScriptElement(CType(br.ReadInt32, AutoComplete.SimpleAutoComplete.AutoCompleteScriptElementTypes)))
+                    Next
+                    .AutoCompletes = br.ReadInt32
+                    Dim modifiers As Integer, key As Integer, extendedFlag As Boolean
+                    modifiers = br.ReadInt32
+                    If modifiers = -1 Then
+                        key = br.ReadInt32
+                        extendedFlag = br.ReadBoolean
+                    Else
+                        hotKeys.Add(New UI.HotKeys.HotKey(CType(modifiers, Win32.RegisterHotKeyModifier), CType(br.ReadInt32, Keys), br.ReadBoolean, UI.HotKeys.HotKeyMode.DedicatedRecord, p))
+                    End If
+                    .PasswordExpirationEnabled = br.ReadBoolean
+                    .PasswordExpirationDate = br.ReadInt64
+                    .PasswordExpirationDaysDefault = br.ReadInt32
+                    .PasswordExpirationReminder = br.ReadInt32
+                    .GeneratorPasswordLength = br.ReadInt32
+                    .GeneratorMinimumUppercaseLetters = br.ReadInt32
+                    .GeneratorMinimumLowercaseLetters = br.ReadInt32
+                    .GeneratorMinimumNumbers = br.ReadInt32
+                    .GeneratorMinimumSpecialCharacters = br.ReadInt32
+                    .GeneratorMinimumCustomCharacters = br.ReadInt32
+                    .GeneratorCustomCharacters = br.ReadString
+                    .DateCreated = br.ReadInt64
+                    .DateLastModified = br.ReadInt64
+                    .DatePasswordLastModified = br.ReadInt64
+                End With
+                Return p
+            Catch ex As Exception
+                Throw New Exception(ex.Message, ex)
+            End Try
+        End Function
+
+        ''' <summary>
+        ''' Expects the reader positioned just after the 2 tag and reads back, in the same order,
+        ''' what SerializeIdentity wrote. The access list, image and hotkey are read as in
+        ''' DeserializePassword. A language is looked up by its ISO code, so an empty code gives
+        ''' Nothing.
+        ''' </summary>
+        Friend Shared Function DeserializeIdentity(ByRef br As BinaryReader, ByVal file As File.VaultFile, ByVal user As User, ByVal users As UserCollection, ByRef hotKeys As List(Of UI.HotKeys.HotKey)) As ListItem.Identity
+            Try
+                Dim i As New ListItem.Identity(file)
+                With i
+                    .Guid = New Guid(br.ReadBytes(16))
+                    For n As Integer = 1 To br.ReadInt32
+                        .AccessControlList.Add(New AccessControlListEntry(users(New Guid(br.ReadBytes(16))), New SecureKey(br.ReadBytes(br.ReadInt32)), New SecureKey(br.ReadBytes(br.ReadInt32))))
+                    Next
+                    .ImageIndex = br.ReadInt32
+                    If .ImageIndex = -1 Then
+                        Dim b As New Bitmap(br.ReadInt32, br.ReadInt32)
+                        For y As Integer = 0 To b.Height - 1
+                            For x As Integer = 0 To b.Width - 1
+                                b.SetPixel(x, y, Color.FromArgb(br.ReadInt32))
+                            Next
+                        Next
+                        .Image = b
+                    Else
+                        .Image = Nothing
+                    End If
+                    .m_Description = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_Comments = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_Custom1Descriptor = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_Custom1 = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_Custom2Descriptor = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_Custom2 = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_Custom3Descriptor = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_Custom3 = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_Custom4Descriptor = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_Custom4 = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_NameTitle = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_NameFirst = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_NameMiddle = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_NameLast = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_NameSuffix = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_DisplayNameForm = CType(br.ReadInt32, Globalization.DisplayName.DisplayNames)
+                    .m_CompanyName = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_TaxId = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_Birthdate = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_Gender = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_TelephoneHomeCallingCode = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_TelephoneHome = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_TelephoneHomeExt = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_TelephoneWorkCallingCode = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_TelephoneWork = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_TelephoneWorkExt = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_TelephoneMobileCallingCode = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_TelephoneMobile = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_TelephoneMobileExt = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_TelephoneFaxCallingCode = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_TelephoneFax = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_TelephoneFaxExt = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_TelephonePagerCallingCode = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_TelephonePager = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_TelephonePagerExt = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .TelephoneDefault = CType(br.ReadInt32, AutoComplete.SmartAutoComplete.TelephoneSelection)
+                    .m_Email1 = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_Email2 = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_Email3 = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .EmailDefault = CType(br.ReadInt32, AutoComplete.SmartAutoComplete.EmailSelection)
+                    .m_AddressMailing1 = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_AddressMailing2 = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_AddressMailingCity = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_AddressMailingState = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_AddressMailingPostal = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_AddressMailingCountry = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .AddressMailingLanguage = Globalization.Languages(br.ReadString)
+                    .m_SynchronizeAddresses = br.ReadBoolean
+                    .m_AddressBilling1 = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_AddressBilling2 = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_AddressBillingCity = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_AddressBillingState = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_AddressBillingPostal = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_AddressBillingCountry = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .AddressBillingLanguage = Globalization.Languages(br.ReadString)
+                    .AddressDefault = CType(br.ReadInt32, AutoComplete.SmartAutoComplete.AddressSelection)
+                    .m_CreditCard1Type = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_CreditCard1Number = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_CreditCard1Chv = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_CreditCard1ExpiryMonth = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_CreditCard1ExpiryYear = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_CreditCard2Type = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_CreditCard2Number = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_CreditCard2Chv = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_CreditCard2ExpiryMonth = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_CreditCard2ExpiryYear = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_CreditCard3Type = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_CreditCard3Number = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_CreditCard3Chv = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_CreditCard3ExpiryMonth = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .m_CreditCard3ExpiryYear = New SecureData(i, br.ReadBytes(br.ReadInt32))
+                    .CreditCardDefault = CType(br.ReadInt32, AutoComplete.SmartAutoComplete.CreditCardSelection)
+                    .AutoCompletes = br.ReadInt32
+                    Dim modifiers As Integer, key As Integer, extendedFlag As Boolean
+                    modifiers = br.ReadInt32
+                    If modifiers = -1 Then
+                        key = br.ReadInt32
+                        extendedFlag = br.ReadBoolean
+                    Else
+                        hotKeys.Add(New UI.HotKeys.HotKey(CType(modifiers, Win32.RegisterHotKeyModifier), CType(br.ReadInt32, Keys), br.ReadBoolean, UI.HotKeys.HotKeyMode.DedicatedRecord, i))
+                    End If
+                    .DateCreated = br.ReadInt64
+                    .DateLastModified = br.ReadInt64
+                End With
+                Return i
+            Catch ex As Exception
+                Throw New Exception(ex.Message, ex)
+            End Try
+        End Function
+
+        ''' <summary>
         ''' Inserts a deserialized item into parentGroup. Users missing from the target file are
         ''' added first, then the item is placed at index and hotkeys are registered. After that,
         ''' records get fresh Guids and a create log entry, and the file is marked modified. Throws
@@ -920,10 +1114,10 @@ Namespace Marshal
                 ' original. The log entry is written after the new Guid is set, so it records the
                 ' new id.
                 DirectCast(listItem, ListItem.Password).Guid = System.Guid.NewGuid
-                If parentGroup.File IsNot Nothing Then parentGroup.File.Logging.Log(Logging.LogEntryAction.PasswordCreate, Zalnezo.Users.CurrentUser, DirectCast(listItem, ListItem.Password))
+                If parentGroup.File IsNot Nothing Then parentGroup.File.Logging.Log(Logging.LogEntryAction.PasswordCreated, Zalnezo.Users.CurrentUser, DirectCast(listItem, ListItem.Password))
             ElseIf TypeOf (listItem) Is ListItem.Identity Then
                 DirectCast(listItem, ListItem.Identity).Guid = System.Guid.NewGuid
-                If parentGroup.File IsNot Nothing Then parentGroup.File.Logging.Log(Logging.LogEntryAction.IdentityCreate, Zalnezo.Users.CurrentUser, DirectCast(listItem, ListItem.Identity))
+                If parentGroup.File IsNot Nothing Then parentGroup.File.Logging.Log(Logging.LogEntryAction.IdentityCreated, Zalnezo.Users.CurrentUser, DirectCast(listItem, ListItem.Identity))
             ElseIf TypeOf (listItem) Is ListItem.Group Then
                 ' A pasted group gets no log entry of its own. Only the records inside it, at any
                 ' depth, get new Guids and are logged.
@@ -949,14 +1143,14 @@ Namespace Marshal
         ''' Walks the pasted group depth-first, giving every password and identity a new Guid and a
         ''' create log entry. Subgroups are only descended into.
         ''' </summary>
-        Private Shared Sub CommitDeserializedListItemIterateChildren(ByVal group As ListItem.Group, ByVal file As File)
+        Private Shared Sub CommitDeserializedListItemIterateChildren(ByVal group As ListItem.Group, ByVal file As File.VaultFile)
             For Each child As ListItem In group.Items
                 If TypeOf (child) Is ListItem.Password Then
                     DirectCast(child, ListItem.Password).Guid = System.Guid.NewGuid
-                    If file IsNot Nothing Then file.Logging.Log(Logging.LogEntryAction.PasswordCreate, Users.CurrentUser, DirectCast(child, ListItem.Password))
+                    If file IsNot Nothing Then file.Logging.Log(Logging.LogEntryAction.PasswordCreated, Users.CurrentUser, DirectCast(child, ListItem.Password))
                 ElseIf TypeOf (child) Is ListItem.Identity Then
                     DirectCast(child, ListItem.Identity).Guid = System.Guid.NewGuid
-                    If file IsNot Nothing Then file.Logging.Log(Logging.LogEntryAction.IdentityCreate, Users.CurrentUser, DirectCast(child, ListItem.Identity))
+                    If file IsNot Nothing Then file.Logging.Log(Logging.LogEntryAction.IdentityCreated, Users.CurrentUser, DirectCast(child, ListItem.Identity))
                 ElseIf TypeOf (child) Is ListItem.Group Then
                     CommitDeserializedListItemIterateChildren(DirectCast(child, ListItem.Group), file)
                 End If

@@ -101,7 +101,7 @@ Namespace Search
             [Clear]()
             Dim results As New Generic.List(Of Record)
             ' Results follow file order, then tree order within each file.
-            For Each fileItem As File.FileItem In File.Files
+            For Each fileItem As File.VaultFile In File.Files
                 InstantSearchIterateChildren(query, fileItem.Items, results)
             Next
             Me.m_SearchResults = results.ToArray
@@ -115,7 +115,7 @@ Namespace Search
                 If TypeOf item Is Record Then
                     Dim record As Record = CType(item, Record)
                     ' Records the current user may not access are skipped entirely.
-                    If record.Allowed(Users.CurrentUser) Then
+                    If record(Users.CurrentUser) Then
                         Dim tmp As String = String.Empty
                         If TypeOf record Is Password Then
                             tmp = CType(record, Password).DescriptionCached(Users.CurrentUser)
@@ -180,13 +180,13 @@ Namespace Search
                     [Clear]()
                     Dim results As New Generic.List(Of Record)
                     Dim cRecordsTotal As Integer = 0
-                    For Each fileItem As File.FileItem In File.Files
+                    For Each fileItem As File.VaultFile In File.Files
                         ' The total is counted before the walk so the progress fraction has a
                         ' fixed denominator.
                         cRecordsTotal += fileItem.CountUserRecordAccess(Users.CurrentUser)
                     Next
                     Dim cRecordsProcessed As Integer = 0
-                    For Each fileItem As File.FileItem In File.Files
+                    For Each fileItem As File.VaultFile In File.Files
                         SearchIterateChildren(query, recordType, searchAllFields, dateType,
                                               dateComparison, dateRef, matchCase, matchWholeWord,
                                               fileItem.Items, cRecordsTotal, cRecordsProcessed, results)
@@ -258,7 +258,7 @@ Namespace Search
                         Dim record As Record = CType(item, Record)
                         ' Only records the current user may access are matched or counted toward
                         ' progress.
-                        If record.Allowed(Users.CurrentUser) Then
+                        If record(Users.CurrentUser) Then
                             Dim data As New Generic.List(Of String)
                             Dim found As Boolean = False
 #Region "Data gathering"
