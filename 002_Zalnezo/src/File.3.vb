@@ -319,7 +319,7 @@ Partial Public Class File
                     If Not processedRecords.Contains(item) Then
                         If TypeOf item Is ListItem.Password Then
                             Dim itemPassword As ListItem.Password = CType(item, ListItem.Password)
-                            If itemPassword.Authorised(user) Then
+                            If itemPassword(user) Then
                                 Dim itemPrimaryMatches As ListItem() = groupPrimary.Items.Items(ListItemType.Password, itemPassword.DescriptionCached(user), user)
                                 Dim itemSecondaryMatches As ListItem() = groupSecondary.Items.Items(ListItemType.Password, itemPassword.DescriptionCached(user), user)
                                 ' All same-description duplicates are flagged and none is merged.
@@ -365,7 +365,7 @@ Partial Public Class File
                             End If
                         ElseIf TypeOf item Is ListItem.Identity Then
                             Dim itemIdentity As ListItem.Identity = CType(item, ListItem.Identity)
-                            If itemIdentity.Authorised(user) Then
+                            If itemIdentity(user) Then
                                 Dim itemPrimaryMatches As ListItem() = groupPrimary.Items.Items(ListItemType.Identity, itemIdentity.DescriptionCached(user), user)
                                 Dim itemSecondaryMatches As ListItem() = groupSecondary.Items.Items(ListItemType.Identity, itemIdentity.DescriptionCached(user), user)
                                 If itemPrimaryMatches.Count > 1 Then

@@ -28,8 +28,8 @@ Partial Public Class File
 
                 ' check that the user has access to the passwords
 
-                If passwordOld.UserHasAccess(user) = False OrElse _
-                  passwordNew.UserHasAccess(user) = False Then
+                If passwordOld.Item(user) = False OrElse _
+                  passwordNew.Item(user) = False Then
                     ' Access is required to both records, because values are decrypted from one
                     ' and re-protected into the other.
                     Exit Sub
@@ -252,8 +252,8 @@ Partial Public Class File
 
                 ' check that the user has access to the identities
 
-                If identityOld.UserHasAccess(user) = False OrElse _
-                  identityNew.UserHasAccess(user) = False Then
+                If identityOld.Item(user) = False OrElse _
+                  identityNew.Item(user) = False Then
                     Exit Sub
                 End If
 

@@ -82,7 +82,7 @@ Partial Public Class UI
 				'Determine item type
 				If TypeOf (selectedItem) Is List.ListItem.Password Then
 					Dim _selectedItem As List.ListItem.Password = CType(selectedItem, List.ListItem.Password)
-					If _selectedItem.Owners(CurrentUser) = True Then
+					If _selectedItem.Item(CurrentUser) = True Then
 						'Add item with dropdown options
 						Dim tmiPassword As New ToolStripMenuItemEx(_selectedItem.DescriptionCached(CurrentUser).Replace("&", "&&"), selectedItemImage, Nothing, String.Empty, selectedItem)
 						With tmiPassword.DropDownItems
@@ -121,7 +121,7 @@ Partial Public Class UI
 					End If
 				ElseIf TypeOf (selectedItem) Is List.ListItem.Identity Then
 					Dim _selectedItem As List.ListItem.Identity = CType(selectedItem, List.ListItem.Identity)
-					If _selectedItem.Owners(CurrentUser) = True Then
+					If _selectedItem.Item(CurrentUser) = True Then
 						returnValue.Add(New ToolStripMenuItemEx(_selectedItem.DescriptionCached(CurrentUser).Replace("&", "&&"), selectedItemImage, AddressOf itmAutoCompleteRecord_Click, String.Empty, selectedItem))
 					End If
 				ElseIf TypeOf (selectedItem) Is List.ListItem.Group Then
@@ -197,7 +197,7 @@ Partial Public Class UI
 		Private Sub CompileTopPasswordsIterateChildren(ByRef topPasswords As List(Of List.ListItem.Password), ByVal parentGroup As List.ListItem.Group)
 			For Each item As List.ListItem In parentGroup.Items
 				If TypeOf item Is List.ListItem.Password Then
-					If CType(item, List.ListItem.Password).Owners(CurrentUser) = True Then
+					If CType(item, List.ListItem.Password).Item(CurrentUser) = True Then
 						' Only owned passwords that have been auto-completed at least once are
 						' candidates. A file where nothing has been auto-filled yet gives an
 						' empty list, and the menu then shows the disabled placeholder.

@@ -891,6 +891,135 @@ Public Class Users
             End Try
         End Function
 
+        ''' <summary>
+        ''' Reads a user file written by ExportXml. The private RSA parts stay encrypted under the
+        ''' user's password-derived key, as they were written. Key, IV, MarshalKey and MarshalIV are
+        ''' not in the file, so the user is locked until CheckKeys unlocks it. A hot key written
+        ''' with -1 for modifiers and key is not set. Every failure throws, like ExportXml.
+        ''' </summary>
+        Public Shared Function ImportXml(ByVal fileName As String) As User
+            Dim reader As XmlReader = Nothing
+            Dim settings As New XmlReaderSettings
+            Dim importUser As New User
+            Try
+                settings.CloseInput = True
+                reader = XmlReader.Create(fileName, settings)
+                With reader
+                    ' ExportXml indents the file, so a whitespace node follows every end tag and a
+                    ' ReadElementContentAs... call never leaves the reader on the next element.
+                    Do While .Read
+                        If .NodeType = XmlNodeType.Element Then
+                            Select Case .Name
+                                Case "user"
+                                    importUser.Guid = New System.Guid(.GetAttribute("guid"))
+                                Case "name"
+                                    importUser.NameLastModified = XmlConvert.ToInt64(.GetAttribute("lastModified"))
+                                    importUser.Name = .ReadElementContentAsString
+                                Case "encryption"
+                                    importUser.EncryptionFieldsLastModified = XmlConvert.ToInt64(.GetAttribute("lastModified"))
+                                Case "ivType"
+                                    importUser.IVType = CType([Enum].Parse(GetType(Marshal.Security.IVType), .ReadElementContentAsString), Marshal.Security.IVType)
+                                Case "Exponent"
+                                    importUser.PublicRSAParameters.Exponent = Convert.FromBase64String(.ReadElementContentAsString)
+                                Case "Modulus"
+                                    importUser.PublicRSAParameters.Modulus = Convert.FromBase64String(.ReadElementContentAsString)
+                                Case "D"
+                                    importUser.PrivateRSAParameters.D = New Marshal.SecureKey(Convert.FromBase64String(.ReadElementContentAsString))
+                                Case "DP"
+                                    importUser.PrivateRSAParameters.DP = New Marshal.SecureKey(Convert.FromBase64String(.ReadElementContentAsString))
+                                Case "DQ"
+                                    importUser.PrivateRSAParameters.DQ = New Marshal.SecureKey(Convert.FromBase64String(.ReadElementContentAsString))
+                                Case "InverseQ"
+                                    importUser.PrivateRSAParameters.InverseQ = New Marshal.SecureKey(Convert.FromBase64String(.ReadElementContentAsString))
+                                Case "P"
+                                    importUser.PrivateRSAParameters.P = New Marshal.SecureKey(Convert.FromBase64String(.ReadElementContentAsString))
+                                Case "Q"
+                                    importUser.PrivateRSAParameters.Q = New Marshal.SecureKey(Convert.FromBase64String(.ReadElementContentAsString))
+                                Case "options"
+                                    importUser.UserOptionsLastModified = XmlConvert.ToInt64(.GetAttribute("lastModified"))
+                                Case "allowMultipleUrls"
+                                    importUser.AllowMultipleUrls = .ReadElementContentAsBoolean
+                                Case "allowUnlimitedCustomFields"
+                                    importUser.AllowUnlimitedCustomFields = .ReadElementContentAsBoolean
+                                Case "autoCompleteFillSelection"
+                                    importUser.AutoCompleteFillSelection = .ReadElementContentAsBoolean
+                                Case "autoCompleteSimpleMenuDelay"
+                                    importUser.AutoCompleteSimpleMenuDelay = .ReadElementContentAsInt
+                                Case "autoCompleteSmartMenuDelay"
+                                    importUser.AutoCompleteSmartMenuDelay = .ReadElementContentAsInt
+                                Case "autoCompleteSwitchWindows"
+                                    importUser.AutoCompleteSwitchWindows = .ReadElementContentAsBoolean
+                                Case "autoSaveInterval"
+                                    importUser.AutoSaveInterval = .ReadElementContentAsInt
+                                Case "clearClipboardInterval"
+                                    importUser.ClearClipboardInterval = .ReadElementContentAsInt
+                                Case "downloadFavicons"
+                                    importUser.DownloadFavicons = .ReadElementContentAsBoolean
+                                Case "maskPassword"
+                                    importUser.MaskSensitiveFields = .ReadElementContentAsBoolean
+                                Case "minimizeToNotificationArea"
+                                    importUser.MinimizeToNotificationArea = .ReadElementContentAsBoolean
+                                Case "requireAuthenticationAutoComplete"
+                                    importUser.RequireAuthenticationAutoComplete = .ReadElementContentAsBoolean
+                                Case "requireAuthenticationRestore"
+                                    importUser.RequireAuthenticationRestore = .ReadElementContentAsBoolean
+                                Case "requireAuthenticationUnmaskPassword"
+                                    importUser.RequireAuthenticationUnmaskSensitiveFields = .ReadElementContentAsBoolean
+                                Case "sortKey"
+                                    importUser.SortKey = CType([Enum].Parse(GetType(UI.Sorting.SortKey), .ReadElementContentAsString), UI.Sorting.SortKey)
+                                Case "wipeKeyIVOnLockWorkstation"
+                                    importUser.WipeKeyIVOnLockWorkstation = .ReadElementContentAsBoolean
+                                Case "wipeKeyIVInterval"
+                                    importUser.WipeKeyIVTimerInterval = .ReadElementContentAsInt
+                                Case "hotKey"
+                                    Dim hotKeyFunction As String = .GetAttribute("function")
+                                    Dim modifiers As Integer = -1
+                                    Dim key As Integer = -1
+                                    Dim extendedFlag As Boolean = False
+                                    Dim hotKeyReader As XmlReader = .ReadSubtree
+                                    Try
+                                        Do While hotKeyReader.Read
+                                            If hotKeyReader.NodeType = XmlNodeType.Element Then
+                                                Select Case hotKeyReader.Name
+                                                    Case "modifiers"
+                                                        modifiers = hotKeyReader.ReadElementContentAsInt
+                                                    Case "key"
+                                                        key = hotKeyReader.ReadElementContentAsInt
+                                                    Case "extendedFlag"
+                                                        extendedFlag = hotKeyReader.ReadElementContentAsBoolean
+                                                End Select
+                                            End If
+                                        Loop
+                                    Finally
+                                        hotKeyReader.Close()
+                                    End Try
+
+                                    If modifiers <> -1 AndAlso key <> -1 Then
+                                        Select Case hotKeyFunction
+                                            Case "autoCompletePasswordAuto"
+                                                importUser.GlobalPasswordAutoHotKey = New UI.HotKeys.HotKey(CType(modifiers, Win32.RegisterHotKeyModifier), CType(key, Keys), extendedFlag, UI.HotKeys.HotKeyMode.GlobalPasswordAutoSelect, Nothing)
+                                            Case "autoCompletePasswordManual"
+                                                importUser.GlobalPasswordManualHotKey = New UI.HotKeys.HotKey(CType(modifiers, Win32.RegisterHotKeyModifier), CType(key, Keys), extendedFlag, UI.HotKeys.HotKeyMode.GlobalPasswordManualSelect, Nothing)
+                                            Case "launchUrl"
+                                                importUser.LaunchUrlHotKey = New UI.HotKeys.HotKey(CType(modifiers, Win32.RegisterHotKeyModifier), CType(key, Keys), extendedFlag, UI.HotKeys.HotKeyMode.LaunchUrl, Nothing)
+                                            Case "createPassword"
+                                                importUser.CreatePasswordHotKey = New UI.HotKeys.HotKey(CType(modifiers, Win32.RegisterHotKeyModifier), CType(key, Keys), extendedFlag, UI.HotKeys.HotKeyMode.CreatePassword, Nothing)
+                                        End Select
+                                    End If
+                            End Select
+                        End If
+                    Loop
+                End With
+                Return importUser
+            Catch ex As InvalidOperationException
+                Throw New InvalidOperationException(ex.Message, ex)
+            Catch ex As Exception
+                Throw New Exception(ex.Message, ex)
+            Finally
+                If Not reader Is Nothing Then reader.Close()
+            End Try
+        End Function
+
 #Region " Overrides "
 
         ''' <summary>

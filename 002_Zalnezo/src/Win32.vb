@@ -761,6 +761,73 @@ Public Class Win32
 		Public InverseQ As Byte()
 		Public D As Byte()
 
+		''' <summary>
+		''' Builds a private key blob ("RSA2") from big-endian RSAParameters. The numbers are stored
+		''' little-endian; the primes, exponents and coefficient take half the modulus length, D the
+		''' full length, and shorter values are padded with zero high bytes.
+		''' </summary>
+		Public Sub New(ByVal rsaParameters As Security.Cryptography.RSAParameters)
+			Dim exponent As Integer = 0
+			For Each b As Byte In rsaParameters.Exponent
+				exponent = (exponent << 8) Or b
+			Next
+			' Blob version 2 (CUR_BLOB_VERSION); the magic is "RSA2" read as a little-endian Integer.
+			Me.PublicKeyStruc = New PublicKeyStruc(CryptographicKeyBlobType.PrivateKeyBlob, 2, 0, CryptographicProviderAlgorithm.RSAKeyExchange)
+			Me.RSAPubKey = New RSAPubKey(&H32415352, rsaParameters.Modulus.Length * 8, exponent)
+			Me.Modulus = ToLittleEndian(rsaParameters.Modulus, rsaParameters.Modulus.Length)
+			Me.P = ToLittleEndian(rsaParameters.P, rsaParameters.Modulus.Length \ 2)
+			Me.Q = ToLittleEndian(rsaParameters.Q, rsaParameters.Modulus.Length \ 2)
+			Me.DP = ToLittleEndian(rsaParameters.DP, rsaParameters.Modulus.Length \ 2)
+			Me.DQ = ToLittleEndian(rsaParameters.DQ, rsaParameters.Modulus.Length \ 2)
+			Me.InverseQ = ToLittleEndian(rsaParameters.InverseQ, rsaParameters.Modulus.Length \ 2)
+			Me.D = ToLittleEndian(rsaParameters.D, rsaParameters.Modulus.Length)
+		End Sub
+
+		''' <summary>
+		''' Reads a private key blob as CryptExportKey writes it, from startIndex: the 8-byte header,
+		''' the 12-byte RSAPubKey, then the numbers in blob order, sized from the bit length.
+		''' </summary>
+		Public Sub New(ByVal buffer() As Byte, ByVal startIndex As Integer)
+			Dim index As Integer = startIndex
+			Me.PublicKeyStruc = New PublicKeyStruc(buffer, index)
+			index += 8
+			Me.RSAPubKey = New RSAPubKey(buffer, index)
+			index += 12
+			Dim byteLength As Integer = Me.RSAPubKey.BitLength \ 8
+			Dim halfLength As Integer = Me.RSAPubKey.BitLength \ 16
+			ReDim Me.Modulus(byteLength - 1)
+			Array.Copy(buffer, index, Me.Modulus, 0, byteLength)
+			index += byteLength
+			ReDim Me.P(halfLength - 1)
+			Array.Copy(buffer, index, Me.P, 0, halfLength)
+			index += halfLength
+			ReDim Me.Q(halfLength - 1)
+			Array.Copy(buffer, index, Me.Q, 0, halfLength)
+			index += halfLength
+			ReDim Me.DP(halfLength - 1)
+			Array.Copy(buffer, index, Me.DP, 0, halfLength)
+			index += halfLength
+			ReDim Me.DQ(halfLength - 1)
+			Array.Copy(buffer, index, Me.DQ, 0, halfLength)
+			index += halfLength
+			ReDim Me.InverseQ(halfLength - 1)
+			Array.Copy(buffer, index, Me.InverseQ, 0, halfLength)
+			index += halfLength
+			ReDim Me.D(byteLength - 1)
+			Array.Copy(buffer, index, Me.D, 0, byteLength)
+		End Sub
+
+		''' <summary>
+		''' A reversed copy of a big-endian number, length bytes long with zero high bytes.
+		''' </summary>
+		Private Shared Function ToLittleEndian(ByVal value() As Byte, ByVal length As Integer) As Byte()
+			Dim result(length - 1) As Byte
+			For i As Integer = 0 To Math.Min(value.Length, length) - 1
+				result(i) = value(value.Length - 1 - i)
+			Next
+			Return result
+		End Function
+
 		Public Function ToBuffer() As Byte()
 			Dim result As Byte()
 			Dim index As Integer = 0
@@ -850,6 +917,23 @@ Public Class Win32
 		Public PublicKeyStruc As Win32.PublicKeyStruc
 		Public RSAPubKey As Win32.RSAPubKey
 		Public Modulus As Byte()
+
+		''' <summary>
+		''' Builds a public key blob ("RSA1") from big-endian RSAParameters; the modulus is stored
+		''' little-endian.
+		''' </summary>
+		Public Sub New(ByVal rsaParameters As Security.Cryptography.RSAParameters)
+			Dim exponent As Integer = 0
+			For Each b As Byte In rsaParameters.Exponent
+				exponent = (exponent << 8) Or b
+			Next
+			' Blob version 2 (CUR_BLOB_VERSION); the magic is "RSA1" read as a little-endian Integer.
+			Me.PublicKeyStruc = New PublicKeyStruc(CryptographicKeyBlobType.PublicKeyBlob, 2, 0, CryptographicProviderAlgorithm.RSAKeyExchange)
+			Me.RSAPubKey = New RSAPubKey(&H31415352, rsaParameters.Modulus.Length * 8, exponent)
+			ReDim Me.Modulus(rsaParameters.Modulus.Length - 1)
+			rsaParameters.Modulus.CopyTo(Me.Modulus, 0)
+			Array.Reverse(Me.Modulus)
+		End Sub
 
 		Public Function ToBuffer() As Byte()
 			Dim result() As Byte

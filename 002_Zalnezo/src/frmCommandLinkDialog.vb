@@ -13,6 +13,30 @@ Public Class frmCommandLinkDialog
         End Get
     End Property
 
+    ''' <summary>
+    ''' Shows the title, the main instruction and the supplementary text, with one command link
+    ''' per entry of commandLinks in that order. Each link's Tag is its zero-based position, which
+    ''' SelectedLink returns after an OK result.
+    ''' </summary>
+    Public Sub New(ByVal title As String, ByVal mainInstruction As String, ByVal supplementaryText As String, ByVal commandLinks As UI.CommandLinkParams())
+        ' This call is required by the designer.
+        InitializeComponent()
+
+        Me.Text = title
+        Me.lblMainInstruction.Text = mainInstruction
+        Me.lblSupplementaryText.Text = supplementaryText
+
+        For index As Integer = 0 To commandLinks.Length - 1
+            Dim commandLink As New UI.CommandLink
+            commandLink.Text = commandLinks(index).Title
+            commandLink.Note = commandLinks(index).Note
+            commandLink.ShieldIcon = commandLinks(index).ShieldIcon
+            commandLink.Tag = index
+            AddHandler commandLink.Click, AddressOf commandLink_Click
+            Me.pnlCommandLinks.Controls.Add(commandLink)
+        Next
+    End Sub
+
 #Region "Private Methods"
     Private CurrentScaleFactor As System.Drawing.SizeF
 

@@ -509,7 +509,7 @@ Public Class frmPasswordProperties
 
             ' A user who is not yet permitted, such as one added in this session, leaves the list
             ' with no pending removal.
-            If Me.Password.IsUserPermitted(selectedUser) Then
+            If Me.Password(selectedUser) Then
                 ' When this password is the user's only record in the file, the user chooses
                 ' between removing them from the file as well (first link) or only from this
                 ' password (second link). Cancel leaves the list unchanged.

@@ -4,7 +4,7 @@ Imports System.ComponentModel
 ''' new/open buttons when there are none.
 ''' </summary>
 Public Class pnlStartPage
-	Private CurrentScaleFactor As SizeF
+	Private CurrentScaleFactor As SizeF = New SizeF(1, 1)
 
 	Public Event NewVaultFileSelected()
 	Public Event OpenVaultFileSelected()
@@ -89,6 +89,14 @@ Public Class pnlStartPage
 				AddHandler openFileBtn.Click, AddressOf OpenVaultFileClickedHandler
 			End If
 		End If
+	End Sub
+
+	''' <summary>
+	''' Keeps the total scale applied so far, so buttons made later are scaled to match.
+	''' </summary>
+	Protected Overrides Sub ScaleControl(ByVal factor As SizeF, ByVal specified As BoundsSpecified)
+		MyBase.ScaleControl(factor, specified)
+		CurrentScaleFactor = New SizeF(CurrentScaleFactor.Width * factor.Width, CurrentScaleFactor.Height * factor.Height)
 	End Sub
 
 	Private Function CreateStandardFileButton(Optional ByVal mfuFile As File.MfuFiles.MfuFile = Nothing) As ThemedButtonLightweight

@@ -108,7 +108,15 @@ Partial Public Class UI
         Private MouseContained As Boolean
         Private m_Note As String
         Private m_ShieldIcon As Boolean
-        Private CurrentScaleFactor As SizeF
+        Private CurrentScaleFactor As SizeF = New SizeF(1, 1)
+
+        ''' <summary>
+        ''' Keeps the total scale applied so far, which the Note setter uses for the height.
+        ''' </summary>
+        Protected Overrides Sub ScaleControl(ByVal factor As SizeF, ByVal specified As BoundsSpecified)
+            MyBase.ScaleControl(factor, specified)
+            CurrentScaleFactor = New SizeF(CurrentScaleFactor.Width * factor.Width, CurrentScaleFactor.Height * factor.Height)
+        End Sub
 
         Protected Overrides ReadOnly Property DefaultSize() As Size
             Get

@@ -50,6 +50,24 @@ Namespace List
 			End Property
 
 			''' <summary>
+			''' Counts the records of the given type in this group and all groups below it, whoever
+			''' has access to them. Any type other than Password or Identity counts nothing.
+			''' </summary>
+			Public Function CountRecordsAllUsers(ByVal type As ListItemType) As Integer
+				Dim count As Integer = 0
+				For Each item As ListItem In m_Items
+					If TypeOf item Is Group Then
+						count += CType(item, Group).CountRecordsAllUsers(type)
+					ElseIf TypeOf item Is Password Then
+						If type = ListItemType.Password Then count += 1
+					ElseIf TypeOf item Is Identity Then
+						If type = ListItemType.Identity Then count += 1
+					End If
+				Next
+				Return count
+			End Function
+
+			''' <summary>
 			''' The description, so that a group can be shown directly in lists and combo boxes.
 			''' </summary>
 			Public Overrides Function ToString() As String

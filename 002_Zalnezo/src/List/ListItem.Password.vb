@@ -1,4 +1,3 @@
-Imports System.Resources
 Imports Zalnezo.Marshal
 
 Namespace List
@@ -190,7 +189,7 @@ Namespace List
 				End Get
 			End Property
 
-			Public Property Password(ByVal cache As Security.RecordKeyIVCache) As String
+			Public Shadows Property Password(ByVal cache As Security.RecordKeyIVCache) As String
 				Get
 					Return GetField(m_Password, cache)
 				End Get
@@ -199,7 +198,7 @@ Namespace List
 				End Set
 			End Property
 
-			Public ReadOnly Property Password(ByVal user As Users.User) As String
+			Public Shadows ReadOnly Property Password(ByVal user As Users.User) As String
 				Get
 					Return GetField(m_Password, user)
 				End Get
@@ -289,6 +288,39 @@ Namespace List
 				End Get
 			End Property
 
+			''' <summary>
+			''' The descriptors of the first four custom fields; a field that does not exist reads
+			''' as an empty string.
+			''' </summary>
+			Public ReadOnly Property Custom1Descriptor(ByVal cache As Security.RecordKeyIVCache) As String
+				Get
+					Return GetCustomFieldDescriptor(0, cache)
+				End Get
+			End Property
+
+			Public ReadOnly Property Custom2Descriptor(ByVal cache As Security.RecordKeyIVCache) As String
+				Get
+					Return GetCustomFieldDescriptor(1, cache)
+				End Get
+			End Property
+
+			Public ReadOnly Property Custom3Descriptor(ByVal cache As Security.RecordKeyIVCache) As String
+				Get
+					Return GetCustomFieldDescriptor(2, cache)
+				End Get
+			End Property
+
+			Public ReadOnly Property Custom4Descriptor(ByVal cache As Security.RecordKeyIVCache) As String
+				Get
+					Return GetCustomFieldDescriptor(3, cache)
+				End Get
+			End Property
+
+			Private Function GetCustomFieldDescriptor(ByVal index As Integer, ByVal cache As Security.RecordKeyIVCache) As String
+				If index >= m_CustomFields.Count Then Return String.Empty
+				Return m_CustomFields.GetCustomFieldSecure(index).Descriptor.UnsecureToString(cache)
+			End Function
+
 			Private Function GetCustomFieldValue(ByVal index As Integer, ByVal cache As Security.RecordKeyIVCache) As String
 				If index >= m_CustomFields.Count Then Return String.Empty
 				Return m_CustomFields.GetCustomFieldSecure(index).Value.UnsecureToString(cache)
@@ -329,8 +361,6 @@ Namespace List
 			''' with everything entered still in it.
 			''' </summary>
 			Public Shared Sub CreatePasswordInteractive(ByVal groupParent As Group, ByVal owner As IWin32Window)
-				Dim resources As New ResourceManager("Zalnezo.Strings", Reflection.Assembly.GetExecutingAssembly())
-
 				' The trial limit counts the passwords of every open file and all users.
 				If Version.Release = Version.ReleaseType.Trial Then
 					Dim count As Integer = 0
@@ -338,7 +368,7 @@ Namespace List
 						count += f.CountRecordsAllUsers(ListItemType.Password)
 					Next
 					If count >= Version.MaxTrialPasswords Then
-						MsgBox(resources.GetString("TrialPasswordLimitReachedMessage").Replace("{0}", Version.MaxTrialPasswords.ToString), MsgBoxStyle.Critical Or MsgBoxStyle.SystemModal, Application.ProductName)
+						MsgBox(Strings.GetString("TrialPasswordLimitReachedMessage").Replace("{0}", Version.MaxTrialPasswords.ToString), MsgBoxStyle.Critical Or MsgBoxStyle.SystemModal, Application.ProductName)
 						Return
 					End If
 				End If
@@ -365,7 +395,7 @@ Namespace List
 						Case DialogResult.OK
 							SyncLock Users.CurrentUser
 								If Not Marshal.Security.CheckKeys(Users.CurrentUser, Nothing, False) Then
-									MsgBox(resources.GetString("EditPasswordAuthenticationRequiredMessage"), MsgBoxStyle.Critical, Application.ProductName)
+									MsgBox(Strings.GetString("EditPasswordAuthenticationRequiredMessage"), MsgBoxStyle.Critical, Application.ProductName)
 									Exit Select
 								End If
 
@@ -404,12 +434,11 @@ Namespace List
 			''' dialog opens again with everything entered still in it.
 			''' </summary>
 			Public Shared Sub EditPasswordInteractive(ByVal password As Password, ByVal owner As IWin32Window, Optional ByVal initialTab As frmPasswordProperties.PropertyTabs = frmPasswordProperties.PropertyTabs.General)
-				Dim resources As New ResourceManager("Zalnezo.Strings", Reflection.Assembly.GetExecutingAssembly())
 				Dim frm As New frmPasswordProperties
 
 				SyncLock Users.CurrentUser
 					If Not Marshal.Security.CheckKeys(Users.CurrentUser, Nothing, False) Then
-						MsgBox(resources.GetString("ViewRecordAuthenticationRequiredMessage"), MsgBoxStyle.Exclamation, Application.ProductName)
+						MsgBox(Strings.GetString("ViewRecordAuthenticationRequiredMessage"), MsgBoxStyle.Exclamation, Application.ProductName)
 						frm.Dispose()
 						Return
 					End If
@@ -506,7 +535,7 @@ Namespace List
 						Case DialogResult.OK
 							SyncLock Users.CurrentUser
 								If Not Marshal.Security.CheckKeys(Users.CurrentUser, Nothing, False) Then
-									MsgBox(resources.GetString("EditPasswordAuthenticationRequiredMessage"), MsgBoxStyle.Critical, Application.ProductName)
+									MsgBox(Strings.GetString("EditPasswordAuthenticationRequiredMessage"), MsgBoxStyle.Critical, Application.ProductName)
 									Exit Select
 								End If
 

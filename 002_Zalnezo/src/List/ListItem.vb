@@ -46,6 +46,26 @@ Namespace List
 		End Property
 
 		''' <summary>
+		''' Where the item sits: the descriptions of the groups above it, from the file's root
+		''' group down to its parent, separated by a backslash. Empty for an item in no group.
+		''' </summary>
+		Public ReadOnly Property Path() As String
+			Get
+				Dim result As String = String.Empty
+				Dim group As Group = m_Parent
+				While group IsNot Nothing
+					If result.Length = 0 Then
+						result = group.Description
+					Else
+						result = group.Description & "" & result
+					End If
+					group = group.Parent
+				End While
+				Return result
+			End Get
+		End Property
+
+		''' <summary>
 		''' The item's own icon. It is only used, and only saved, when ImageIndex is -1.
 		''' </summary>
 		Public Property Image() As Image
