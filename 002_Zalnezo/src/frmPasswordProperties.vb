@@ -230,7 +230,7 @@ Public Class frmPasswordProperties
 
             ' Paths that are not existing files are skipped one by one.
             For Each filePath In arrFilePaths
-                If File.Exists(filePath) Then
+                If System.IO.File.Exists(filePath) Then
                     Me.AddFile(filePath)
                 End If
             Next
@@ -247,7 +247,7 @@ Public Class frmPasswordProperties
             ' A single path that is not an existing file, such as a folder, rejects the whole
             ' drag.
             For Each filePath In arrFilePaths
-                If Not File.Exists(filePath) Then
+                If Not System.IO.File.Exists(filePath) Then
                     blnValid = False
                     Exit For
                 End If

@@ -194,6 +194,7 @@ Namespace BrowserHelper
             Select Case Tag
                 Case "input"
                     If _valueSet Then Return _value
+                    If InputType = "checkbox" OrElse InputType = "radio" Then Return If(GetAttribute("value"), "on")
                     Return If(GetAttribute("value"), String.Empty)
                 Case "textarea"
                     If _valueSet Then Return _value
@@ -265,23 +266,29 @@ Namespace BrowserHelper
             b.Append("<"c).Append(Tag)
             For Each a In attrs
                 b.Append(" "c).Append(a.Key)
-                b.Append("=""").Append(WebUtility.HtmlEncode(a.Value)).Append(""""c)
+                b.Append("=""").Append(Encode(a.Value, True)).Append(""""c)
             Next
             b.Append(">"c)
             If IsVoid Then Return
             If liveValues AndAlso Tag = "textarea" Then
-                b.Append(WebUtility.HtmlEncode(CurrentValue()))
+                b.Append(Encode(CurrentValue(), False))
             Else
                 WriteChildren(b, liveValues)
             End If
             b.Append("</").Append(Tag).Append(">"c)
         End Sub
 
+        ' Escapes what markup needs escaped and leaves every other character as it is.
+        Private Shared Function Encode(s As String, attribute As Boolean) As String
+            s = s.Replace("&", "&amp;").Replace("<", "&lt;").Replace(">", "&gt;")
+            Return If(attribute, s.Replace("""", "&quot;"), s)
+        End Function
+
         Private Sub WriteChildren(b As StringBuilder, liveValues As Boolean)
             For Each n In Children
                 If TypeOf n Is PageText Then
                     Dim t = DirectCast(n, PageText).Text
-                    b.Append(If(IsRawText AndAlso Tag <> "textarea" AndAlso Tag <> "title", t, WebUtility.HtmlEncode(t)))
+                    b.Append(If(IsRawText AndAlso Tag <> "textarea" AndAlso Tag <> "title", t, Encode(t, False)))
                 Else
                     DirectCast(n, PageElement).WriteElement(b, liveValues)
                 End If

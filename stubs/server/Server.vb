@@ -158,7 +158,9 @@ Module Server
             Catch
             End Try
         End Try
-        Console.WriteLine("{0:yyyy-MM-dd HH:mm:ss} {1} {2} {3} {4}", Date.Now, request.RemoteEndPoint.Address, request.HttpMethod, request.Url, status)
+        ' A proxied request names its whole URL; a direct one names the path, after its Host header.
+        Dim url = If(request.RawUrl.StartsWith("/"), "http://" & request.UserHostName & request.RawUrl, request.RawUrl)
+        Console.WriteLine("{0:yyyy-MM-dd HH:mm:ss} {1} {2} {3} {4}", Date.Now, request.RemoteEndPoint.Address, request.HttpMethod, url, status)
         Try
             context.Response.Close()
         Catch
@@ -247,6 +249,12 @@ Module Server
         For Each c In value
             If c = """"c OrElse c = "\"c Then
                 result.Append("\"c).Append(c)
+            ElseIf c = ControlChars.Lf Then
+                result.Append("\n")
+            ElseIf c = ControlChars.Cr Then
+                result.Append("\r")
+            ElseIf c = ControlChars.Tab Then
+                result.Append("\t")
             ElseIf c < " "c Then
                 result.AppendFormat("\u{0:x4}", AscW(c))
             Else
