@@ -136,6 +136,22 @@ Partial Public Class frmMain
         End Get
     End Property
 
+    ''' <summary>
+    ''' A user who keeps the application in the notification area gets a tray icon in place of the
+    ''' minimized window. The icon counts as a loaded context before this window closes, so the
+    ''' close neither asks to save nor ends the application; restoring from the icon opens a new
+    ''' main window.
+    ''' </summary>
+    Private Sub frmMain_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+        If Me.WindowState = FormWindowState.Minimized AndAlso Not Me.InterfaceLocked Then
+            If File.Files.Count > 0 AndAlso Users.CurrentUser IsNot Nothing AndAlso Users.CurrentUser.MinimizeToNotificationArea Then
+                Dim trayIcon As New UI.SystemTrayIcon
+                trayIcon.Show()
+                Me.Close()
+            End If
+        End If
+    End Sub
+
 #End Region
 
 #Region " Interface Locking "
@@ -527,7 +543,7 @@ Partial Public Class frmMain
             ' No user, clear the list
             Me.TreeView.Nodes.Clear()
             Me.ilIcons.Images.Clear()
-            Me.DisplayDetail(DisplayMode.NoUser, Nothing)
+            Me.DisplayDetail(DisplayMode.StartPage, Nothing)
             UpdateUIElements()
             Me.TreeView.TreeViewNodeSorter = Nothing
             Me.TreeView.Sorted = False
@@ -543,7 +559,7 @@ Partial Public Class frmMain
                 ' Index 0 is always the blank image. File icons are appended after it, and 0 is
                 ' the fallback when an icon cannot be loaded.
                 Me.ilIcons.Images.Add(My.Resources.blank_16_16_16M)
-                Me.DisplayDetail(DisplayMode.None, Nothing)
+                Me.DisplayDetail(DisplayMode.Empty, Nothing)
                 UpdateUIElements()
 
                 ' Apply the user's sort order

@@ -358,6 +358,153 @@ ShowIdentity:
     End Sub
 
     ''' <summary>
+    ''' Shows the detail pane again for the selected node, the same way a new selection does. With
+    ''' no selection the pane is left as it is, so the start page stays in place.
+    ''' </summary>
+    Private Sub RefreshDetailsPane()
+        If TreeView.SelectedNode IsNot Nothing Then
+            TreeView_AfterSelect(TreeView, New TreeViewEventArgs(TreeView.SelectedNode))
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Brings the menus, the tool bar, the status bar and the title in line with the open file,
+    ''' the current user and the selected node. File commands name the current file through the
+    ''' {0} of their texts.
+    ''' </summary>
+    Private Sub UpdateUIElements()
+        Dim resources As New ResourceManager("Zalnezo.frmMain.Strings", GetType(frmMain).Assembly)
+        Dim vaultFile As File.VaultFile = File.CurrentFile
+        Dim fileOpen As Boolean = (vaultFile IsNot Nothing AndAlso Users.CurrentUser IsNot Nothing)
+        Dim fileName As String = String.Empty
+        Dim selectedItem As Object = Nothing
+
+        If vaultFile IsNot Nothing Then fileName = vaultFile.Name
+        If TreeView.SelectedNode IsNot Nothing Then selectedItem = TreeView.SelectedNode.Tag
+
+        ' Window title
+        If vaultFile Is Nothing Then
+            Me.Text = resources.GetString("TitleNormal")
+        ElseIf vaultFile.IsReadOnly Then
+            Me.Text = resources.GetString("TitleFileNameReadOnlyTemplate").Replace("{0}", fileName).Replace("{1}", resources.GetString("TitleNormal"))
+        Else
+            Me.Text = resources.GetString("TitleFileNameTemplate").Replace("{0}", fileName).Replace("{1}", resources.GetString("TitleNormal"))
+        End If
+
+        ' File commands
+        itmCloseVaultFile.Text = resources.GetString("CloseVaultFileMenuItemDefaultText").Replace("{0}", fileName)
+        itmCloseVaultFile.Enabled = fileOpen
+        itmSaveVaultFile.Text = resources.GetString("SaveVaultFileMenuItemDefaultText").Replace("{0}", fileName)
+        itmSaveVaultFile.Enabled = fileOpen
+        itmSaveVaultFileAs.Text = resources.GetString("SaveVaultFileAsMenuItemDefaultText").Replace("{0}", fileName)
+        itmSaveVaultFileAs.Enabled = fileOpen
+        btnSaveVaultFile.ToolTipText = resources.GetString("SaveVaultFileButtonDefaultText").Replace("{0}", fileName)
+        btnSaveVaultFile.Enabled = fileOpen
+        itmSyncVaultFile.Text = resources.GetString("SyncVaultFileMenuItemDefaultText").Replace("{0}", fileName)
+        itmSyncVaultFile.Enabled = fileOpen
+        itmBackUpVaultFile.Text = resources.GetString("BackUpVaultFileMenuItemDefaultText").Replace("{0}", fileName)
+        itmBackUpVaultFile.Enabled = fileOpen
+        itmViewBackups.Text = resources.GetString("ViewBackupsMenuItemDefaultText").Replace("{0}", fileName)
+        itmViewBackups.Enabled = fileOpen
+        itmPrint.Enabled = fileOpen
+
+        ' Commands that need an open file
+        itmAddPassword.Enabled = fileOpen
+        itmAddIdentity.Enabled = fileOpen
+        itmAddGroup.Enabled = fileOpen
+        btnAddPassword.Enabled = fileOpen
+        btnAddIdentity.Enabled = fileOpen
+        btnAddGroup.Enabled = fileOpen
+        itmBulkOperations.Enabled = fileOpen
+        itmFindParent.Enabled = fileOpen
+        InstantSearchBox.Enabled = fileOpen
+        itmShowExpiredPasswords.Enabled = fileOpen
+        itmSort.Enabled = fileOpen
+        itmManageUsers.Enabled = fileOpen
+        btnFileModifiedExternal.Visible = (vaultFile IsNot Nothing AndAlso vaultFile.ModifiedExternal)
+
+        ' Commands that need a user
+        itmMaskSensitiveFields.Enabled = (Users.CurrentUser IsNot Nothing)
+        If Users.CurrentUser IsNot Nothing Then itmMaskSensitiveFields.Checked = Users.CurrentUser.MaskSensitiveFields
+        itmChangePasswordCode.Enabled = (Users.CurrentUser IsNot Nothing)
+        itmWipeKeyIV.Enabled = (Users.CurrentUser IsNot Nothing AndAlso Not Marshal.Security.IsApplicationLocked)
+
+        ' The item menus follow the type of the selected node
+        headGroup.Visible = TypeOf selectedItem Is List.ListItem.Group
+        headGroup.Enabled = headGroup.Visible
+        headPassword.Visible = TypeOf selectedItem Is List.ListItem.Password
+        headPassword.Enabled = headPassword.Visible
+        headIdentity.Visible = TypeOf selectedItem Is List.ListItem.Identity
+        headIdentity.Enabled = headIdentity.Visible
+        btnProperties.Enabled = (TypeOf selectedItem Is List.ListItem.Group OrElse TypeOf selectedItem Is List.ListItem.Record)
+        btnAutoCompleteRecord.Enabled = TypeOf selectedItem Is List.ListItem.Record
+
+        ' AutoComplete texts show the mode of the selected password; an identity is always filled
+        ' in as a form.
+        itmAutoCompletePassword.Text = resources.GetString("AutoCompleteRecordMenuItemDefaultText")
+        btnAutoCompleteRecord.Text = resources.GetString("AutoCompleteRecordButtonDefaultText")
+        If TypeOf selectedItem Is List.ListItem.Password Then
+            Select Case DirectCast(selectedItem, List.ListItem.Password).AutoCompleteMode
+                Case AutoComplete.AutoCompleteMode.Smart
+                    itmAutoCompletePassword.Text = resources.GetString("AutoCompleteSmartTemplate").Replace("{0}", itmAutoCompletePassword.Text)
+                    btnAutoCompleteRecord.ToolTipText = resources.GetString("AutoCompleteRecordButtonToolTipTemplate").Replace("{0}", resources.GetString("AutoCompleteRecordFormFillerModeText"))
+                Case AutoComplete.AutoCompleteMode.Simple
+                    itmAutoCompletePassword.Text = resources.GetString("AutoCompleteSimpleTemplate").Replace("{0}", itmAutoCompletePassword.Text)
+                    btnAutoCompleteRecord.ToolTipText = resources.GetString("AutoCompleteRecordButtonToolTipTemplate").Replace("{0}", resources.GetString("AutoCompleteRecordKeystrokeModeText"))
+            End Select
+        Else
+            btnAutoCompleteRecord.ToolTipText = resources.GetString("AutoCompleteRecordButtonToolTipTemplate").Replace("{0}", resources.GetString("AutoCompleteRecordFormFillerModeText"))
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Tool strips keep their own font, so each one gets the window font as well as the form.
+    ''' </summary>
+    Private Sub UpdateUIFonts()
+        Me.Font = UI.Fonts.WindowFont
+        Me.MainMenu.Font = UI.Fonts.WindowFont
+        Me.ToolStrip.Font = UI.Fonts.WindowFont
+        Me.StatusBar.Font = UI.Fonts.WindowFont
+        Me.UpdateContextMenu.Font = UI.Fonts.WindowFont
+        Me.DragContextMenu.Font = UI.Fonts.WindowFont
+    End Sub
+
+    ''' <summary>
+    ''' Also handles UI.Theming.ThemeChanged. The tool strips take their colors from the shared
+    ''' renderer and only need repainting.
+    ''' </summary>
+    Private Sub UpdateUIColors()
+        Me.pnlDetail.BackColor = UI.Theming.Colors.DetailPaneBackColor1
+        Me.pnlDetail.BackColor2 = UI.Theming.Colors.DetailPaneBackColor2
+        Me.TreeView.BackColor = UI.Theming.Colors.Window
+        Me.TreeView.ForeColor = UI.Theming.Colors.WindowText
+        Me.SplitContainer.BackColor = UI.Theming.Colors.Window
+        Me.ShadowPanel.BackColor = UI.Theming.Colors.Window
+        Me.InstantSearchBox.InstantSearchBox.RefreshColors()
+        Me.MainMenu.Invalidate()
+        Me.ToolStrip.Invalidate()
+        Me.StatusBar.Invalidate()
+    End Sub
+
+    ''' <summary>
+    ''' The default window font and the theme colors follow the system settings, so both are
+    ''' applied again when the user changes them.
+    ''' </summary>
+    Private Sub UserPreferenceChanged(ByVal sender As Object, ByVal e As UserPreferenceChangedEventArgs)
+        UpdateUIFonts()
+        UpdateUIColors()
+    End Sub
+
+    ''' <summary>
+    ''' Raised after the options dialog closed with OK. A theme change arrives through
+    ''' ThemeChanged on its own.
+    ''' </summary>
+    Private Sub OptionsChanged()
+        UpdateUIFonts()
+        UpdateUIElements()
+    End Sub
+
+    ''' <summary>
     ''' DoEvents lets the label repaint during long work on the UI thread. It also processes pending
     ''' input, so other handlers on this form may run before the caller continues.
     ''' </summary>

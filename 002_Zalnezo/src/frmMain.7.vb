@@ -230,7 +230,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub itmStatusBarSecurityOptions_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles itmStatusBarSecurityOptions.Click
-        Options(frmOptions.OptionsTabs.Security)
+        Options.ShowOptionsDialog(frmOptions.OptionsTabs.Security)
     End Sub
 
     Private Sub OpenMfuFile(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -441,7 +441,7 @@ Partial Public Class frmMain
         If Not TreeView.SelectedNode Is Nothing Then TreeView.SelectedNode.EnsureVisible()
 
         If TreeView.Nodes.Count = 0 Then
-            DisplayDetail(DisplayMode.None, Nothing)
+            DisplayDetail(DisplayMode.Empty, Nothing)
             TreeView.DisplayMessage = Strings.GetString("Zalnezo.frmMain.Strings", GetType(frmMain).Assembly, "SearchResultsEmptyMessage")
         End If
     End Sub

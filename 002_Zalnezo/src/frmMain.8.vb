@@ -164,9 +164,175 @@ Partial Public Class frmMain
             My.Resources.save_16_16_16M)
     End Sub
 
+    ''' <summary>
+    ''' Opening a file locks the window and shows the progress bar until FileOpened or
+    ''' FileOpenCancelled arrives; one of the two always follows.
+    ''' </summary>
+    Private Sub VaultFileOpening(ByVal path As String)
+        If Me.InvokeRequired Then
+            Me.Invoke(New VaultFileOpeningCallback(AddressOf VaultFileOpening), New Object() {path})
+        Else
+            ShowOperationProgress()
+            SetOperationProgressIndeterminate()
+            BeginSetStatus(Strings.GetString("Zalnezo.frmMain.Strings", GetType(frmMain).Assembly, "OpenVaultFileStatus").Replace("{0}", IO.Path.GetFileName(path)))
+        End If
+    End Sub
+
+    Private Sub VaultFileOpenProgress(ByVal percentage As Double)
+        If Me.InvokeRequired Then
+            Me.Invoke(New VaultFileOpenProgressCallback(AddressOf VaultFileOpenProgress), New Object() {percentage})
+        Else
+            SetOperationProgress(percentage)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The opened file has replaced every file open before it, so the whole list is rebuilt.
+    ''' </summary>
+    Private Sub VaultFileOpened()
+        If Me.InvokeRequired Then
+            Me.Invoke(New VaultFileOpenedCallback(AddressOf VaultFileOpened))
+        Else
+            HideOperationProgress()
+            EndSetStatus()
+            RefreshList(Users.CurrentUser, False, True)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' A cancelled or failed open leaves the files that were open before it untouched.
+    ''' </summary>
+    Private Sub VaultFileOpenCancelled()
+        If Me.InvokeRequired Then
+            Me.Invoke(New VaultFileOpenCancelledCallback(AddressOf VaultFileOpenCancelled))
+        Else
+            HideOperationProgress()
+            EndSetStatus()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' A save clears the file's external-change flag, so the warning in the status bar and in the
+    ''' file's detail pane goes away.
+    ''' </summary>
+    Private Sub VaultFileSavedHandler(ByVal sender As Object, ByVal e As File.FileSavedEventArgs)
+        If Me.InvokeRequired Then
+            Me.Invoke(New VaultFileSavedHandlerCallback(AddressOf VaultFileSavedHandler), New Object() {sender, e})
+        Else
+            UpdateUIElements()
+            If TreeView.SelectedNode IsNot Nothing AndAlso TypeOf TreeView.SelectedNode.Tag Is File.VaultFile Then RefreshDetailsPane()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Raised by the file's watcher thread when another program writes the file. The status bar
+    ''' button and the file's detail pane offer to reload it.
+    ''' </summary>
+    Private Sub VaultFileModifiedExternal(ByVal sender As Object, ByVal e As File.FileModifiedEventArgs)
+        If Me.InvokeRequired Then
+            Me.Invoke(New VaultFileModifiedExternalCallback(AddressOf VaultFileModifiedExternal), New Object() {sender, e})
+        Else
+            UpdateUIElements()
+            If TreeView.SelectedNode IsNot Nothing AndAlso TypeOf TreeView.SelectedNode.Tag Is File.VaultFile Then RefreshDetailsPane()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Raised when the keys are wiped, also from the wipe timer's thread. A password or identity
+    ''' on show is replaced by the locked pane.
+    ''' </summary>
+    Private Sub ApplicationLocked()
+        If Me.InvokeRequired Then
+            Me.Invoke(New ApplicationLockedCallback(AddressOf ApplicationLocked))
+        Else
+            btnApplicationLockStatus.Text = Strings.GetString("Zalnezo.frmMain.Strings", GetType(frmMain).Assembly, "LockStatusLockedButtonText")
+            btnApplicationLockStatus.ToolTipText = Strings.GetString("Zalnezo.frmMain.Strings", GetType(frmMain).Assembly, "LockStatusLockedTooltip")
+            btnApplicationLockStatus.Image = My.Resources.lock_closed_small_16_16_16M
+            itmWipeKeyIV.Enabled = False
+
+            Dim recordShown As Boolean = False
+            For Each ctl As Control In pnlDetail.Controls
+                If TypeOf ctl Is pnlPasswordDetail OrElse TypeOf ctl Is pnlIdentityDetail Then recordShown = True
+            Next
+            If recordShown Then RefreshDetailsPane()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Raised when the keys are back. Only the locked pane is rebuilt: while a record is being
+    ''' shown the pane is empty, and the record appears on its own.
+    ''' </summary>
+    Private Sub ApplicationUnlocked()
+        If Me.InvokeRequired Then
+            Me.Invoke(New ApplicationUnlockedCallback(AddressOf ApplicationUnlocked))
+        Else
+            btnApplicationLockStatus.Text = Strings.GetString("Zalnezo.frmMain.Strings", GetType(frmMain).Assembly, "LockStatusUnlockedButtonText")
+            btnApplicationLockStatus.ToolTipText = Strings.GetString("Zalnezo.frmMain.Strings", GetType(frmMain).Assembly, "LockStatusUnlockedTooltip")
+            btnApplicationLockStatus.Image = My.Resources.lock_open_small_16_16_16M
+            itmWipeKeyIV.Enabled = (Users.CurrentUser IsNot Nothing)
+
+            Dim lockedPaneShown As Boolean = False
+            For Each ctl As Control In pnlDetail.Controls
+                If TypeOf ctl Is pnlApplicationLocked Then lockedPaneShown = True
+            Next
+            If lockedPaneShown Then RefreshDetailsPane()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Raised when a user is logged on. The user has just been let in, so the button starts out
+    ''' unlocked; the constructor follows with ApplicationLocked for a user without keys.
+    ''' </summary>
+    Private Sub LockStatusEnabled()
+        btnApplicationLockStatus.Visible = True
+        btnApplicationLockStatus.Enabled = Not Me.InterfaceLocked
+        btnApplicationLockStatus.Text = Strings.GetString("Zalnezo.frmMain.Strings", GetType(frmMain).Assembly, "LockStatusUnlockedButtonText")
+        btnApplicationLockStatus.ToolTipText = Strings.GetString("Zalnezo.frmMain.Strings", GetType(frmMain).Assembly, "LockStatusUnlockedTooltip")
+        btnApplicationLockStatus.Image = My.Resources.lock_open_small_16_16_16M
+        itmWipeKeyIV.Enabled = True
+    End Sub
+
+    ''' <summary>
+    ''' Raised when the user is logged off; with nobody logged on there is nothing to lock.
+    ''' </summary>
+    Private Sub LockStatusDisabled()
+        btnApplicationLockStatus.Visible = False
+        btnApplicationLockStatus.Enabled = False
+        itmWipeKeyIV.Enabled = False
+    End Sub
+
+    ''' <summary>
+    ''' Raised by the background update check on a thread-pool thread when an update was found and
+    ''' is not downloaded on its own.
+    ''' </summary>
+    Private Sub UpdateAvailableBackground()
+        If Me.InvokeRequired Then
+            Me.Invoke(New UpdateAvailableBackgroundCallback(AddressOf UpdateAvailableBackground))
+        Else
+            InformationBar.Text = Strings.GetString("Zalnezo.frmMain.Strings", GetType(frmMain).Assembly, "UpdateAvailableMessage")
+            itmCheckUpdates.Text = Strings.GetString("Zalnezo.frmMain.Strings", GetType(frmMain).Assembly, "MenuDownloadUpdate")
+            InformationBar.Show()
+            InformationBar.Flash()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Raised once a downloaded update has been verified; it is installed by restarting.
+    ''' </summary>
+    Private Sub VerifyUpdateComplete()
+        If Me.InvokeRequired Then
+            Me.Invoke(New VerifyUpdateCompleteCallback(AddressOf VerifyUpdateComplete))
+        Else
+            InformationBar.Text = Strings.GetString("Zalnezo.frmMain.Strings", GetType(frmMain).Assembly, "UpdateRestartRequiredMessage")
+            itmCheckUpdates.Text = Strings.GetString("Zalnezo.frmMain.Strings", GetType(frmMain).Assembly, "MenuRestart")
+            InformationBar.Show()
+            InformationBar.Flash()
+        End If
+    End Sub
+
     Private Sub InformationBar_LocationChanged( _
         ByVal sender As Object, _
-        ByVal e As System.EventArgs)
+        ByVal e As System.EventArgs) Handles InformationBar.LocationChanged
 
     End Sub
 

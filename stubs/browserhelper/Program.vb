@@ -91,18 +91,30 @@ Namespace BrowserHelper
                 Return 2
             End Try
 
-            Dim doc = PageDocument.Parse(File.ReadAllText(_settings.Page, Encoding.UTF8))
+            Dim doc As PageDocument
+            Try
+                doc = PageDocument.Parse(File.ReadAllText(_settings.Page, Encoding.UTF8))
+            Catch ex As IOException
+                Console.Error.WriteLine("browserhelper: cannot read the page: " & ex.Message)
+                Return 2
+            End Try
             doc.Url = _settings.Url
             _engine = New ScriptEngine(doc, _settings.Dialog)
             Log("serving " & Path.GetFileName(_settings.Page) & " as " & doc.Url & " (" & _settings.Browser & ")")
 
             Dim sessions As Integer
-            If _settings.Browser = "firefox" Then
-                sessions = RunFirefox()
-            Else
-                sessions = RunChrome()
-            End If
+            Try
+                If _settings.Browser = "firefox" Then
+                    sessions = RunFirefox()
+                Else
+                    sessions = RunChrome()
+                End If
+            Catch ex As SocketException
+                Log(ex.Message)
+                Return 2
+            End Try
             Console.Out.Flush()
+            ' 0 once the vault has had the page at least once, 1 otherwise.
             Return If(sessions > 0, 0, 1)
         End Function
 

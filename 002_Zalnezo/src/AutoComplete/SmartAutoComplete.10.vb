@@ -561,7 +561,7 @@ Namespace AutoComplete
 
             Private m_Elements As List(Of FirefoxHTMLElement)
 
-            Default Public Overloads ReadOnly Property Item(ByVal index As Integer) As IHTMLElement
+            Default Public Overloads ReadOnly Property Item(ByVal index As Integer) As IHTMLElement Implements IHTMLElementCollection.Item
                 Get
                     Try
                         ' m_Elements is built once, from the string of master indices given to the

@@ -765,7 +765,7 @@ Partial Public Class SmartAutoComplete
     Private Class InternetExplorerHTMLElementCollection
         Implements IHTMLElementCollection
         Private m_Elements As mshtml.IHTMLElementCollection
-        Default Public ReadOnly Property Item(index As Int32) As IHTMLElement
+        Default Public ReadOnly Property Item(index As Int32) As IHTMLElement Implements IHTMLElementCollection.Item
             Get
                 Return New InternetExplorerHTMLElement(CType(m_Elements.item(index), mshtml.IHTMLElement))
             End Get

@@ -197,6 +197,7 @@ Partial Public Class SmartAutoComplete
     Private Interface IHTMLElementCollection
         Inherits IEnumerable
 
+        Default ReadOnly Property Item(ByVal index As Integer) As IHTMLElement
         ReadOnly Property Length() As Integer
         ReadOnly Property Tags(ByVal tagName As String) As IHTMLElementCollection
         Function Contains(ByVal element As IHTMLElement) As Boolean

@@ -514,7 +514,7 @@ Partial Public Class SmartAutoComplete
             End Get
         End Property
 
-        Default Public ReadOnly Property Item(ByVal index As Integer) As IHTMLElement
+        Default Public ReadOnly Property Item(ByVal index As Integer) As IHTMLElement Implements IHTMLElementCollection.Item
             Get
                 Try
                     ' Out-of-range access is rethrown with the parameter name "index". Any other
