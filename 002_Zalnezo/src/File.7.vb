@@ -533,6 +533,35 @@ Partial Public Class File
                 End Try
             End Function
 
+            ''' <summary>
+            ''' Reads a group's children as the root group's fields above are read: the child count, then
+            ''' for each child its Int32 kind (0 group, 1 password, 2 identity). A group keeps its icon as the
+            ''' root does (negative for a built-in icon, else an index into Parameters.Icons); records have
+            ''' the per-user layout that the version 5 reader shares.
+            ''' </summary>
+            Private Sub ImportVaultFileIterateChildren(ByVal file As File.VaultFile, ByVal group As List.ListItem.Group, ByVal br As BinaryReader)
+                Dim hotKeys As New Generic.List(Of UI.HotKeys.HotKey)
+                For i As Integer = 1 To br.ReadInt32
+                    Select Case br.ReadInt32
+                        Case 0
+                            Dim childGroup As New List.ListItem.Group(file)
+                            childGroup.Description = br.ReadString
+                            Dim iicg As Integer = br.ReadInt32
+                            If iicg < 0 Then childGroup.ImageIndex = -iicg - 7 Else childGroup.ImageIndex = -1 : childGroup.Image = Parameters.Icons.Images(iicg)
+                            childGroup.Expanded = br.ReadBoolean
+                            group.Items.Add(childGroup)
+                            ImportVaultFileIterateChildren(file, childGroup, br)
+                        Case 1
+                            group.Items.Add(Marshal.Serialization.DeserializePassword(br, file, Nothing, file.Users, hotKeys))
+                        Case 2
+                            group.Items.Add(Marshal.Serialization.DeserializeIdentity(br, file, Nothing, file.Users, hotKeys))
+                    End Select
+                Next
+                For Each hotKey As UI.HotKeys.HotKey In hotKeys
+                    AutoComplete.HotKey.HotKeys.Add(hotKey)
+                Next
+            End Sub
+
             Public ReadOnly Property Path() As String Implements ImportOperations.IImportableVaultFile.Path
                 Get
                     Return m_Path

@@ -30,6 +30,19 @@ Partial Public Class frmMain
     End Sub
     
     ''' <summary>
+    ''' Asks for confirmation first. The prompt defaults to No, so pressing Enter keeps the record.
+    ''' </summary>
+    Private Sub DeleteRecordInteractive(ByVal record As Zalnezo.List.ListItem.Record)
+        Dim delStrings As New Resources.ResourceManager("Zalnezo.frmMain.Strings", GetType(frmMain).Assembly)
+        
+        ' Delete the record if the user verifies
+        If MsgBox(delStrings.GetString("DeleteRecordConfirmationPrompt").Replace("{0}", record.DescriptionCached(Users.CurrentUser)), MsgBoxStyle.Question Or MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2, Application.ProductName) = MsgBoxResult.Yes Then
+            DeleteRecord(record)
+            RefreshListRetainSelection(Users.CurrentUser, False, True)
+        End If
+    End Sub
+    
+    ''' <summary>
     ''' Asks for confirmation first. The prompt defaults to No, so pressing Enter keeps the group.
     ''' </summary>
     Private Sub DeleteGroupInteractive(ByVal group As Zalnezo.List.ListItem.Group)

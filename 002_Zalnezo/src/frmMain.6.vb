@@ -464,6 +464,22 @@ Partial Public Class frmMain
 
     End Sub
 
+    Private Sub TreeView1_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles TreeView.MouseDown
+
+        ' remember the node under the mouse; a drag starts once the mouse leaves the drag
+        ' detection rectangle centred on this point
+        If (e.Button And MouseButtons.Left) = MouseButtons.Left OrElse (e.Button And MouseButtons.Right) = MouseButtons.Right Then
+            DragNode = DirectCast(sender, TreeView).GetNodeAt(e.X, e.Y)
+            If DragNode IsNot Nothing Then
+                Dim dragSize As Size = SystemInformation.DragSize
+                DragRectangle = New Rectangle(New Point(e.X - dragSize.Width \ 2, e.Y - dragSize.Height \ 2), dragSize)
+            Else
+                DragRectangle = Rectangle.Empty
+            End If
+        End If
+
+    End Sub
+
     Private Sub TreeView1_MouseMove(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles TreeView.MouseMove
 
         ' allow dragging with the left or right mouse button

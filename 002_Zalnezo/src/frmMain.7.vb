@@ -49,6 +49,92 @@ Partial Public Class frmMain
         End If
     End Sub
 
+    ''' <summary>
+    ''' Opens the properties of the selected group, password or identity through its menu command.
+    ''' </summary>
+    Private Sub btnProperties_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnProperties.Click
+        Dim node As TreeNode = TreeView.SelectedNode
+        If Not node Is Nothing AndAlso Not node.Tag Is Nothing Then
+            If TypeOf node.Tag Is List.ListItem.Group Then
+                itmGroupProperties_Click(sender, e)
+            ElseIf TypeOf node.Tag Is List.ListItem.Password Then
+                itmPasswordProperties_Click(sender, e)
+            ElseIf TypeOf node.Tag Is List.ListItem.Identity Then
+                itmIdentityProperties_Click(sender, e)
+            End If
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Fills the selected password or identity into another window. The main window is in front
+    ''' when this runs, so a smart fill switches to the next window first if the user allows it;
+    ''' the delay gives the user time to reach the target field.
+    ''' </summary>
+    Private Sub itmAutoCompleteRecord_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAutoCompleteRecord.Click, itmAutoCompletePassword.Click, itmAutoCompleteIdentity.Click
+        Dim node As TreeNode = TreeView.SelectedNode
+        If node Is Nothing OrElse Users.CurrentUser Is Nothing Then Exit Sub
+        If Not TypeOf node.Tag Is List.ListItem.Record Then Exit Sub
+
+        Dim activeWindow As IntPtr = Win32.GetForegroundWindow()
+
+        SyncLock Users.CurrentUser
+            If Not Marshal.Security.CheckKeys(Users.CurrentUser, Nothing, Users.CurrentUser.RequireAuthenticationAutoComplete) Then Exit Sub
+
+            SetStatus(Strings.GetString("Zalnezo.frmMain.Strings", GetType(frmMain).Assembly, "AutoCompleteRecordStatus"))
+            If TypeOf node.Tag Is List.ListItem.Password Then
+                Dim password As List.ListItem.Password = CType(node.Tag, List.ListItem.Password)
+                If password.AutoCompleteMode = AutoComplete.AutoCompleteMode.Smart AndAlso Users.CurrentUser.AutoCompleteSwitchWindows AndAlso Win32.IsApplicationWindow(activeWindow) Then
+                    Win32.SwitchToNextWindow(activeWindow)
+                End If
+
+                Select Case password.AutoCompleteMode
+                    Case AutoComplete.AutoCompleteMode.Simple
+                        ' The delays are stored in seconds.
+                        Threading.Thread.Sleep(Users.CurrentUser.AutoCompleteSimpleMenuDelay * 1000)
+                        AutoComplete.SimpleAutoComplete.AutoCompletePassword(Users.CurrentUser, password)
+                    Case AutoComplete.AutoCompleteMode.Smart
+                        Threading.Thread.Sleep(Users.CurrentUser.AutoCompleteSmartMenuDelay * 1000)
+                        AutoComplete.SmartAutoComplete.AutoCompleteRecord(Users.CurrentUser, password, False, Win32.GetForegroundWindow(), False)
+                End Select
+            ElseIf TypeOf node.Tag Is List.ListItem.Identity Then
+                If Users.CurrentUser.AutoCompleteSwitchWindows AndAlso Win32.IsApplicationWindow(activeWindow) Then
+                    Win32.SwitchToNextWindow(activeWindow)
+                End If
+
+                Threading.Thread.Sleep(Users.CurrentUser.AutoCompleteSmartMenuDelay * 1000)
+                AutoComplete.SmartAutoComplete.AutoCompleteRecord(Users.CurrentUser, CType(node.Tag, List.ListItem.Identity), False, Win32.GetForegroundWindow(), False)
+            End If
+        End SyncLock
+    End Sub
+
+    ''' <summary>
+    ''' Opens the first URL of the selected password in the browser. The keys are checked first,
+    ''' since the URL is stored encrypted.
+    ''' </summary>
+    Private Sub itmLaunchUrl_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles itmLaunchUrl.Click
+        Dim node As TreeNode = TreeView.SelectedNode
+        If node Is Nothing OrElse Users.CurrentUser Is Nothing Then Exit Sub
+        If Not TypeOf node.Tag Is List.ListItem.Password Then Exit Sub
+
+        SyncLock Users.CurrentUser
+            If Not Marshal.Security.CheckKeys(Users.CurrentUser, Nothing, False) Then Exit Sub
+
+            Dim url As String = CType(node.Tag, List.ListItem.Password).Url(Users.CurrentUser)
+            If String.IsNullOrEmpty(url) Then
+                Dim sm As New Resources.ResourceManager("Zalnezo.Strings", System.Reflection.Assembly.GetExecutingAssembly)
+                MsgBox(sm.GetString("LaunchUrlNullUrlMessage"), MsgBoxStyle.Exclamation, Application.ProductName)
+                Exit Sub
+            End If
+
+            Try
+                System.Diagnostics.Process.Start(url)
+            Catch ex As Exception
+                Dim sm As New Resources.ResourceManager("Zalnezo.Strings", System.Reflection.Assembly.GetExecutingAssembly)
+                MsgBox(sm.GetString("LaunchUrlErrorMessage").Replace("{0}", ex.Message), MsgBoxStyle.Critical, Application.ProductName)
+            End Try
+        End SyncLock
+    End Sub
+
 #End Region
 
 #Region "Methods"
@@ -233,9 +319,119 @@ Partial Public Class frmMain
         Options.ShowOptionsDialog(frmOptions.OptionsTabs.Security)
     End Sub
 
+    Private Sub itmOptions_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles itmOptions.Click
+        Me.Cursor = Cursors.AppStarting
+        Options.ShowOptionsDialog(frmOptions.OptionsTabs.General)
+        Me.Cursor = Cursors.Default
+    End Sub
+
+    Private Sub itmWipeKeyIV_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles itmWipeKeyIV.Click
+        ' Wiping the keys raises ApplicationLocked, which updates the window.
+        If Not Users.CurrentUser Is Nothing Then Marshal.Security.WipeKeyIV(Users.CurrentUser)
+    End Sub
+
+    ''' <summary>
+    ''' The default item of the status bar's lock button, so a click on the button locks an
+    ''' unlocked application and asks for the password to unlock a locked one.
+    ''' </summary>
+    Private Sub itmStatusBarLockApplication_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles itmStatusBarLockApplication.Click
+        If Users.CurrentUser Is Nothing Then Return
+
+        If Marshal.Security.IsApplicationLocked Then
+            ' A successful check raises ApplicationUnlocked.
+            SyncLock Users.CurrentUser
+                Marshal.Security.CheckKeys(Users.CurrentUser, Nothing, False)
+            End SyncLock
+        Else
+            Marshal.Security.WipeKeyIV(Users.CurrentUser)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Changes the current user's name, password and security code. The present password is asked
+    ''' for first and filled into the dialog together with the name and code. The open files are
+    ''' marked modified, because saving writes the current user into each of them.
+    ''' </summary>
+    Private Sub itmChangePasswordCode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles itmChangePasswordCode.Click
+        If Users.CurrentUser Is Nothing Then Return
+
+        Me.Cursor = Cursors.AppStarting
+
+        SyncLock Users.CurrentUser
+            Dim password As String = String.Empty
+            Dim code As String = String.Empty
+            If Marshal.Security.CheckKeysForPasswordChange(Users.CurrentUser, password, code) Then
+                Dim form As New frmNewUser(frmNewUser.ModeType.Normal, False)
+                With form
+                    .NewUserControl.Username = Users.CurrentUser.Name
+                    .NewUserControl.Password = password
+                    .NewUserControl.SecurityCode = code
+
+                    If .ShowDialog() = Windows.Forms.DialogResult.OK Then
+                        Users.CurrentUser.ChangePasswordCode(.NewUserControl.Password, .NewUserControl.SecurityCode)
+                        If String.Compare(.NewUserControl.Username, Users.CurrentUser.Name, StringComparison.Ordinal) <> 0 Then
+                            Users.CurrentUser.Name = .NewUserControl.Username
+                            Users.CurrentUser.NameLastModified = Date.Now.ToFileTime
+                        End If
+
+                        For Each vaultFile As File.VaultFile In File.Files
+                            vaultFile.Modified = True
+                        Next
+                    End If
+
+                    .Dispose()
+                End With
+            End If
+        End SyncLock
+
+        Me.Cursor = Cursors.Default
+    End Sub
+
+    ''' <summary>
+    ''' Lists the users of the open files; new and imported users go into the current file.
+    ''' </summary>
+    Private Sub itmManageUsers_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles itmManageUsers.Click
+        If File.CurrentFile Is Nothing Then Return
+
+        Me.Cursor = Cursors.AppStarting
+
+        Dim form As New frmSelectUser
+        form.DefaultFile = File.CurrentFile
+        form.ShowDialog()
+        form.Dispose()
+
+        Me.Cursor = Cursors.Default
+    End Sub
+
     Private Sub OpenMfuFile(ByVal sender As System.Object, ByVal e As System.EventArgs)
         ' A recent-file menu item's Tag holds the vault file path as a string.
         OpenVaultFile(CStr(CType(sender, ToolStripMenuItem).Tag))
+    End Sub
+
+    ''' <summary>
+    ''' Lists the recent files, as the start page orders them, under Recent Files. The placeholder
+    ''' stays the only entry when there are none.
+    ''' </summary>
+    Private Sub headFile_DropDownOpening(ByVal sender As Object, ByVal e As System.EventArgs) Handles headFile.DropDownOpening
+        For Each mfuFile As File.MfuFiles.MfuFile In File.MfuFiles.GetMfuFiles()
+            Dim item As New ToolStripMenuItemEx(mfuFile.Path.Replace("&", "&&"), Nothing, AddressOf OpenMfuFile, String.Empty, mfuFile.Path)
+            itmOpenMfuFile.DropDownItems.Add(item)
+        Next
+        itmMfuFilePlaceholder.Visible = (itmOpenMfuFile.DropDownItems.Count = 1)
+    End Sub
+
+    ''' <summary>
+    ''' The recent-file items are built again on every opening, so they are removed when the menu
+    ''' closes. The placeholder stays.
+    ''' </summary>
+    Private Sub headFile_DropDownClosed(ByVal sender As Object, ByVal e As System.EventArgs) Handles headFile.DropDownClosed
+        For i As Integer = itmOpenMfuFile.DropDownItems.Count - 1 To 0 Step -1
+            Dim item As ToolStripItem = itmOpenMfuFile.DropDownItems(i)
+            If Not item Is itmMfuFilePlaceholder Then
+                itmOpenMfuFile.DropDownItems.Remove(item)
+                item.Dispose()
+            End If
+        Next
     End Sub
 
     Private Sub DragContextMenu_Closed(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripDropDownClosedEventArgs) Handles DragContextMenu.Closed
@@ -279,6 +475,43 @@ Partial Public Class frmMain
             Throw New Exception("An exception was thrown by the user.")
         End If
     End Sub
+
+    Private Sub itmShowExpiredPasswords_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles itmShowExpiredPasswords.Click
+        ' The shared expired-passwords window refreshes its list before it is shown.
+        UI.ExpiredPasswordsNotification.ShowWindow()
+    End Sub
+
+    Private Sub BreakExecutionToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BreakExecutionToolStripMenuItem.Click
+        Debugger.Break()
+    End Sub
+
+    ''' <summary>
+    ''' Reports the control ID of the window under the mouse pointer five seconds after the message
+    ''' is closed, which leaves time to point at a control in another program's dialog box.
+    ''' </summary>
+    Private Sub GetDialogControlIdToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GetDialogControlIdToolStripMenuItem.Click
+        If MsgBox("Point at the dialog box control within five seconds after closing this message.", MsgBoxStyle.OkCancel Or MsgBoxStyle.Information, "Get Dialog Control ID") = MsgBoxResult.Ok Then
+            Threading.Thread.Sleep(5000)
+
+            Dim handle As IntPtr = Win32.WindowFromPoint(Cursor.Position)
+            Dim className As New System.Text.StringBuilder(256)
+            Win32.GetClassName(handle, className, className.Capacity)
+
+            MsgBox("Control ID: " & Win32.GetDlgCtrlID(handle).ToString & vbCrLf & "Class: " & className.ToString, MsgBoxStyle.Information, "Get Dialog Control ID")
+        End If
+    End Sub
+
+    Private Sub itmShowSpecialFolders_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles itmShowSpecialFolders.Click
+        Dim folders As New System.Text.StringBuilder
+        For Each folder As Environment.SpecialFolder In [Enum].GetValues(GetType(Environment.SpecialFolder))
+            folders.AppendLine(folder.ToString & ": " & Environment.GetFolderPath(folder))
+        Next
+        MsgBox(folders.ToString, MsgBoxStyle.Information, "Special Folder Locations")
+    End Sub
+
+    Private Sub itmShowOperatingSystem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles itmShowOperatingSystem.Click
+        MsgBox(Version.OperatingSystem.WindowsVersion.ToString & " " & Version.OperatingSystem.Version.ToString & If(Version.OperatingSystem.Is64BitWindows, " (64-bit)", " (32-bit)"), MsgBoxStyle.Information, "Operating System Version")
+    End Sub
 #End Region
 
     Private Sub SaveVaultFileAs(ByVal vaultFile As File.VaultFile)
@@ -318,6 +551,235 @@ Partial Public Class frmMain
         If Not File.CurrentFile Is Nothing Then
             SaveVaultFileAs(File.CurrentFile)
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Saves the file. When another program has changed it on disk, the user is first offered to
+    ''' merge those changes or to overwrite them.
+    ''' </summary>
+    Private Sub SaveVaultFile(ByVal vaultFile As File.VaultFile)
+        Me.Cursor = Cursors.AppStarting
+        BeginSetStatus(Strings.GetString("Zalnezo.frmMain.Strings", GetType(frmMain).Assembly, "SaveVaultFileStatus").Replace("{0}", vaultFile.Name))
+        lblStatus.Image = My.Resources.save_16_16_16M
+
+        Try
+            File.FileOperations.AskSaveExternalChanges(vaultFile, False)
+        Catch ex As UnauthorizedAccessException
+            ' A read-only or locked vault file cannot be written.
+            MessageBox.Show(Strings.GetString("SaveVaultFileReadOnlyFileMessage").Replace("{0}", vaultFile.Name), Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+        Catch ex As Exception
+            MessageBox.Show(Strings.GetString("SaveVaultFileErrorMessage").Replace("{0}", ex.Message), Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+
+        lblStatus.Image = Nothing
+        EndSetStatus()
+
+        ' A merge with the changes on disk can add or change items, so the list is rebuilt.
+        RefreshListRetainSelection(Users.CurrentUser, False, True)
+
+        Me.Cursor = Cursors.Default
+    End Sub
+
+    Private Sub itmSaveVaultFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles itmSaveVaultFile.Click, btnSaveVaultFile.Click
+        If Not File.CurrentFile Is Nothing Then
+            SaveVaultFile(File.CurrentFile)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Creates a vault file at a path the user picks, for a new user who becomes the current user.
+    ''' The open files are closed first, after the save prompt. The new file is marked modified and
+    ''' is written by the first save.
+    ''' </summary>
+    Private Sub NewVaultFile()
+        If Not File.FileOperations.AskSave(Nothing) Then Return
+
+        Me.Cursor = Cursors.AppStarting
+        Dim sm As New Resources.ResourceManager("Zalnezo.Strings", System.Reflection.Assembly.GetExecutingAssembly)
+        Using dialog As New SaveFileDialog
+            With dialog
+                .DefaultExt = "pvf"
+                .Filter = sm.GetString("FileDialogPasswordVaultFileFilter")
+                .InitialDirectory = Zalnezo.Options.UserOptions.InitialDirectory
+                .Title = Strings.GetString("Zalnezo.frmMain.Strings", GetType(frmMain).Assembly, "NewVaultFileDialogTitle")
+            End With
+
+            If dialog.ShowDialog = DialogResult.OK Then
+                Zalnezo.Options.UserOptions.InitialDirectory = IO.Path.GetDirectoryName(dialog.FileName)
+
+                Dim form As New frmNewUser(frmNewUser.ModeType.Normal, True)
+                If form.ShowDialog() = DialogResult.OK Then
+                    Dim user As New Users.User(form.NewUserControl.Username, form.NewUserControl.Password, form.NewUserControl.SecurityCode)
+                    File.FileOperations.NewVaultFile(dialog.FileName, user, False)
+                    RefreshList(Users.CurrentUser, False, True)
+                End If
+                form.Dispose()
+            End If
+        End Using
+
+        Me.Cursor = Cursors.Default
+    End Sub
+
+    Private Sub itmNewVaultFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles itmNewVaultFile.Click, btnNewVaultFile.Click
+        NewVaultFile()
+    End Sub
+
+    ''' <summary>
+    ''' Asks for a vault file and opens it.
+    ''' </summary>
+    Private Sub OpenVaultFile()
+        Dim sm As New Resources.ResourceManager("Zalnezo.Strings", System.Reflection.Assembly.GetExecutingAssembly)
+        Using dialog As New OpenFileDialog
+            With dialog
+                .DefaultExt = "pvf"
+                .Filter = sm.GetString("FileDialogPasswordVaultFileFilter")
+                .InitialDirectory = Zalnezo.Options.UserOptions.InitialDirectory
+                .Title = Strings.GetString("Zalnezo.frmMain.Strings", GetType(frmMain).Assembly, "OpenVaultFileDialogTitle")
+            End With
+
+            If dialog.ShowDialog = DialogResult.OK Then
+                Zalnezo.Options.UserOptions.InitialDirectory = IO.Path.GetDirectoryName(dialog.FileName)
+                OpenVaultFile(dialog.FileName)
+            End If
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Opens a vault file in place of the open ones, after the save prompt. The window follows the
+    ''' opening through FileOpening, FileOpenProgress, FileOpened and FileOpenCancelled.
+    ''' </summary>
+    Private Sub OpenVaultFile(ByVal path As String)
+        If Not File.FileOperations.AskSave(Nothing) Then Return
+
+        Try
+            File.FileOperations.Open(path, False)
+        Catch ex As Exception
+            Dim sm As New Resources.ResourceManager("Zalnezo.Strings", System.Reflection.Assembly.GetExecutingAssembly)
+            MsgBox(sm.GetString("OpenVaultFileErrorMessage").Replace("{0}", ex.Message), MsgBoxStyle.Critical, Application.ProductName)
+        End Try
+    End Sub
+
+    Private Sub itmOpenVaultFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles itmOpenVaultFile.Click, btnOpenVaultFile.Click
+        OpenVaultFile()
+    End Sub
+
+    Private Sub ReloadVaultFile(ByVal sender As Object, ByVal e As pnlFileDetail.ReloadFileEventArgs)
+        ReloadVaultFile(e.File)
+    End Sub
+
+    ''' <summary>
+    ''' Reads the file again from disk after another program changed it. Unsaved changes are
+    ''' offered for saving first, which also offers to merge them with the changes on disk. A
+    ''' reload does not count as another use of the file in the recent files.
+    ''' </summary>
+    Private Sub ReloadVaultFile(ByVal vaultFile As File.VaultFile)
+        If vaultFile Is Nothing Then Return
+        If Not File.FileOperations.AskSave(vaultFile) Then Return
+
+        Try
+            File.FileOperations.Open(vaultFile.Path, False, False)
+        Catch ex As Exception
+            Dim sm As New Resources.ResourceManager("Zalnezo.Strings", System.Reflection.Assembly.GetExecutingAssembly)
+            MsgBox(sm.GetString("OpenVaultFileErrorMessage").Replace("{0}", ex.Message), MsgBoxStyle.Critical, Application.ProductName)
+        End Try
+    End Sub
+
+    Private Sub itmReloadVaultFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles itmReloadVaultFile.Click
+        ReloadVaultFile(File.CurrentFile)
+    End Sub
+
+    ''' <summary>
+    ''' Closing the last file logs the user off, as closing the last window does, and the start
+    ''' page is shown again.
+    ''' </summary>
+    Private Sub itmCloseVaultFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles itmCloseVaultFile.Click
+        If File.CurrentFile Is Nothing Then Return
+        If Not File.FileOperations.AskSave(File.CurrentFile) Then Return
+
+        File.FileOperations.Close(File.CurrentFile)
+        If File.Files.Count = 0 Then Users.CurrentUser = Nothing
+
+        RefreshList(Users.CurrentUser, False, True)
+    End Sub
+
+    Private Sub itmBackUpVaultFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles itmBackUpVaultFile.Click
+        If File.CurrentFile Is Nothing Then Return
+
+        ' The backup asks for a folder when none is set and reports its own errors.
+        Me.Cursor = Cursors.AppStarting
+        File.BackupOperations.Backup(File.CurrentFile, File.BackupOperations.BackupRegistry.BackupDescription.ManualBackup, True)
+        Me.Cursor = Cursors.Default
+    End Sub
+
+    Private Sub itmViewBackups_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles itmViewBackups.Click
+        If File.CurrentFile Is Nothing Then Return
+
+        Me.Cursor = Cursors.AppStarting
+
+        ' The backups are listed from the registry in the file's backup folder.
+        Dim backupDir As String = String.Empty
+        If Not File.CurrentFile.BackupParams Is Nothing Then backupDir = File.CurrentFile.BackupParams.BackupDir
+
+        Dim form As New frmRestoreBackup(File.CurrentFile.Path, backupDir)
+        form.ShowDialog()
+        form.Dispose()
+
+        Me.Cursor = Cursors.Default
+    End Sub
+
+    ''' <summary>
+    ''' Merges another vault file into the current one and writes the merged result to that other
+    ''' file. Conflicts are shown for the user to settle while the files are merged.
+    ''' </summary>
+    Private Sub itmSyncVaultFileExternalFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles itmSyncVaultFileExternalFile.Click
+        If File.CurrentFile Is Nothing OrElse Users.CurrentUser Is Nothing Then Return
+
+        Dim sm As New Resources.ResourceManager("Zalnezo.Strings", System.Reflection.Assembly.GetExecutingAssembly)
+        Using dialog As New OpenFileDialog
+            With dialog
+                .DefaultExt = "pvf"
+                .Filter = sm.GetString("FileDialogPasswordVaultFileFilter")
+                .InitialDirectory = Zalnezo.Options.UserOptions.InitialDirectory
+                .Title = Strings.GetString("Zalnezo.frmMain.Strings", GetType(frmMain).Assembly, "SyncVaultFileDialogTitle")
+            End With
+
+            If dialog.ShowDialog = DialogResult.OK Then
+                Zalnezo.Options.UserOptions.InitialDirectory = IO.Path.GetDirectoryName(dialog.FileName)
+
+                Me.Cursor = Cursors.WaitCursor
+                BeginSetStatus(Strings.GetString("Zalnezo.frmMain.Strings", GetType(frmMain).Assembly, "SyncVaultFileStatus").Replace("{0}", File.CurrentFile.Name))
+
+                Try
+                    ' The results are reported as when changes on disk are merged before a save;
+                    ' a file over the trial limits is refused without a message.
+                    Select Case File.FileOperations.SyncFiles.SyncMergeFileInFilePrimary(File.CurrentFile, dialog.FileName, Users.CurrentUser)
+                        Case File.FileOperations.SyncFiles.SyncFilesResult.Cancelled
+                            MsgBox(sm.GetString("SyncVaultFileAuthenticationRequiredMessage"), MsgBoxStyle.Critical, Application.ProductName)
+                        Case File.FileOperations.SyncFiles.SyncFilesResult.UnsupportedVaultFile
+                            MsgBox(sm.GetString("SyncVaultFileUnsupportedFileMessage"), MsgBoxStyle.Exclamation, Application.ProductName)
+                        Case File.FileOperations.SyncFiles.SyncFilesResult.AccessDenied
+                            MsgBox(sm.GetString("SyncVaultFileAccessDeniedMessage"), MsgBoxStyle.Critical, Application.ProductName)
+                        Case File.FileOperations.SyncFiles.SyncFilesResult.FileError, File.FileOperations.SyncFiles.SyncFilesResult.UnknownError
+                            MsgBox(sm.GetString("SyncVaultFileNoDetailsErrorMessage"), MsgBoxStyle.Critical, Application.ProductName)
+                    End Select
+                Catch ex As Exception
+                    MsgBox(sm.GetString("SyncVaultFileNoDetailsErrorMessage"), MsgBoxStyle.Critical, Application.ProductName)
+                End Try
+
+                EndSetStatus()
+                RefreshListRetainSelection(Users.CurrentUser, False, True)
+                Me.Cursor = Cursors.Default
+            End If
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Closing the last main window asks to save and closes the files in FormClosing, and brings
+    ''' UI.LoadedContexts to zero, which ends the message loop. modMain then runs
+    ''' ApplicationShutdown, which saves the options unless /nosettings was given.
+    ''' </summary>
+    Private Sub itmExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles itmExit.Click
+        Me.Close()
     End Sub
 
 
@@ -693,10 +1155,86 @@ Partial Public Class frmMain
         End Try
     End Sub
 
-    Private Sub itmFeedback_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles itmFeedback.Click
+    Private Sub itmFeedback_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles itmFeedback.Click, lnkStatusBarSendFeedback.Click
         Dim form As New frmFeedback
         form.ShowDialog()
         form.Dispose()
+    End Sub
+
+    Private Sub itmAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles itmAbout.Click
+        Dim form As New frmAbout
+        form.ShowDialog()
+        form.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' Also serves the first item of the information bar's menu. A verified update is installed by
+    ''' restarting, as in the update dialog; an update found in the background opens the dialog on
+    ''' that update, and otherwise the dialog checks for updates.
+    ''' </summary>
+    Private Sub itmCheckUpdates_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles itmCheckUpdates.Click
+        If Version.Update.RestartRequired Then
+            If File.FileOperations.AskSave(Nothing) Then
+                ' Keeps the count of loaded contexts above zero while the restart closes the
+                ' windows.
+                UI.LoadedContexts += 1
+                Application.Restart()
+            End If
+        Else
+            Me.Cursor = Cursors.AppStarting
+
+            Dim form As frmUpdate
+            If Version.Update.AvailableUpdate IsNot Nothing Then
+                form = New frmUpdate(Version.Update.AvailableUpdate)
+            Else
+                form = New frmUpdate()
+            End If
+            form.ShowDialog()
+            form.Dispose()
+
+            Me.Cursor = Cursors.Default
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The information bar's menu starts with the command for the update it reports, above the
+    ''' first separator. That item is built afresh each time; the check marks show the update
+    ''' options, which group policy may fix.
+    ''' </summary>
+    Private Sub UpdateContextMenu_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles UpdateContextMenu.Opening
+        Dim sm As New Resources.ResourceManager("Zalnezo.frmMain.Strings", GetType(frmMain).Assembly)
+
+        If Not UpdateContextMenu.Items(0) Is ToolStripMenuItem14 Then
+            Dim previousItem As ToolStripItem = UpdateContextMenu.Items(0)
+            UpdateContextMenu.Items.Remove(previousItem)
+            previousItem.Dispose()
+        End If
+
+        If Version.Update.RestartRequired Then
+            UpdateContextMenu.Items.Insert(0, New ToolStripMenuItemEx(sm.GetString("UpdateContextMenuRestart"), Nothing, AddressOf itmCheckUpdates_Click, String.Empty) With {.DefaultItem = True})
+        ElseIf Version.Update.AvailableUpdate IsNot Nothing Then
+            UpdateContextMenu.Items.Insert(0, New ToolStripMenuItemEx(sm.GetString("UpdateContextMenuDownload"), Nothing, AddressOf itmCheckUpdates_Click, String.Empty) With {.DefaultItem = True})
+        End If
+
+        itmAutoCheckUpdates.Checked = Options.UserOptions.CheckForUpdates
+        itmAutoDownloadUpdates.Checked = Options.UserOptions.DownloadUpdates
+        itmAutoCheckUpdates.Enabled = Not Options.GroupPolicy.AutoUpdateIsSet
+        itmAutoDownloadUpdates.Enabled = itmAutoCheckUpdates.Enabled AndAlso itmAutoCheckUpdates.Checked
+    End Sub
+
+    Private Sub itmHideUpdateContextMenu_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles itmHideUpdateContextMenu.Click
+        InformationBar.Hide()
+    End Sub
+
+    Private Sub itmAutoCheckUpdates_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles itmAutoCheckUpdates.Click
+        ' The item checks itself on click. Without the check, updates are not installed on their
+        ' own either, as in the options dialog.
+        Options.UserOptions.CheckForUpdates = itmAutoCheckUpdates.Checked
+        If Not itmAutoCheckUpdates.Checked Then Options.UserOptions.DownloadUpdates = False
+    End Sub
+
+    Private Sub itmAutoDownloadUpdates_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles itmAutoDownloadUpdates.Click
+        Options.UserOptions.DownloadUpdates = itmAutoDownloadUpdates.Checked
     End Sub
 
     Private Sub itmHomePage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles itmHomePage.Click
