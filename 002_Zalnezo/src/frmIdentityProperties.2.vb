@@ -11,7 +11,7 @@ Partial Public Class frmIdentityProperties
     ''' Users taken off the access list while editing; btnAddUser_Click drops any user who is
     ''' added back.
     ''' </summary>
-    Private RemoveUserAccessObjects As New RemoveUserAccessObjectCollection()
+    Friend RemoveUserAccessObjects As New RemoveUserAccessObjectCollection()
 
 #Region " Identity-Specific Tab Controls "
 #Region " Custom Fields "

@@ -540,7 +540,9 @@ Partial Public Class frmMain
         End If
 
         If user Is Nothing Then
-            ' No user, clear the list
+            ' No user, clear the list. The selection is cleared before the nodes are removed, so it
+            ' never points at a detached node.
+            Me.TreeView.SelectedNode = Nothing
             Me.TreeView.Nodes.Clear()
             Me.ilIcons.Images.Clear()
             Me.DisplayDetail(DisplayMode.StartPage, Nothing)
@@ -554,6 +556,7 @@ Partial Public Class frmMain
                 Me.UseWaitCursor = True
                 Me.TreeView.BeginUpdate()
                 Me.CustomScrollBarControlHost.LockScrollBars()
+                Me.TreeView.SelectedNode = Nothing
                 Me.TreeView.Nodes.Clear()
                 Me.ilIcons.Images.Clear()
                 ' Index 0 is always the blank image. File icons are appended after it, and 0 is

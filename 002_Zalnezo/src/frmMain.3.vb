@@ -358,11 +358,17 @@ ShowIdentity:
     End Sub
 
     ''' <summary>
-    ''' Shows the detail pane again for the selected node, the same way a new selection does. With
-    ''' no selection the pane is left as it is, so the start page stays in place.
+    ''' Handles the locked pane's button. While the application is locked the password is asked
+    ''' for, and a successful unlock raises ApplicationUnlocked, which shows the record again.
+    ''' Otherwise the pane is shown again for the selected node, the same way a new selection does;
+    ''' with no selection it is left as it is, so the start page stays in place.
     ''' </summary>
     Private Sub RefreshDetailsPane()
-        If TreeView.SelectedNode IsNot Nothing Then
+        If Users.CurrentUser IsNot Nothing AndAlso Marshal.Security.IsApplicationLocked Then
+            SyncLock Users.CurrentUser
+                Marshal.Security.CheckKeys(Users.CurrentUser, Nothing, False)
+            End SyncLock
+        ElseIf TreeView.SelectedNode IsNot Nothing Then
             TreeView_AfterSelect(TreeView, New TreeViewEventArgs(TreeView.SelectedNode))
         End If
     End Sub
@@ -471,7 +477,8 @@ ShowIdentity:
 
     ''' <summary>
     ''' Also handles UI.Theming.ThemeChanged. The tool strips take their colors from the shared
-    ''' renderer and only need repainting.
+    ''' renderer and only need repainting. The detail panes take theirs when they are built, so
+    ''' the pane of the selected node is built again.
     ''' </summary>
     Private Sub UpdateUIColors()
         Me.pnlDetail.BackColor = UI.Theming.Colors.DetailPaneBackColor1
@@ -484,6 +491,10 @@ ShowIdentity:
         Me.MainMenu.Invalidate()
         Me.ToolStrip.Invalidate()
         Me.StatusBar.Invalidate()
+
+        If TreeView.SelectedNode IsNot Nothing Then
+            TreeView_AfterSelect(TreeView, New TreeViewEventArgs(TreeView.SelectedNode))
+        End If
     End Sub
 
     ''' <summary>

@@ -275,7 +275,7 @@ Partial Public Class frmMain
                                 ' to the new identity in application mode.
                                 Dim override As Boolean
                                 Dim modifier As RegisterHotKeyModifier = GetRegisterHotKeyModifiers(.hkcAutoComplete.HotKeyModifiers, override)
-                                HotKey.HotKeys.Add(modifier, .hkcAutoComplete.Key, override, HotKeyMode.DedicatedRecord, newIdentity)
+                                AutoComplete.HotKey.HotKeys.Add(modifier, .hkcAutoComplete.Key, override, HotKeyMode.DedicatedRecord, newIdentity)
                             End If
 
                         End With
@@ -332,6 +332,422 @@ Partial Public Class frmMain
 
         Me.Cursor = Cursors.Default
 
+    End Sub
+
+#End Region
+
+#Region "  Edit records  "
+
+    ''' <summary>
+    ''' Opens the identity's properties on initialTab with every field decrypted for the current
+    ''' user, whose keys are checked first. On OK the fields are stored again under the same lock
+    ''' and key check as in AddIdentity, and the access list gains the users listed in the dialog
+    ''' and loses those removed there. The parent group is shown for information only.
+    ''' </summary>
+    Private Sub EditIdentity(ByVal identity As ListItem.Identity, _
+                             Optional ByVal initialTab As frmIdentityProperties.PropertyTabs = _
+                                frmIdentityProperties.PropertyTabs.Personal)
+
+        Dim resources As New ResourceManager("Zalnezo.Strings", System.Reflection.Assembly.GetExecutingAssembly())
+
+        Me.Cursor = Cursors.AppStarting
+
+        Dim frm As New frmIdentityProperties(identity.AddressMailingLanguage, identity.AddressBillingLanguage)
+
+        ' Lock the current user object
+        SyncLock Users.CurrentUser
+
+            ' The fields can only be shown with the user's keys
+            If Not Marshal.Security.CheckKeys(Users.CurrentUser, Nothing, False) Then
+                MsgBox(resources.GetString("ViewRecordAuthenticationRequiredMessage"), MsgBoxStyle.Exclamation, Application.ProductName)
+                frm.Dispose()
+                Me.Cursor = Cursors.Default
+                Exit Sub
+            End If
+
+            With frm
+                .Identity = identity
+
+                ' One key cache serves every field read below.
+                Dim keyIV As New Marshal.Security.RecordKeyIVCache(identity, Users.CurrentUser)
+                .txtDescription.SetText(identity(keyIV))
+
+                .txtNotes.Text = identity.Comments(keyIV)
+
+                .txtCustom1Descriptor.SetText(identity.Custom1Descriptor(keyIV))
+                .txtCustom1.SetText(identity.Custom1(keyIV))
+                .txtCustom2Descriptor.SetText(identity.Custom2Descriptor(keyIV))
+                .txtCustom2.SetText(identity.Custom2(keyIV))
+                .txtCustom3Descriptor.SetText(identity.Custom3Descriptor(keyIV))
+                .txtCustom3.SetText(identity.Custom3(keyIV))
+                .txtCustom4Descriptor.SetText(identity.Custom4Descriptor(keyIV))
+                .txtCustom4.SetText(identity.Custom4(keyIV))
+
+                ' Get names
+                .comNameTitle.Text = identity.NameTitle(keyIV)
+                .txtNameFirst.Text = identity.NameFirst(keyIV)
+                .txtNameMiddle.Text = identity.NameMiddle(keyIV)
+                .txtNameLast.Text = identity.NameLast(keyIV)
+                .comNameSuffix.Text = identity.NameSuffix(keyIV)
+                .comDisplayName.SelectedIndex = identity.DisplayNameForm
+                .txtCompanyName.Text = identity.CompanyName(keyIV)
+                .txtTaxId.Text = identity.TaxId(keyIV)
+
+                ' Get identification. The birth date is stored as a tick count in text; text that
+                ' cannot be read leaves the picker at its default date.
+                Try
+                    .dateBirthdate.Value = New Date(Long.Parse(identity.Birthdate(keyIV)))
+                Catch
+                End Try
+                .comGender.Text = identity.Gender(keyIV)
+
+                ' Get telephone and email
+                .lblTelephoneHomeCountryCode.Text = identity.TelephoneHomeCallingCode(keyIV)
+                .txtTelephoneHome.Text = identity.TelephoneHome(keyIV)
+                .txtTelephoneHomeExt.Text = identity.TelephoneHomeExt(keyIV)
+                .lblTelephoneWorkCountryCode.Text = identity.TelephoneWorkCallingCode(keyIV)
+                .txtTelephoneWork.Text = identity.TelephoneWork(keyIV)
+                .txtTelephoneWorkExt.Text = identity.TelephoneWorkExt(keyIV)
+                .lblTelephoneMobileCountryCode.Text = identity.TelephoneMobileCallingCode(keyIV)
+                .txtTelephoneMobile.Text = identity.TelephoneMobile(keyIV)
+                .txtTelephoneMobileExt.Text = identity.TelephoneMobileExt(keyIV)
+                .lblTelephoneFaxCountryCode.Text = identity.TelephoneFaxCallingCode(keyIV)
+                .txtTelephoneFax.Text = identity.TelephoneFax(keyIV)
+                .txtTelephoneFaxExt.Text = identity.TelephoneFaxExt(keyIV)
+                .lblTelephonePagerCountryCode.Text = identity.TelephonePagerCallingCode(keyIV)
+                .txtTelephonePager.Text = identity.TelephonePager(keyIV)
+                .txtTelephonePagerExt.Text = identity.TelephonePagerExt(keyIV)
+                Select Case identity.TelephoneDefault
+                    Case SmartAutoComplete.TelephoneSelection.TelephoneHome
+                        .rbTelephoneHome.Checked = True
+                    Case SmartAutoComplete.TelephoneSelection.TelephoneWork
+                        .rbTelephoneWork.Checked = True
+                    Case SmartAutoComplete.TelephoneSelection.TelephoneMobile
+                        .rbTelephoneMobile.Checked = True
+                    Case SmartAutoComplete.TelephoneSelection.TelephoneFax
+                        .rbTelephoneFax.Checked = True
+                    Case SmartAutoComplete.TelephoneSelection.TelephonePager
+                        .rbTelephonePager.Checked = True
+                End Select
+
+                .txtEmail1.Text = identity.Email1(keyIV)
+                .txtEmail2.Text = identity.Email2(keyIV)
+                .txtEmail3.Text = identity.Email3(keyIV)
+                Select Case identity.EmailDefault
+                    Case AutoComplete.SmartAutoComplete.EmailSelection.Email1
+                        .rbEmail1.Checked = True
+                    Case AutoComplete.SmartAutoComplete.EmailSelection.Email2
+                        .rbEmail2.Checked = True
+                    Case AutoComplete.SmartAutoComplete.EmailSelection.Email3
+                        .rbEmail3.Checked = True
+                End Select
+
+                ' Get addresses. The billing fields are filled before the box that ties them to
+                ' the mailing fields, which would otherwise overwrite them.
+                .txtAddressMailingAddress1.Text = identity.AddressMailing1(keyIV)
+                .txtAddressMailingAddress2.Text = identity.AddressMailing2(keyIV)
+                .txtAddressMailingCity.Text = identity.AddressMailingCity(keyIV)
+                .comAddressMailingState.Text = identity.AddressMailingState(keyIV)
+                .txtAddressMailingPostal.Text = identity.AddressMailingPostal(keyIV)
+                .comAddressMailingCountry.Text = identity.AddressMailingCountry(keyIV)
+
+                .txtAddressBillingAddress1.Text = identity.AddressBilling1(keyIV)
+                .txtAddressBillingAddress2.Text = identity.AddressBilling2(keyIV)
+                .txtAddressBillingCity.Text = identity.AddressBillingCity(keyIV)
+                .comAddressBillingState.Text = identity.AddressBillingState(keyIV)
+                .txtAddressBillingPostal.Text = identity.AddressBillingPostal(keyIV)
+                .comAddressBillingCountry.Text = identity.AddressBillingCountry(keyIV)
+
+                .chkSynchronizeAddresses.Checked = identity.SynchronizeAddresses
+                Select Case identity.AddressDefault
+                    Case AutoComplete.SmartAutoComplete.AddressSelection.AddressMailing
+                        .rbAddressMailing.Checked = True
+                    Case AutoComplete.SmartAutoComplete.AddressSelection.AddressBilling
+                        .rbAddressBilling.Checked = True
+                End Select
+
+                ' Get credit card information. The expiry values are stored as decimal text; text
+                ' that cannot be read or lies outside the control's range keeps its default.
+                .comCreditCard1Type.Text = identity.CreditCard1Type(keyIV)
+                .txtCreditCard1Number.Text = identity.CreditCard1Number(keyIV)
+                .txtCreditCard1Chv.Text = identity.CreditCard1Chv(keyIV)
+                Try
+                    .numCreditCard1ExpiryMonth.Value = Decimal.Parse(identity.CreditCard1ExpiryMonth(keyIV))
+                    .numCreditCard1ExpiryYear.Value = Decimal.Parse(identity.CreditCard1ExpiryYear(keyIV))
+                Catch
+                End Try
+                .comCreditCard2Type.Text = identity.CreditCard2Type(keyIV)
+                .txtCreditCard2Number.Text = identity.CreditCard2Number(keyIV)
+                .txtCreditCard2Chv.Text = identity.CreditCard2Chv(keyIV)
+                Try
+                    .numCreditCard2ExpiryMonth.Value = Decimal.Parse(identity.CreditCard2ExpiryMonth(keyIV))
+                    .numCreditCard2ExpiryYear.Value = Decimal.Parse(identity.CreditCard2ExpiryYear(keyIV))
+                Catch
+                End Try
+                .comCreditCard3Type.Text = identity.CreditCard3Type(keyIV)
+                .txtCreditCard3Number.Text = identity.CreditCard3Number(keyIV)
+                .txtCreditCard3Chv.Text = identity.CreditCard3Chv(keyIV)
+                Try
+                    .numCreditCard3ExpiryMonth.Value = Decimal.Parse(identity.CreditCard3ExpiryMonth(keyIV))
+                    .numCreditCard3ExpiryYear.Value = Decimal.Parse(identity.CreditCard3ExpiryYear(keyIV))
+                Catch
+                End Try
+                Select Case identity.CreditCardDefault
+                    Case SmartAutoComplete.CreditCardSelection.CreditCard1
+                        .rbCreditCard1.Checked = True
+                    Case SmartAutoComplete.CreditCardSelection.CreditCard2
+                        .rbCreditCard2.Checked = True
+                    Case SmartAutoComplete.CreditCardSelection.CreditCard3
+                        .rbCreditCard3.Checked = True
+                End Select
+                keyIV.Dispose()
+            End With
+
+        End SyncLock
+
+        With frm
+            ' Get icon
+            If identity.ImageIndex = -1 Then
+                ' Clearing the ImageList lets btnIcon show the identity's own image.
+                .btnIcon.ImageList = Nothing
+                .btnIcon.ImageIndex = -1
+                .btnIcon.Image = identity.Image
+            Else
+                .btnIcon.ImageIndex = identity.ImageIndex
+            End If
+
+            ' The parent is shown for information only; an identity is moved by dragging.
+            .comParentGroup.SelectedItem = identity.Parent
+            .comParentGroup.Enabled = False
+
+            ' Get hot key
+            Dim hotKey As UI.HotKeys.HotKey = AutoComplete.HotKey.HotKeys(identity, True)
+            If hotKey IsNot Nothing Then
+                .hkcAutoComplete.HotKeyModifiers = Win32.GetGetHotKeyModifiers(hotKey.Modifiers, hotKey.ExtendedFlag)
+                .hkcAutoComplete.Key = hotKey.Key
+            End If
+
+            ' Get ACL
+            For Each entry As Users.AccessControlListEntry In identity.AccessControlList
+                Dim i As New ListViewItem
+                With i
+                    .Text = entry.User.Name
+                    .ImageIndex = 0
+                    .Tag = entry.User
+                End With
+                .lvAccessControlList.Items.Add(i)
+            Next
+
+            ' Get dates
+            .lblDateCreated.Text = Date.FromFileTime(identity.DateCreated).ToString
+            .lblDateModified.Text = Date.FromFileTime(identity.DateLastModified).ToString
+
+            .TabControl.SelectedIndex = initialTab
+        End With
+
+        ' As in AddIdentity, a failed key check opens the same dialog again with the changes still
+        ' in it, and only OK and Cancel leave the loop.
+        Do
+            Select Case frm.ShowDialog
+                Case DialogResult.OK
+
+                    ' Lock the current user object
+                    SyncLock Users.CurrentUser
+
+                        ' Check security
+                        If Not Marshal.Security.CheckKeys(Users.CurrentUser, Nothing, False) Then _
+                            MsgBox(resources.GetString("EditIdentityAuthenticationRequiredMessage"), MsgBoxStyle.Critical, Application.ProductName) : Exit Select
+
+                        ' Set cursor (goes too fast otherwise)
+                        Me.Cursor = Cursors.WaitCursor
+
+                        ' Set identity properties
+                        With frm
+
+                            Dim keyIV As New Marshal.Security.RecordKeyIVCache(identity, Users.CurrentUser)
+                            identity(keyIV) = CType(.txtDescription, TextBox).Text
+
+                            identity.Comments(keyIV) = .txtNotes.Text
+
+                            identity.Custom1Descriptor(keyIV) = .txtCustom1Descriptor.GetText
+                            identity.Custom1(keyIV) = .txtCustom1.GetText
+                            identity.Custom2Descriptor(keyIV) = .txtCustom2Descriptor.GetText
+                            identity.Custom2(keyIV) = .txtCustom2.GetText
+                            identity.Custom3Descriptor(keyIV) = .txtCustom3Descriptor.GetText
+                            identity.Custom3(keyIV) = .txtCustom3.GetText
+                            identity.Custom4Descriptor(keyIV) = .txtCustom4Descriptor.GetText
+                            identity.Custom4(keyIV) = .txtCustom4.GetText
+
+                            ' Set names
+                            identity.NameTitle(keyIV) = CStr(.comNameTitle.Text)
+                            identity.NameFirst(keyIV) = .txtNameFirst.Text
+                            identity.NameMiddle(keyIV) = .txtNameMiddle.Text
+                            identity.NameLast(keyIV) = .txtNameLast.Text
+                            identity.NameSuffix(keyIV) = CStr(.comNameSuffix.Text)
+                            identity.DisplayNameForm = .comDisplayName.SelectedIndex
+                            identity.CompanyName(keyIV) = .txtCompanyName.Text
+                            identity.TaxId(keyIV) = .txtTaxId.Text
+
+                            ' Set identification
+                            identity.Birthdate(keyIV) = .dateBirthdate.Value.Ticks.ToString
+                            identity.Gender(keyIV) = CStr(.comGender.Text)
+
+                            ' Set telephone and email
+                            identity.TelephoneHomeCallingCode(keyIV) = .lblTelephoneHomeCountryCode.Text
+                            identity.TelephoneHome(keyIV) = .txtTelephoneHome.Text
+                            identity.TelephoneHomeExt(keyIV) = .txtTelephoneHomeExt.Text
+                            identity.TelephoneWorkCallingCode(keyIV) = .lblTelephoneWorkCountryCode.Text
+                            identity.TelephoneWork(keyIV) = .txtTelephoneWork.Text
+                            identity.TelephoneWorkExt(keyIV) = .txtTelephoneWorkExt.Text
+                            identity.TelephoneMobileCallingCode(keyIV) = .lblTelephoneMobileCountryCode.Text
+                            identity.TelephoneMobile(keyIV) = .txtTelephoneMobile.Text
+                            identity.TelephoneMobileExt(keyIV) = .txtTelephoneMobileExt.Text
+                            identity.TelephoneFaxCallingCode(keyIV) = .lblTelephoneFaxCountryCode.Text
+                            identity.TelephoneFax(keyIV) = .txtTelephoneFax.Text
+                            identity.TelephoneFaxExt(keyIV) = .txtTelephoneFaxExt.Text
+                            identity.TelephonePagerCallingCode(keyIV) = .lblTelephonePagerCountryCode.Text
+                            identity.TelephonePager(keyIV) = .txtTelephonePager.Text
+                            identity.TelephonePagerExt(keyIV) = .txtTelephonePagerExt.Text
+                            If .rbTelephoneHome.Checked Then
+                                identity.TelephoneDefault = SmartAutoComplete.TelephoneSelection.TelephoneHome
+                            ElseIf .rbTelephoneWork.Checked Then
+                                identity.TelephoneDefault = SmartAutoComplete.TelephoneSelection.TelephoneWork
+                            ElseIf .rbTelephoneMobile.Checked Then
+                                identity.TelephoneDefault = SmartAutoComplete.TelephoneSelection.TelephoneMobile
+                            ElseIf .rbTelephoneFax.Checked Then
+                                identity.TelephoneDefault = SmartAutoComplete.TelephoneSelection.TelephoneFax
+                            ElseIf .rbTelephonePager.Checked Then
+                                identity.TelephoneDefault = SmartAutoComplete.TelephoneSelection.TelephonePager
+                            Else
+                                identity.TelephoneDefault = SmartAutoComplete.TelephoneSelection.TelephoneNone
+                            End If
+
+                            identity.Email1(keyIV) = .txtEmail1.Text
+                            identity.Email2(keyIV) = .txtEmail2.Text
+                            identity.Email3(keyIV) = .txtEmail3.Text
+                            If .rbEmail1.Checked Then
+                                identity.EmailDefault = AutoComplete.SmartAutoComplete.EmailSelection.Email1
+                            ElseIf .rbEmail2.Checked Then
+                                identity.EmailDefault = AutoComplete.SmartAutoComplete.EmailSelection.Email2
+                            ElseIf .rbEmail3.Checked Then
+                                identity.EmailDefault = AutoComplete.SmartAutoComplete.EmailSelection.Email3
+                            Else
+                                identity.EmailDefault = AutoComplete.SmartAutoComplete.EmailSelection.EmailNone
+                            End If
+
+                            ' Set addresses
+                            identity.AddressMailing1(keyIV) = .txtAddressMailingAddress1.Text
+                            identity.AddressMailing2(keyIV) = .txtAddressMailingAddress2.Text
+                            identity.AddressMailingCity(keyIV) = .txtAddressMailingCity.Text
+                            identity.AddressMailingState(keyIV) = .comAddressMailingState.Text
+                            identity.AddressMailingPostal(keyIV) = .txtAddressMailingPostal.Text
+                            identity.AddressMailingCountry(keyIV) = .comAddressMailingCountry.Text
+                            identity.AddressMailingLanguage = .AddressMailingLanguage
+
+                            identity.SynchronizeAddresses = .chkSynchronizeAddresses.Checked
+
+                            identity.AddressBilling1(keyIV) = .txtAddressBillingAddress1.Text
+                            identity.AddressBilling2(keyIV) = .txtAddressBillingAddress2.Text
+                            identity.AddressBillingCity(keyIV) = .txtAddressBillingCity.Text
+                            identity.AddressBillingState(keyIV) = .comAddressBillingState.Text
+                            identity.AddressBillingPostal(keyIV) = .txtAddressBillingPostal.Text
+                            identity.AddressBillingCountry(keyIV) = .comAddressBillingCountry.Text
+                            identity.AddressBillingLanguage = .AddressBillingLanguage
+                            If .rbAddressMailing.Checked Then
+                                identity.AddressDefault = AutoComplete.SmartAutoComplete.AddressSelection.AddressMailing
+                            ElseIf .rbAddressBilling.Checked Then
+                                identity.AddressDefault = AutoComplete.SmartAutoComplete.AddressSelection.AddressBilling
+                            Else
+                                identity.AddressDefault = AutoComplete.SmartAutoComplete.AddressSelection.AddressNone
+                            End If
+
+                            ' Set credit card information
+                            identity.CreditCard1Type(keyIV) = CStr(.comCreditCard1Type.Text)
+                            identity.CreditCard1Number(keyIV) = .txtCreditCard1Number.Text
+                            identity.CreditCard1Chv(keyIV) = .txtCreditCard1Chv.Text
+                            identity.CreditCard1ExpiryMonth(keyIV) = .numCreditCard1ExpiryMonth.Value.ToString
+                            identity.CreditCard1ExpiryYear(keyIV) = .numCreditCard1ExpiryYear.Value.ToString
+                            identity.CreditCard2Type(keyIV) = CStr(.comCreditCard2Type.Text)
+                            identity.CreditCard2Number(keyIV) = .txtCreditCard2Number.Text
+                            identity.CreditCard2Chv(keyIV) = .txtCreditCard2Chv.Text
+                            identity.CreditCard2ExpiryMonth(keyIV) = .numCreditCard2ExpiryMonth.Value.ToString
+                            identity.CreditCard2ExpiryYear(keyIV) = .numCreditCard2ExpiryYear.Value.ToString
+                            identity.CreditCard3Type(keyIV) = CStr(.comCreditCard3Type.Text)
+                            identity.CreditCard3Number(keyIV) = .txtCreditCard3Number.Text
+                            identity.CreditCard3Chv(keyIV) = .txtCreditCard3Chv.Text
+                            identity.CreditCard3ExpiryMonth(keyIV) = .numCreditCard3ExpiryMonth.Value.ToString
+                            identity.CreditCard3ExpiryYear(keyIV) = .numCreditCard3ExpiryYear.Value.ToString
+                            If .rbCreditCard1.Checked Then
+                                identity.CreditCardDefault = SmartAutoComplete.CreditCardSelection.CreditCard1
+                            ElseIf .rbCreditCard2.Checked Then
+                                identity.CreditCardDefault = SmartAutoComplete.CreditCardSelection.CreditCard2
+                            ElseIf .rbCreditCard3.Checked Then
+                                identity.CreditCardDefault = SmartAutoComplete.CreditCardSelection.CreditCard3
+                            Else
+                                identity.CreditCardDefault = SmartAutoComplete.CreditCardSelection.CreditCardNone
+                            End If
+                            ' Every field set with keyIV must be assigned above this line.
+                            keyIV.Dispose()
+
+                            ' Set icon
+                            If .btnIcon.ImageIndex = -1 Then
+                                identity.Image = .btnIcon.Image
+                                identity.ImageIndex = -1
+                            Else
+                                identity.Image = Nothing
+                                identity.ImageIndex = .btnIcon.ImageIndex
+                            End If
+
+                            ' Set hot key; the identity's own hot key is replaced by the one
+                            ' chosen, if any.
+                            AutoComplete.HotKey.HotKeys.RemoveDedicatedHotKeys(identity)
+                            If .hkcAutoComplete.Key <> Keys.None Then
+                                Dim override As Boolean
+                                Dim modifier As RegisterHotKeyModifier = GetRegisterHotKeyModifiers(.hkcAutoComplete.HotKeyModifiers, override)
+                                AutoComplete.HotKey.HotKeys.Add(modifier, .hkcAutoComplete.Key, override, HotKeyMode.DedicatedRecord, identity)
+                            End If
+
+                            ' Set ACL: every listed user is granted access, then the removals
+                            ' queued in the dialog are made.
+                            For Each li As ListViewItem In .lvAccessControlList.Items
+                                identity.AddUserAccess(Users.CurrentUser, CType(li.Tag, Users.User))
+                            Next
+                            For Each removeUser As frmIdentityProperties.RemoveUserAccessObject In .RemoveUserAccessObjects
+                                identity.RemoveUserAccess(Users.CurrentUser, removeUser.User, removeUser.RemoveFromFile)
+                            Next
+
+                        End With
+
+                        ' Set date
+                        identity.DateLastModified = Date.Now.ToFileTime
+
+                        ' Refresh the list; the description may have changed
+                        RefreshListRetainSelection(Users.CurrentUser, False, True)
+
+                        ' Log the edit event
+                        identity.File.Logging.Log(LogEntryAction.IdentityModified, Users.CurrentUser, identity)
+
+                        ' Mark the file as modified
+                        identity.File.Modified = True
+
+                    End SyncLock
+
+                    ' The loop is left only after the changes are stored.
+                    Exit Do
+
+                Case DialogResult.Cancel
+                    Exit Do
+            End Select
+        Loop
+
+        frm.Dispose()
+
+        Me.Cursor = Cursors.Default
+
+    End Sub
+
+    Private Sub EditIdentityEventHandler(ByVal sender As Object, ByVal e As pnlIdentityDetail.EditIdentityEventArgs)
+        EditIdentity(e.Identity, e.InitialTab)
     End Sub
 
 #End Region

@@ -607,7 +607,8 @@ Partial Public Class frmMain
             If dialog.ShowDialog = DialogResult.OK Then
                 Zalnezo.Options.UserOptions.InitialDirectory = IO.Path.GetDirectoryName(dialog.FileName)
 
-                Dim form As New frmNewUser(frmNewUser.ModeType.Normal, True)
+                ' The open files are closed for the new one, so a name used in them may be taken.
+                Dim form As New frmNewUser(frmNewUser.ModeType.Normal, False)
                 If form.ShowDialog() = DialogResult.OK Then
                     Dim user As New Users.User(form.NewUserControl.Username, form.NewUserControl.Password, form.NewUserControl.SecurityCode)
                     File.FileOperations.NewVaultFile(dialog.FileName, user, False)

@@ -220,7 +220,7 @@ Partial Public Class frmMain
             Me.Invoke(New VaultFileSavedHandlerCallback(AddressOf VaultFileSavedHandler), New Object() {sender, e})
         Else
             UpdateUIElements()
-            If TreeView.SelectedNode IsNot Nothing AndAlso TypeOf TreeView.SelectedNode.Tag Is File.VaultFile Then RefreshDetailsPane()
+            If TreeView.SelectedNode IsNot Nothing AndAlso TypeOf TreeView.SelectedNode.Tag Is File.VaultFile Then DisplayDetail(DisplayMode.File, TreeView.SelectedNode.Tag)
         End If
     End Sub
 
@@ -233,7 +233,7 @@ Partial Public Class frmMain
             Me.Invoke(New VaultFileModifiedExternalCallback(AddressOf VaultFileModifiedExternal), New Object() {sender, e})
         Else
             UpdateUIElements()
-            If TreeView.SelectedNode IsNot Nothing AndAlso TypeOf TreeView.SelectedNode.Tag Is File.VaultFile Then RefreshDetailsPane()
+            If TreeView.SelectedNode IsNot Nothing AndAlso TypeOf TreeView.SelectedNode.Tag Is File.VaultFile Then DisplayDetail(DisplayMode.File, TreeView.SelectedNode.Tag)
         End If
     End Sub
 
@@ -254,13 +254,13 @@ Partial Public Class frmMain
             For Each ctl As Control In pnlDetail.Controls
                 If TypeOf ctl Is pnlPasswordDetail OrElse TypeOf ctl Is pnlIdentityDetail Then recordShown = True
             Next
-            If recordShown Then RefreshDetailsPane()
+            If recordShown Then DisplayDetail(DisplayMode.ApplicationLocked)
         End If
     End Sub
 
     ''' <summary>
-    ''' Raised when the keys are back. Only the locked pane is rebuilt: while a record is being
-    ''' shown the pane is empty, and the record appears on its own.
+    ''' Raised when the keys are back. Only the locked pane is replaced by the record: while a
+    ''' record is being shown the pane is empty, and the record appears on its own.
     ''' </summary>
     Private Sub ApplicationUnlocked()
         If Me.InvokeRequired Then

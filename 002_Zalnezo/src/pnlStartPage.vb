@@ -11,6 +11,22 @@ Public Class pnlStartPage
 	Public Event OpenMfuFileSelected(ByVal filePath As String)
 	Public Event MfuFileRemoved()
 
+	''' <summary>
+	''' The file buttons are built once here; the host shows a new page when the list changes.
+	''' </summary>
+	Public Sub New()
+		' This call is required by the Windows Form Designer.
+		InitializeComponent()
+
+		' No scaling has been applied to this page yet.
+		CurrentScaleFactor = New SizeF(1, 1)
+
+		' Initialize development-time colors
+		pnlSpacer.BackColor = UI.Theming.Colors.PaneSeparator
+
+		PopulateFileButtons()
+	End Sub
+
 	Protected Sub OnNewVaultFileSelected()
 		RaiseEvent NewVaultFileSelected()
 	End Sub
