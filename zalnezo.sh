@@ -1,0 +1,11 @@
+#!/usr/bin/env bash
+# Starts the vault under Mono, with the stand-in server (stubs/server) answering on this machine
+# for the update feed, feedback and error reports. Arguments go to Zalnezo.exe.
+cd "$(dirname "$0")"
+port=${STANDIN_PORT:-8731}
+mono stubs/server/bin/Debug/server.exe --port "$port" --ignore-stdin --log-dir stubs/server > /dev/null 2>&1 &
+server=$!
+trap 'kill $server 2>/dev/null' EXIT
+# Mono's web requests honour http_proxy: the update feed's fixed address reaches the stand-in.
+export http_proxy=http://127.0.0.1:$port MONO_IOMAP=all
+mono 002_Zalnezo/src/bin/Debug/Zalnezo.exe "$@"
