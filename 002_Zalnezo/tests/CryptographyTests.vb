@@ -5,6 +5,7 @@ Imports Zalnezo.Marshal
 ''' The vault's key handling, run through its own Marshal classes on the Windows DLL stand-in.
 ''' </summary>
 Public Class CryptographyTests
+    Inherits VaultTest
 
     <Fact>
     Public Sub RsaKeyEncryptsAndDecryptsAndRefusesTamperedData()

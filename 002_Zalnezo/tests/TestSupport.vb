@@ -1,0 +1,118 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+
+' WinForms runs on the test thread, and the vault keeps shared (static) state: one test at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' What the tests share: a home of their own for the vault's option and data files, and a way to
+''' answer the modal windows that a job opens, as a user at the screen would.
+''' </summary>
+Public Module TestSupport
+
+    ''' <summary>The folder this run uses as home, application data and Mono registry.</summary>
+    Public ReadOnly Home As String = CreateHome()
+
+    Private Function CreateHome() As String
+        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "Zalnezo.Tests-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(path)
+        Environment.SetEnvironmentVariable("HOME", path)
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", IO.Path.Combine(path, ".config"))
+        Environment.SetEnvironmentVariable("XDG_DATA_HOME", IO.Path.Combine(path, ".local", "share"))
+        Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", IO.Path.Combine(path, "registry"))
+        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() TryDelete(path)
+        AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() TryDelete(path)
+        Return path
+    End Function
+
+    Private Sub TryDelete(ByVal path As String)
+        Try
+            IO.Directory.Delete(path, True)
+        Catch ex As IO.IOException
+        End Try
+    End Sub
+
+    ''' <summary>A new empty folder under the test home.</summary>
+    Public Function NewFolder() As String
+        Dim path As String = IO.Path.Combine(Home, Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(path)
+        Return path
+    End Function
+
+    ''' <summary>
+    ''' Runs a step that opens modal windows. Each window that opens (a Form the step shows,
+    ''' including Mono's message boxes, whose type is MessageBoxForm) is handed to the answers in
+    ''' order, once it is visible; an answer fills it and closes it (sets DialogResult, clicks a
+    ''' button, or calls Close). Returns the windows' texts in the order they were answered
+    ''' (for a message box "caption: text"). A window beyond the answers given is closed and the
+    ''' test fails, so no run hangs on a dialog.
+    ''' </summary>
+    Public Function Answering(ByVal stepToRun As Action, ByVal ParamArray answers As Action(Of Form)()) As List(Of String)
+        Dim seen As New List(Of String)
+        Dim known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
+        Dim unexpected As String = Nothing
+        Using timer As New Timer With {.Interval = 50}
+            AddHandler timer.Tick,
+                Sub()
+                    For Each open As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                        If known.Contains(open) OrElse Not open.Visible OrElse Not open.Modal AndAlso open.GetType().Name <> "MessageBoxForm" Then Continue For
+                        known.Add(open)
+                        seen.Add(Describe(open))
+                        If seen.Count <= answers.Length Then
+                            answers(seen.Count - 1)(open)
+                        Else
+                            unexpected = Describe(open)
+                            open.Close()
+                        End If
+                    Next
+                End Sub
+            timer.Start()
+            stepToRun()
+        End Using
+        Assert.True(unexpected Is Nothing, "unexpected window: " & unexpected)
+        Return seen
+    End Function
+
+    ''' <summary>Closes a window with the given result, as its OK or Cancel button does.</summary>
+    Public Function Choose(ByVal result As DialogResult) As Action(Of Form)
+        Return Sub(f) f.DialogResult = result
+    End Function
+
+    Public Function Describe(ByVal form As Form) As String
+        If form.GetType().Name = "MessageBoxForm" Then Return form.Text & ": " & CStr(Field(form, "msgbox_text"))
+        Return form.GetType().Name & ": " & form.Text
+    End Function
+
+    ''' <summary>A field of an object, public or not (designer controls are Friend WithEvents fields).</summary>
+    Public Function Field(ByVal owner As Object, ByVal name As String) As Object
+        Dim t As Type = owner.GetType()
+        Do While t IsNot Nothing
+            Dim f As FieldInfo = t.GetField(name, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly)
+            If f IsNot Nothing Then Return f.GetValue(owner)
+            Dim p As PropertyInfo = t.GetProperty(name, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly)
+            If p IsNot Nothing AndAlso p.GetIndexParameters().Length = 0 Then Return p.GetValue(owner, Nothing)
+            t = t.BaseType
+        Loop
+        Throw New MissingMemberException(owner.GetType().Name, name)
+    End Function
+
+    ''' <summary>Calls a method of an object, public or not.</summary>
+    Public Function Invoke(ByVal owner As Object, ByVal name As String, ByVal ParamArray args As Object()) As Object
+        Dim t As Type = If(TypeOf owner Is Type, DirectCast(owner, Type), owner.GetType())
+        Dim target As Object = If(TypeOf owner Is Type, Nothing, owner)
+        Return t.InvokeMember(name, BindingFlags.InvokeMethod Or BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic, Nothing, target, args)
+    End Function
+
+End Module
+
+''' <summary>
+''' Base of every test class that runs the vault's code: the test home is set up before the vault
+''' reads a path.
+''' </summary>
+Public MustInherit Class VaultTest
+
+    Protected Sub New()
+        Assert.True(IO.Directory.Exists(TestSupport.Home))
+    End Sub
+
+End Class
