@@ -707,6 +707,8 @@ Partial Public Class UI
                         img = e.Image
                     End If
 
+                    ' Under Mono an item without an image of its own gets no check image here.
+                    If img Is Nothing Then Return
                     If Not e.Item.Enabled Then img = CreateDisabledImage(img)
                     e.Graphics.DrawImage(img, e.ImageRectangle)
                 End If
