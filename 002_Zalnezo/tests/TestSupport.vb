@@ -44,8 +44,8 @@ Public Module TestSupport
     ''' including Mono's message boxes, whose type is MessageBoxForm) is handed to the answers in
     ''' order, once it is visible; an answer fills it and closes it (sets DialogResult, clicks a
     ''' button, or calls Close). Returns the windows' texts in the order they were answered
-    ''' (for a message box "caption: text"). A window beyond the answers given is closed and the
-    ''' test fails, so no run hangs on a dialog.
+    ''' (for a message box "caption: text"). A window beyond the answers given is closed and
+    ''' the step is stopped with an exception, so no run hangs on a dialog.
     ''' </summary>
     Public Function Answering(ByVal stepToRun As Action, ByVal ParamArray answers As Action(Of Form)()) As List(Of String)
         Dim seen As New List(Of String)
@@ -59,23 +59,40 @@ Public Module TestSupport
                         known.Add(open)
                         seen.Add(Describe(open))
                         If seen.Count <= answers.Length Then
-                            answers(seen.Count - 1)(open)
+                            ' Answered after this tick returns: a window the answer opens in turn
+                            ' needs the timer to tick again.
+                            Dim answer As Action(Of Form) = answers(seen.Count - 1), window As Form = open
+                            open.BeginInvoke(New MethodInvoker(Sub() answer(window)))
                         Else
+                            ' The step can't go on past a window nobody answers: stop it here.
                             unexpected = Describe(open)
+                            timer.Stop()
                             open.Close()
+                            Throw New InvalidOperationException("unexpected window: " & unexpected)
                         End If
                     Next
                 End Sub
             timer.Start()
             stepToRun()
         End Using
-        Assert.True(unexpected Is Nothing, "unexpected window: " & unexpected)
         Return seen
     End Function
 
     ''' <summary>Closes a window with the given result, as its OK or Cancel button does.</summary>
     Public Function Choose(ByVal result As DialogResult) As Action(Of Form)
         Return Sub(f) f.DialogResult = result
+    End Function
+
+    ''' <summary>
+    ''' Answers Mono's Open or Save file dialog (a CommonDialog's form) with a full path, as a user
+    ''' types it into the file name box and presses the Open/Save button.
+    ''' </summary>
+    Public Function ChooseFile(ByVal path As String) As Action(Of Form)
+        Return Sub(f)
+                   Dim dialog As Object = Field(f, "owner")
+                   DirectCast(Field(dialog, "fileNameComboBox"), ComboBox).Text = path
+                   DirectCast(Field(dialog, "openSaveButton"), Button).PerformClick()
+               End Sub
     End Function
 
     Public Function Describe(ByVal form As Form) As String
@@ -110,9 +127,21 @@ End Module
 ''' reads a path.
 ''' </summary>
 Public MustInherit Class VaultTest
+    Implements IDisposable
 
     Protected Sub New()
         Assert.True(IO.Directory.Exists(TestSupport.Home))
+    End Sub
+
+    ''' <summary>Leaves no window, open file or current user behind for the next test.</summary>
+    Public Overridable Sub Dispose() Implements IDisposable.Dispose
+        For Each open As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            open.Dispose()
+        Next
+        Zalnezo.File.FileOperations.CloseAll()
+        Zalnezo.Users.CurrentUser = Nothing
+        Zalnezo.Version.Release = Zalnezo.Version.ReleaseType.RTM
+        Zalnezo.Version.TrialMode = False
     End Sub
 
 End Class
