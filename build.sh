@@ -16,7 +16,7 @@ export MONO_IOMAP=all
 passed=0 failed=0 status=0
 for t in 001_gpedit/tests/bin/Debug/gpedit.Tests.dll 002_Zalnezo/tests/bin/Debug/Zalnezo.Tests.dll; do
   log=$(mktemp)
-  xvfb-run -a mono "$runner" "$t" -parallel none -noshadow 2>&1 | tee "$log" || status=1
+  timeout 1200 xvfb-run -a mono "$runner" "$t" -parallel none -noshadow 2>&1 | tee "$log" || status=1
   read -r total fails errs < <(sed -n 's/.*Total: \([0-9]*\), Errors: \([0-9]*\), Failed: \([0-9]*\).*/\1 \3 \2/p' "$log" | tail -1)
   [ -n "${total:-}" ] || { total=0; fails=0; errs=1; status=1; }
   passed=$((passed + total - fails - errs)); failed=$((failed + fails + errs))

@@ -2,6 +2,8 @@
 # Starts the vault under Mono, with the stand-in server (stubs/server) answering on this machine
 # for the update feed, feedback and error reports. Arguments go to Zalnezo.exe.
 cd "$(dirname "$0")"
+# The feedback and error-report endpoints in Zalnezo.exe.config name port 8731; STANDIN_PORT moves
+# the server and the proxy only.
 port=${STANDIN_PORT:-8731}
 mono stubs/server/bin/Debug/server.exe --port "$port" --ignore-stdin --log-dir stubs/server > /dev/null 2>&1 &
 server=$!

@@ -279,7 +279,7 @@ Public Class Printing
                      .TelephoneFaxCallingCode(rkiv), .TelephoneFax(rkiv), .TelephoneFaxExt(rkiv))
                     If Not String.IsNullOrEmpty(field) Then
                         PrintElements.Enqueue( _
-                         New RecordFieldPrintElement(rm.GetString("DescriptorTelephoneMobile"), field, indents))
+                         New RecordFieldPrintElement(rm.GetString("DescriptorTelephoneFax"), field, indents))
                     End If
 
                     field = .Email1(rkiv)

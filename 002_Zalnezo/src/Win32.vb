@@ -312,7 +312,7 @@ Public Class Win32
 	Public Declare Auto Function CreateWindowEx Lib "user32.dll" (dwExStyle As Integer, ByVal lpClassName As String, ByVal lpWindowName As String, dwStyle As WindowStyle, x As Integer, y As Integer, nWidth As Integer, nHeight As Integer, hWndParent As IntPtr, hMenu As Integer, hInstance As Integer, lpParam As Integer) As IntPtr
 	Public Declare Auto Function DestroyWindow Lib "user32.dll" (hWnd As IntPtr) As Boolean
 	Public Declare Auto Function EnableWindow Lib "user32.dll" (hWnd As IntPtr, bEnable As Boolean) As Boolean
-	Public Declare Auto Function FindWindowEx Lib "user32.dll" (hwndParent As IntPtr, hwndChildAfter As IntPtr, ByVal lpszClass As String, ByVal lpszWindow As String) As IntPtr
+	Public Declare Auto Function FindWindowEx Lib "user32.dll" (hwndParent As IntPtr, hwndChildAfter As IntPtr, ByVal lpszClass As String, <MarshalAs(UnmanagedType.LPTStr)> ByVal lpszWindow As String) As IntPtr
 	Public Declare Auto Function FlashWindowEx Lib "user32.dll" (ByRef pfwi As FlashWindowInfo) As Boolean
 	Public Declare Auto Function GetForegroundWindow Lib "user32.dll" () As IntPtr
 	Public Declare Auto Function GetWindow Lib "user32.dll" (hWnd As IntPtr, uCmd As GetWindowCmd) As IntPtr

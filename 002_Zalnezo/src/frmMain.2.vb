@@ -61,8 +61,6 @@ Partial Public Class frmMain
             If (Users.CurrentUser.Key Is Nothing) Then ApplicationLocked()
         End If
 
-        ' Setup status bar items
-        Me.btnApplicationLockStatus.DefaultItem = Me.itmStatusBarLockApplication
         ' A pending restart takes precedence over an available update. Only one of the two
         ' notifications is shown at startup.
         If (Version.Update.RestartRequired = True) Then

@@ -331,8 +331,9 @@ Partial Public Class frmMain
             ' Serialize the list item
             serializedListItem = Zalnezo.Marshal.Serialization.SerializeListItem(listItem, Users.CurrentUser)
             
-            ' Store it on the clipboard
-            System.Windows.Forms.Clipboard.SetData(Zalnezo.Marshal.Clipboard.DataFormats.PasswordVault5ListItem, serializedListItem)
+            ' Store a copy on the clipboard: Mono's clipboard keeps the array it is given, and the
+            ' buffer itself is zeroed below
+            System.Windows.Forms.Clipboard.SetData(Zalnezo.Marshal.Clipboard.DataFormats.PasswordVault5ListItem, serializedListItem.Clone())
             
             ' Return success
             Return True
@@ -380,7 +381,7 @@ Partial Public Class frmMain
                 If Not Zalnezo.Marshal.Security.CheckKeys(Users.CurrentUser, Nothing, False) Then Return
                 
                 ' Retrieve the serialized list item from the clipboard
-                If System.Windows.Forms.Clipboard.GetDataObject().GetDataPresent(Zalnezo.Marshal.Clipboard.DataFormats.PasswordVault5ListItem) Then
+                If System.Windows.Forms.Clipboard.ContainsData(Zalnezo.Marshal.Clipboard.DataFormats.PasswordVault5ListItem) Then
                     ' Deserialize the list item
                     Dim userKeys As New Zalnezo.Users.UserCollection
                     ' The deserializer fills userKeys and pastedHotKeys. The same instances are
@@ -533,7 +534,7 @@ Partial Public Class frmMain
     Private ReadOnly Property PasteAvailable() As Boolean
         Get
             ' Determine the selected node
-            If System.Windows.Forms.Clipboard.GetDataObject.GetDataPresent(Zalnezo.Marshal.Clipboard.DataFormats.PasswordVault5ListItem) Then
+            If System.Windows.Forms.Clipboard.ContainsData(Zalnezo.Marshal.Clipboard.DataFormats.PasswordVault5ListItem) Then
                 If Zalnezo.File.Files.Count = 1 Then
                     Return True
                 ElseIf Zalnezo.File.Files.Count > 1 Then

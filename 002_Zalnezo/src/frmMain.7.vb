@@ -331,10 +331,10 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' The default item of the status bar's lock button, so a click on the button locks an
+    ''' Also handles a click on the status bar's lock button, which locks an
     ''' unlocked application and asks for the password to unlock a locked one.
     ''' </summary>
-    Private Sub itmStatusBarLockApplication_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles itmStatusBarLockApplication.Click
+    Private Sub itmStatusBarLockApplication_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles itmStatusBarLockApplication.Click, btnApplicationLockStatus.ButtonClick
         If Users.CurrentUser Is Nothing Then Return
 
         If Marshal.Security.IsApplicationLocked Then
@@ -923,9 +923,7 @@ Partial Public Class frmMain
         Dim count As Integer
         For Each child As TreeNode In node.Nodes
             If Not child.Tag Is Nothing Then
-                If TypeOf node.Tag Is File.VaultFile Then
-                    count += GetTreeNodeRecordCount(child)
-                ElseIf TypeOf child.Tag Is List.ListItem.Group Then
+                If TypeOf child.Tag Is List.ListItem.Group Then
                     count += GetTreeNodeRecordCount(child)
                 ElseIf TypeOf child.Tag Is List.ListItem.Record Then
                     count += 1

@@ -15,7 +15,7 @@ Public Class frmSelectUser
             For Each usr As Users.User In vaultFile.Users
                 Dim lvi As New ListViewItem
                 With lvi
-                    If Me.Users.Equals(Zalnezo.Users.CurrentUser) Then
+                    If usr.Equals(Zalnezo.Users.CurrentUser) Then
                         .Text = Zalnezo.Users.CurrentUser.Name
                     Else
                         .Text = usr.Name

@@ -415,8 +415,8 @@ Partial Public Class UI
 
         Public Shared Sub HideWindow()
             If frmExpiredPasswords IsNot Nothing Then
-                frmExpiredPasswords.Hide()
                 frmExpiredPasswords.ShowInTaskbar = False
+                frmExpiredPasswords.Hide()
             End If
         End Sub
 

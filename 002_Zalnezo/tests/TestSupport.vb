@@ -135,6 +135,14 @@ Public MustInherit Class VaultTest
 
     ''' <summary>Leaves no window, open file or current user behind for the next test.</summary>
     Public Overridable Sub Dispose() Implements IDisposable.Dispose
+        ' A main window is closed, not only disposed, so it leaves the vault's events; with the
+        ' files closed first it asks nothing. The last one ends the message loop: its quit
+        ' message is taken here, or the next dialog would end at once.
+        Zalnezo.File.FileOperations.CloseAll()
+        For Each main As Zalnezo.frmMain In Application.OpenForms.OfType(Of Zalnezo.frmMain)().ToList()
+            main.Close()
+        Next
+        Application.DoEvents()
         For Each open As Form In Application.OpenForms.Cast(Of Form)().ToList()
             open.Dispose()
         Next

@@ -13,7 +13,8 @@
  * Failures set a per-thread last error that GetLastError returns.
  *
  * The window, shell, session and accessibility entries stand in for a desktop that Linux lacks:
- * they answer "no such window", "nothing found" or plain success, as their callers expect.
+ * they answer "no such window", "nothing found" or plain success, as their callers expect. Only
+ * the foreground window can be given: WIN32STUB_FOREGROUND_PID names the process that owns it.
  */
 
 #include <stdint.h>
@@ -654,9 +655,21 @@ EXPORT BOOL FlashWindowEx(void *pfwi)
 	return FALSE;
 }
 
+/*
+ * There is no foreground window, unless WIN32STUB_FOREGROUND_PID names a process: then one
+ * window stands for that process's top window (a browser that a stand-in helper plays, say).
+ */
+#define FOREGROUND_WINDOW ((void *)0xF0F0)
+
+static int32_t foreground_pid(void)
+{
+	const char *pid = getenv("WIN32STUB_FOREGROUND_PID");
+	return pid ? (int32_t)atoi(pid) : 0;
+}
+
 EXPORT void *GetForegroundWindow(void)
 {
-	return NULL;
+	return foreground_pid() > 0 ? FOREGROUND_WINDOW : NULL;
 }
 
 EXPORT void *GetWindow(void *hWnd, int32_t uCmd)
@@ -675,9 +688,12 @@ EXPORT BOOL GetWindowPlacement(void *hWnd, void *lpwndpl)
 
 EXPORT int32_t GetWindowThreadProcessId(void *hWnd, int32_t *lpdwProcessId)
 {
-	(void)hWnd;
-	(void)lpdwProcessId;
-	return 0;
+	int32_t pid = foreground_pid();
+	if (hWnd != FOREGROUND_WINDOW || pid <= 0)
+		return 0;
+	if (lpdwProcessId)
+		*lpdwProcessId = pid;
+	return pid;
 }
 
 EXPORT BOOL IsIconic(void *hWnd)
@@ -688,8 +704,7 @@ EXPORT BOOL IsIconic(void *hWnd)
 
 EXPORT BOOL IsWindow(void *hWnd)
 {
-	(void)hWnd;
-	return FALSE;
+	return hWnd == FOREGROUND_WINDOW && foreground_pid() > 0;
 }
 
 EXPORT BOOL IsWindowVisible(void *hWnd)

@@ -630,7 +630,7 @@ Partial Public Class SmartAutoComplete
 
             Try
                 responseBuffer = Nothing
-                response = "Response: " & response & Environment.NewLine
+                response = "Response: " & response & vbCrLf
                 Select Case protocol
                     Case SocketConnectionProtocol.Socket
                         responseBuffer = Encoding.UTF8.GetBytes(response)

@@ -27,7 +27,7 @@ Partial Public Class SmartAutoComplete
                         stream.WriteTimeout = 2000
 
                         'get the native messaging host process id...
-                        Dim bytesToSend() As Byte = System.Text.ASCIIEncoding.ASCII.GetBytes("Command: get-process-id" + System.Environment.NewLine)
+                        Dim bytesToSend() As Byte = System.Text.ASCIIEncoding.ASCII.GetBytes("Command: get-process-id" + vbCrLf)
                         stream.Write(bytesToSend, 0, bytesToSend.Length)
                         Dim buffer(client.ReceiveBufferSize - 1) As Byte
                         stream.Read(buffer, 0, buffer.Length)
@@ -44,7 +44,7 @@ Partial Public Class SmartAutoComplete
                         'allow set foreground window for the native messaging host...
                         Win32.AllowSetForegroundWindow(processId)
 
-                        command = "Command: " & command & System.Environment.NewLine
+                        command = "Command: " & command & vbCrLf
                         bytesToSend = System.Text.ASCIIEncoding.ASCII.GetBytes(command)
                         stream.Write(bytesToSend, 0, bytesToSend.Length)
                         ReDim buffer(client.ReceiveBufferSize - 1)
