@@ -3,8 +3,7 @@ Partial Public Class frmMain
     
     ''' <summary>
     ''' Removes one record, logs it as deleted for the current user, marks its file modified, then
-    ''' closes it. Unlike DeleteGroupIterateChildren, the record is closed only after the log entry
-    ''' is written.
+    ''' closes it. The record is closed only after the log entry is written, which reads its name.
     ''' </summary>
     Private Sub DeleteRecord(ByVal record As Zalnezo.List.ListItem.Record)
         Dim password As Zalnezo.List.ListItem.Password = Nothing
@@ -111,19 +110,19 @@ Partial Public Class frmMain
         
         ' Remove child items
         For Each item As Zalnezo.List.ListItem In childItemsToDelete
-          ' The record leaves its parent before it is closed and logged, the same as in a
+          ' The record leaves its parent and is logged before it is closed, the same as in a
           ' single-record delete.
           If TypeOf item Is Zalnezo.List.ListItem.Password Then
             Dim password As Zalnezo.List.ListItem.Password = CType(item, Zalnezo.List.ListItem.Password)
             password.Parent.Items.Remove(password)
-            password.Close()
             password.File.Logging.Log(Logging.LogEntryAction.PasswordDeleted, Zalnezo.Users.CurrentUser, password)
+            password.Close()
             password.File.Modified = True
           ElseIf TypeOf item Is Zalnezo.List.ListItem.Identity Then
             Dim identity As Zalnezo.List.ListItem.Identity = CType(item, Zalnezo.List.ListItem.Identity)
             identity.Parent.Items.Remove(identity)
-            identity.Close()
             identity.File.Logging.Log(Logging.LogEntryAction.IdentityDeleted, Zalnezo.Users.CurrentUser, identity)
+            identity.Close()
             identity.File.Modified = True
           ElseIf TypeOf item Is Zalnezo.List.ListItem.Group Then
             Dim group As Zalnezo.List.ListItem.Group = CType(item, Zalnezo.List.ListItem.Group)

@@ -432,7 +432,7 @@ Partial Class pnlPasswordDetail
         Me.tblSecurity.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
         Me.tblSecurity.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle())
         Me.tblSecurity.Controls.Add(Me.lblDatePasswordModifiedDescriptor, 0, 2)
-        Me.tblSecurity.Controls.Add(Me.lblDatePasswordModifiedValue, 0, 2)
+        Me.tblSecurity.Controls.Add(Me.lblDatePasswordModifiedValue, 1, 2)
         Me.tblSecurity.Controls.Add(Me.lblDateModifiedDescriptor, 0, 1)
         Me.tblSecurity.Controls.Add(Me.lblSharingDescriptor, 0, 0)
         Me.tblSecurity.Controls.Add(Me.lblSharingValue, 1, 0)

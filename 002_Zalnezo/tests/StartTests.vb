@@ -16,34 +16,29 @@ Public Class StartTests
 
         Assert.Equal("frmProductKey", seen.Single().Split(":"c)(0))
         Assert.Equal(Version.ReleaseType.Trial, Version.Release)
-        Using main As New frmMain
-            main.Show()
-            Dim detail = DirectCast(Field(main, "pnlDetail"), Panel)
-            Assert.IsType(Of pnlStartPage)(detail.Controls.Cast(Of Control)().Single())
-        End Using
+        Dim detail = DirectCast(Field(MainWindow(), "pnlDetail"), Panel)
+        Assert.IsType(Of pnlStartPage)(detail.Controls.Cast(Of Control)().Single())
     End Sub
 
     <Fact>
     Public Sub NewVaultFileCreatesTheFileWithItsFirstUser()
         Dim path As String = IO.Path.Combine(NewFolder(), "new.pvf")
-        Using main As New frmMain
-            main.Show()
-            Answering(Sub() DirectCast(Field(main, "itmNewVaultFile"), ToolStripMenuItem).PerformClick(),
-                      ChooseFile(path),
-                      Sub(f)
-                          Dim user = DirectCast(Field(f, "NewUserControl"), NewUserControl)
-                          DirectCast(Field(user, "txtUsername"), TextBox).Text = "alice"
-                          DirectCast(Field(user, "txtPassword"), TextBox).Text = "Correct-Horse-9"
-                          DirectCast(Field(f, "btnOK"), Button).PerformClick()
-                      End Sub,
-                      Sub(f)
-                          DirectCast(Field(f, "txtPassword"), TextBox).Text = "Correct-Horse-9"
-                          DirectCast(Field(f, "btnOK"), Button).PerformClick()
-                      End Sub)
+        Dim main = MainWindow()
+        Answering(Sub() DirectCast(Field(main, "itmNewVaultFile"), ToolStripMenuItem).PerformClick(),
+                  ChooseFile(path),
+                  Sub(f)
+                      Dim user = DirectCast(Field(f, "NewUserControl"), NewUserControl)
+                      DirectCast(Field(user, "txtUsername"), TextBox).Text = "alice"
+                      DirectCast(Field(user, "txtPassword"), TextBox).Text = "Correct-Horse-9"
+                      DirectCast(Field(f, "btnOK"), Button).PerformClick()
+                  End Sub,
+                  Sub(f)
+                      DirectCast(Field(f, "txtPassword"), TextBox).Text = "Correct-Horse-9"
+                      DirectCast(Field(f, "btnOK"), Button).PerformClick()
+                  End Sub)
 
-            Assert.Equal("alice", Users.CurrentUser.Name)
-            Assert.Equal(path, File.Files.Item(0).Path)
-        End Using
+        Assert.Equal("alice", Users.CurrentUser.Name)
+        Assert.Equal(path, File.Files.Item(0).Path)
     End Sub
 
 End Class

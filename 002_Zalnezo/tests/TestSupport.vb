@@ -32,6 +32,16 @@ Public Module TestSupport
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A main window shown as modMain shows it. The test's end closes it (VaultTest.Dispose), so it
+    ''' leaves the vault's shared events; a window only disposed would stay on them.
+    ''' </summary>
+    Public Function MainWindow() As Zalnezo.frmMain
+        Dim main As New Zalnezo.frmMain
+        main.Show()
+        Return main
+    End Function
+
     ''' <summary>A new empty folder under the test home.</summary>
     Public Function NewFolder() As String
         Dim path As String = IO.Path.Combine(Home, Guid.NewGuid().ToString("N"))
