@@ -220,10 +220,11 @@ Partial Public Class File
                     ' Records and groups follow the root group's own fields.
                     OpenVersion5IterateChildren(file, file.Items, binaryReader)
                     ' The audit log block exists only from format 5.1.0 on. Its bytes are present
-                    ' only when logging is enabled.
+                    ' only when the saved flag is set, whatever a logging policy says now.
                     If fileFormatVersion.CompareTo(New System.Version(5, 1, 0)) >= 0 Then
-                        file.Logging.Enabled = binaryReader.ReadBoolean
-                        If file.Logging.Enabled Then
+                        Dim logSaved As Boolean = binaryReader.ReadBoolean
+                        file.Logging.Enabled = logSaved
+                        If logSaved Then
                             file.Logging.ImportSecure(binaryReader.ReadBytes(binaryReader.ReadInt32))
                         End If
                     End If

@@ -16,14 +16,14 @@ Public Class Install
 #Region "Installer Overrides"
 
     Public Overrides Sub Uninstall(ByVal savedState As System.Collections.IDictionary)
-        ' Removes the previous version's startup value from the current user's Run key. A missing
-        ' key or value is skipped, and any error is swallowed so uninstall still completes.
+        ' Removes the startup value that Options.AutoStart writes from the current user's Run key. A
+        ' missing key or value is skipped, and any error is swallowed so uninstall still completes.
         MyBase.Uninstall(savedState)
 
         Dim runkey As RegistryKey = Nothing
         Try
             runkey = Registry.CurrentUser.OpenSubKey("Software\\Microsoft\\Windows\\CurrentVersion\\Run", True)
-            If runkey IsNot Nothing Then runkey.DeleteValue("Regex Password Vault 4", False)
+            If runkey IsNot Nothing Then runkey.DeleteValue("Regex Password Vault 5", False)
         Catch
         Finally
             If runkey IsNot Nothing Then runkey.Close()
