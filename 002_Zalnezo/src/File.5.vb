@@ -710,6 +710,7 @@ Partial Public Class File
                     Me.Items.Description = Me.Name
                     ' GetFileName keeps only the name, e.g. "vault\home.dat" gives "home.dat".
                     Me.Watcher.Filter = System.IO.Path.GetFileName(newPath)
+                    Me.Watcher.Path = System.IO.Path.GetDirectoryName(newPath)
 
                     ' Closed only after a successful save, so a failed save can still fall back to
                     ' the old open file.

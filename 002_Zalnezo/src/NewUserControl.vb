@@ -262,7 +262,7 @@ Public Class NewUserControl
             ' Cancelling the confirmation returns False and leaves the entered values as they are.
             ' A mismatch shows a message and asks again.
             If passwordForm.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                If String.Compare(passwordForm.txtPassword.Text, Me.txtPassword.Text, True, System.Globalization.CultureInfo.InvariantCulture) = 0 _
+                If String.Compare(passwordForm.txtPassword.Text, Me.txtPassword.Text, False, System.Globalization.CultureInfo.InvariantCulture) = 0 _
                         AndAlso String.Compare(passwordForm.txtCode.Text, Me.txtSecurityCode.Text, True, System.Globalization.CultureInfo.InvariantCulture) = 0 Then
                     Exit Do
                 Else

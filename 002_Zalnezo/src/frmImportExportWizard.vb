@@ -1244,6 +1244,8 @@ Partial Public Class frmImportExportWizard
                     ' it while this is True.
                     Me.OperationInProgress = True
                     Dim importStatus As File.ImportOperations.ImportFileResult = toImport.Import(destinationFile, currentUser, AddressOf Me.OperationProgressHandler)
+                    ' Cleared before DialogResult is set, since setting it closes the form at once.
+                    Me.OperationInProgress = False
                     Select Case importStatus
                         Case File.ImportOperations.ImportFileResult.Success
                             ' The new vault is added to File.Files and the new user made current
@@ -1324,6 +1326,7 @@ Partial Public Class frmImportExportWizard
                 If Marshal.Security.CheckKeys(Users.CurrentUser, reloadUserCollection, False) Then
                     Me.OperationInProgress = True
                     Dim result As File.ExportOperations.ExportFileResult = toExport.Export(m_VaultFile, Users.CurrentUser, AddressOf OperationProgressHandler)
+                    Me.OperationInProgress = False
                     ' Only Success sets OK here.
                     Select Case result
                         Case File.ExportOperations.ExportFileResult.Success

@@ -523,6 +523,9 @@ Public Class frmUpgradeWizard
                 End SyncLock
             End If
 
+            ' The import is over: setting DialogResult below closes the form at once, which the
+            ' FormClosing handler would refuse (and reset the result) while this flag is set.
+            Me.m_ImportInProgress = False
             ' Result values other than Success and UnspecifiedFailure leave DialogResult unchanged
             ' before the form closes.
             Select Case result
@@ -537,6 +540,7 @@ Public Class frmUpgradeWizard
 
 
         Catch ex As File.ImportOperations.Version2VaultFile.IncompleteVersion2VaultFileException
+            Me.m_ImportInProgress = False
             Dim stringResources = New System.Resources.ResourceManager("Zalnezo.Strings", Assembly.GetExecutingAssembly())
             MsgBox(stringResources.GetString("UpgradeVaultFileIncompleteFileMessage"), MsgBoxStyle.Critical Or MsgBoxStyle.OkOnly, Application.ProductName)
             ' An incomplete version 2 file still counts as an upgrade. The partly filled new file

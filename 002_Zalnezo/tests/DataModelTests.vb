@@ -12,7 +12,7 @@ Public Class DataModelTests
     Private Const AlicePassword As String = "Correct-Horse-9"
 
     ''' <summary>Answers the log-in window for the named user, as typed, and OK.</summary>
-    Friend Shared Function LogIn(ByVal name As String, ByVal password As String) As Action(Of Form)
+    Private Shared Function LogIn(ByVal name As String, ByVal password As String) As Action(Of Form)
         Return Sub(f)
                    Dim users = DirectCast(Field(f, "comUser"), ComboBox)
                    users.SelectedItem = users.Items.Cast(Of Users.User)().Single(Function(u) u.Name = name)
@@ -44,6 +44,8 @@ Public Class DataModelTests
         password.Username(cache) = "alice01"
         password.Password(cache) = "s3cret!"
         password.Comments(cache) = "PIN in the safe"
+        password.Urls.Add("https://bank.example/login", cache, password)
+        password.CustomFields.Add("Account", "12-345", cache, password)
         cache.Dispose()
         cache = New Marshal.Security.RecordKeyIVCache(identity, Users.CurrentUser)
         identity(cache) = "Home"
@@ -74,7 +76,8 @@ Public Class DataModelTests
         Dim password = DirectCast(group.Items(0), ListItem.Password)
         Dim identity = DirectCast(group.Items(1), ListItem.Identity)
         Dim cache As New Marshal.Security.RecordKeyIVCache(password, Users.CurrentUser)
-        Assert.Equal({"Online banking", "alice01", "s3cret!", "PIN in the safe"}, {password(cache), password.Username(cache), password.Password(cache), password.Comments(cache)})
+        Assert.Equal({"Online banking", "alice01", "s3cret!", "PIN in the safe", "https://bank.example/login", "Account", "12-345"},
+                     {password(cache), password.Username(cache), password.Password(cache), password.Comments(cache), password.Url(cache), password.Custom1Descriptor(cache), password.Custom1(cache)})
         cache.Dispose()
         cache = New Marshal.Security.RecordKeyIVCache(identity, Users.CurrentUser)
         Assert.Equal({"Home", "Alice", "Liddell"}, {identity(cache), identity.NameFirst(cache), identity.NameLast(cache)})

@@ -143,11 +143,28 @@ Public MustInherit Class VaultTest
         Assert.True(IO.Directory.Exists(TestSupport.Home))
     End Sub
 
+    ''' <summary>
+    ''' A main window disposed without being closed (a Using block) stays subscribed to the vault's
+    ''' shared events; its handlers are dropped, so the next test's events don't reach it.
+    ''' </summary>
+    Private Shared Sub DropHandlersOfDisposedWindows()
+        For Each t As Type In GetType(Zalnezo.frmMain).Assembly.GetTypes().Where(Function(x) Not x.ContainsGenericParameters)
+            For Each e As EventInfo In t.GetEvents(BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic)
+                Dim f As FieldInfo = t.GetField(e.Name & "Event", BindingFlags.Static Or BindingFlags.NonPublic)
+                Dim handlers = If(f Is Nothing, Nothing, TryCast(f.GetValue(Nothing), [Delegate]))
+                If handlers Is Nothing Then Continue For
+                Dim kept = handlers.GetInvocationList().Where(Function(h) Not (TypeOf h.Target Is Control AndAlso DirectCast(h.Target, Control).IsDisposed)).ToArray()
+                If kept.Length < handlers.GetInvocationList().Length Then f.SetValue(Nothing, [Delegate].Combine(kept))
+            Next
+        Next
+    End Sub
+
     ''' <summary>Leaves no window, open file or current user behind for the next test.</summary>
     Public Overridable Sub Dispose() Implements IDisposable.Dispose
         ' A main window is closed, not only disposed, so it leaves the vault's events; with the
         ' files closed first it asks nothing. The last one ends the message loop: its quit
         ' message is taken here, or the next dialog would end at once.
+        DropHandlersOfDisposedWindows()
         Zalnezo.File.FileOperations.CloseAll()
         For Each main As Zalnezo.frmMain In Application.OpenForms.OfType(Of Zalnezo.frmMain)().ToList()
             main.Close()
