@@ -215,7 +215,7 @@ Partial Public Class File
                   .WriteElementString("country", identityRecord.AddressMailingCountry(keyIVCache))
                   .WriteEndElement()
                   .WriteStartElement("address") : .WriteAttributeString("type", "billing")
-                  .WriteStartElement("language") : If identityRecord.AddressMailingLanguage Is Nothing Then .WriteString(String.Empty) Else .WriteString(identityRecord.AddressMailingLanguage.ISOLanguageCode)
+                  .WriteStartElement("language") : If identityRecord.AddressBillingLanguage Is Nothing Then .WriteString(String.Empty) Else .WriteString(identityRecord.AddressBillingLanguage.ISOLanguageCode)
                   .WriteEndElement()
                   .WriteElementString("line1", identityRecord.AddressBilling1(keyIVCache))
                   .WriteElementString("line2", identityRecord.AddressBilling2(keyIVCache))

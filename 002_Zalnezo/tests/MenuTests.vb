@@ -137,7 +137,7 @@ Public Class MenuTests
     End Sub
 
     <Fact>
-    Public Sub ExpiredPasswordsWindowOpensFromTheViewMenuAndItsCloseButtonKeepsItForLater()
+    Public Sub ExpiredPasswordsWindowOpensFromTheViewMenuAndItsCloseButtonHidesIt()
         UI.ExpiredPasswordsNotification.StartService()
         Try
             Dim main = MainWindow()
@@ -153,7 +153,6 @@ Public Class MenuTests
             UI.ExpiredPasswordsNotification.StopService()
         End Try
     End Sub
-
 
     <Fact>
     Public Sub ToolsCommandsOpenTheirDialogs()
@@ -179,13 +178,31 @@ Public Class MenuTests
         Assert.Contains("zalnezo.chm", seen.Single())
         Assert.Equal("frmAbout", Opens(main, "itmAbout"))
         Assert.Equal("frmFeedback", Opens(main, "itmFeedback"))
-        Assert.Equal("frmUpdate", Opens(main, "itmCheckUpdates"))
         Assert.Equal("frmProductKey", Opens(main, "itmProductKey"))
         Assert.Equal(Version.ReleaseType.Trial, Version.Release)
 
         Version.Release = Version.ReleaseType.RTM
         Dim licensed = MainWindow()
         Assert.DoesNotContain(Item(licensed, "itmProductKey"), DirectCast(Item(licensed, "headHelp"), ToolStripMenuItem).DropDownItems.Cast(Of ToolStripItem)())
+    End Sub
+
+    <Fact>
+    Public Sub UpdateFoundInTheBackgroundIsOfferedByTheHelpMenuAndTheInformationBar()
+        Version.Update.AvailableUpdate = New Version.Update.UpdateInfo("5.2", "", New System.Version(5, 2), "", 0, "")
+        Try
+            Dim main = MainWindow()
+            Assert.Equal("frmUpdate", Opens(main, "itmCheckUpdates"))
+
+            Dim bar = DirectCast(Field(main, "InformationBar"), InformationBar)
+            Assert.True(bar.Visible)
+            Invoke(bar, "OnKeyUp", New KeyEventArgs(Keys.Space))
+            Dim menu = DirectCast(Field(main, "UpdateContextMenu"), ContextMenuStrip)
+            Assert.Equal("frmUpdate", Answering(Sub() menu.Items(0).PerformClick(), Choose(DialogResult.Cancel)).Single().Split(":"c)(0))
+            Item(main, "itmHideUpdateContextMenu").PerformClick()
+            Assert.False(bar.Visible)
+        Finally
+            Version.Update.AvailableUpdate = Nothing
+        End Try
     End Sub
 
     <Fact>
