@@ -3,6 +3,8 @@ Imports System.Windows.Forms
 
 ' WinForms runs on the test thread, and the vault keeps shared (static) state: one test at a time.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+<Assembly: TestCollectionOrderer("Zalnezo.Tests.ByName", "Zalnezo.Tests")>
+<Assembly: TestCaseOrderer("Zalnezo.Tests.ByName", "Zalnezo.Tests")>
 
 ''' <summary>
 ''' What the tests share: a home of their own for the vault's option and data files, and a way to
@@ -178,5 +180,22 @@ Public MustInherit Class VaultTest
         Zalnezo.Version.Release = Zalnezo.Version.ReleaseType.RTM
         Zalnezo.Version.TrialMode = False
     End Sub
+
+End Class
+
+''' <summary>
+''' Runs the test classes, and the tests in each, in the order of their names, so that a run's order
+''' is the same wherever the checkout lies.
+''' </summary>
+Public Class ByName
+    Implements Xunit.ITestCollectionOrderer, Xunit.Sdk.ITestCaseOrderer
+
+    Public Function OrderTestCollections(ByVal collections As IEnumerable(Of Xunit.Abstractions.ITestCollection)) As IEnumerable(Of Xunit.Abstractions.ITestCollection) Implements Xunit.ITestCollectionOrderer.OrderTestCollections
+        Return collections.OrderBy(Function(c) c.DisplayName, StringComparer.Ordinal)
+    End Function
+
+    Public Function OrderTestCases(Of T As Xunit.Abstractions.ITestCase)(ByVal testCases As IEnumerable(Of T)) As IEnumerable(Of T) Implements Xunit.Sdk.ITestCaseOrderer.OrderTestCases
+        Return testCases.OrderBy(Function(c) c.TestMethod.Method.Name, StringComparer.Ordinal)
+    End Function
 
 End Class
