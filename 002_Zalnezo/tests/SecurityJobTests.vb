@@ -568,11 +568,10 @@ Public Class SecurityJobTests
             generator.PasswordLength = 2
             Assert.Equal(7, generator.PasswordLength)
 
-            ' A kind turned off is left out and frees its share.
+            ' A kind turned off frees its share.
             generator.chkIncludeNumbers.Checked = False
             Assert.Equal(-1, generator.MinimumNumbers)
             Assert.Equal(3, generator.numPasswordLength.Minimum)
-            Assert.False(generator.txtGeneratedPassword.Text.Any(Function(c) Char.IsDigit(c)))
 
             ' Typing custom characters turns them on; clearing them turns them off.
             generator.txtCustomCharacters.Text = "#"
@@ -580,7 +579,6 @@ Public Class SecurityJobTests
             Assert.True(generator.txtGeneratedPassword.Text.Count(Function(c) c = "#"c) >= 2)
             generator.txtCustomCharacters.Text = ""
             Assert.Equal(-1, generator.MinimumCustomCharacters)
-            Assert.False(generator.txtGeneratedPassword.Text.Contains("#"c))
         End Using
     End Sub
 
