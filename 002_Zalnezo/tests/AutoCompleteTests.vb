@@ -63,7 +63,7 @@ Public Class AutoCompleteTests
                                                       Return Ask(client.GetStream(), "Command: autocomplete-password" & vbCrLf)
                                                   End Using
                                               End Function)
-        Dim seen = Answering(Sub() Pump(Function() answer.IsCompleted), Choose(DialogResult.OK))
+        Dim seen = Answering(Sub() WaitFor(Function() answer.IsCompleted), Choose(DialogResult.OK))
 
         Assert.Equal("Response: ERROR_NO_LOGIN" & vbCrLf, answer.Result)
         Assert.Contains("log on", seen.Single())
@@ -83,7 +83,7 @@ Public Class AutoCompleteTests
                                                     " --trigger password --sessions 1 --timeout 30") With {
                                    .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
         Environment.SetEnvironmentVariable("WIN32STUB_FOREGROUND_PID", helper.Id.ToString())
-        Assert.Empty(Answering(Sub() Pump(Function() helper.HasExited, 60)))
+        Assert.Empty(Answering(Sub() WaitFor(Function() helper.HasExited, 60)))
 
         Dim page As String = helper.StandardOutput.ReadToEnd()
         Assert.Contains("field username [text] = bob", page)
@@ -188,15 +188,6 @@ Public Class AutoCompleteTests
         ReDim Preserve buffer(count - 1)
         Return buffer
     End Function
-
-    Private Shared Sub Pump(ByVal done As Func(Of Boolean), Optional ByVal seconds As Integer = 10)
-        Dim deadline As Date = Date.Now.AddSeconds(seconds)
-        Do Until done()
-            If Date.Now > deadline Then Throw New TimeoutException()
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop
-    End Sub
 
     Private Shared Function HelperPath() As String
         Dim testFolder As String = IO.Path.GetDirectoryName(GetType(AutoCompleteTests).Assembly.Location)

@@ -9,25 +9,13 @@ Imports Zalnezo.List
 Public Class DataModelTests
     Inherits VaultTest
 
-    Private Const AlicePassword As String = "Correct-Horse-9"
-
-    ''' <summary>Answers the log-in window for the named user, as typed, and OK.</summary>
-    Private Shared Function LogIn(ByVal name As String, ByVal password As String) As Action(Of Form)
-        Return Sub(f)
-                   Dim users = DirectCast(Field(f, "comUser"), ComboBox)
-                   users.SelectedItem = users.Items.Cast(Of Users.User)().Single(Function(u) u.Name = name)
-                   DirectCast(Field(f, "txtPassword"), TextBox).Text = password
-                   DirectCast(Field(f, "btnOK"), Button).PerformClick()
-               End Sub
-    End Function
-
     ''' <summary>
     ''' A saved vault of alice's with a group "Bank" holding a password and an identity, and a
     ''' second user, bob, who has access to neither. Everything is closed again afterwards.
     ''' </summary>
     Private Shared Function SavedVault() As String
         Dim path As String = IO.Path.Combine(NewFolder(), "model.pvf")
-        Dim alice As New Users.User("alice", AlicePassword)
+        Dim alice As New Users.User("alice", Secret)
         Assert.True(File.FileOperations.NewVaultFile(path, alice, False))
         Dim vault = File.CurrentFile
         vault.Users.Add(New Users.User("bob", "Battery-Staple-7"))
@@ -64,7 +52,7 @@ Public Class DataModelTests
         Dim path = SavedVault()
 
         Dim result As File.FileOperations.OpenResult
-        Answering(Sub() result = File.FileOperations.Open(path, False), LogIn("alice", AlicePassword))
+        Answering(Sub() result = File.FileOperations.Open(path, False), LogOn("alice", Secret))
 
         Assert.Equal(File.FileOperations.OpenResult.Success, result)
         Assert.Equal("alice", Users.CurrentUser.Name)
@@ -88,7 +76,7 @@ Public Class DataModelTests
     Public Sub SecondUserWithoutAccessDoesNotSeeTheRecords()
         Dim path = SavedVault()
 
-        Answering(Sub() File.FileOperations.Open(path, False), LogIn("bob", "Battery-Staple-7"))
+        Answering(Sub() File.FileOperations.Open(path, False), LogOn("bob", "Battery-Staple-7"))
 
         Assert.Equal("bob", Users.CurrentUser.Name)
         Dim group = DirectCast(File.CurrentFile.Items.Items(0), ListItem.Group)
@@ -103,7 +91,7 @@ Public Class DataModelTests
 
         Dim result As File.FileOperations.OpenResult
         Dim seen = Answering(Sub() result = File.FileOperations.Open(path, False),
-                             LogIn("alice", "correct-horse-9"), Choose(DialogResult.OK), Choose(DialogResult.Cancel))
+                             LogOn("alice", "correct-horse-9"), Choose(DialogResult.OK), Choose(DialogResult.Cancel))
 
         Assert.StartsWith("frmPassword", seen(0))
         Assert.Contains("not correct", seen(1))

@@ -8,32 +8,12 @@ Imports Zalnezo
 Public Class FileJobTests
     Inherits VaultTest
 
-    Private Const AlicePassword As String = "Correct-Horse-9"
-
     Private Shared Function Item(ByVal owner As Object, ByVal name As String) As ToolStripItem
         Return DirectCast(Field(owner, name), ToolStripItem)
     End Function
 
     Private Shared Function Detail(ByVal main As frmMain) As Control
         Return DirectCast(Field(main, "pnlDetail"), Panel).Controls(0)
-    End Function
-
-    ''' <summary>Answers the new-user window as typed, and OK.</summary>
-    Private Shared Function NewUser(ByVal name As String, ByVal password As String) As Action(Of Form)
-        Return Sub(f)
-                   Dim user = DirectCast(Field(f, "NewUserControl"), NewUserControl)
-                   DirectCast(Field(user, "txtUsername"), TextBox).Text = name
-                   DirectCast(Field(user, "txtPassword"), TextBox).Text = password
-                   DirectCast(Field(f, "btnOK"), Button).PerformClick()
-               End Sub
-    End Function
-
-    ''' <summary>Answers a password window with the password, as typed, and OK.</summary>
-    Private Shared Function Typed(ByVal password As String) As Action(Of Form)
-        Return Sub(f)
-                   DirectCast(Field(f, "txtPassword"), TextBox).Text = password
-                   DirectCast(Field(f, "btnOK"), Button).PerformClick()
-               End Sub
     End Function
 
     ''' <summary>Clicks a command link of frmCommandLinkDialog, counted from 0.</summary>
@@ -46,9 +26,9 @@ Public Class FileJobTests
     ''' turned off for it, as the Backup tab of the options does.
     ''' </summary>
     Private Shared Function NewVault(ByVal main As frmMain, ByVal path As String) As File.VaultFile
-        Answering(Sub() Item(main, "itmNewVaultFile").PerformClick(), ChooseFile(path), NewUser("alice", AlicePassword), Typed(AlicePassword))
-        File.CurrentFile.BackupParams.BackupOnSave = False
-        Return File.CurrentFile
+        Dim vault As File.VaultFile = TestSupport.NewVault(main, path)
+        vault.BackupParams.BackupOnSave = False
+        Return vault
     End Function
 
     Private Shared Sub Save(ByVal main As frmMain)
@@ -60,19 +40,9 @@ Public Class FileJobTests
         Invoke(GetType(File.AutoSave), "TimerElapsed", Nothing, Nothing)
     End Sub
 
-    ''' <summary>Lets the window handle what other threads sent it, until done or 10 s.</summary>
-    Private Shared Sub WaitFor(ByVal done As Func(Of Boolean))
-        Dim until = Date.Now.AddSeconds(10)
-        Do Until done() OrElse Date.Now > until
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop
-    End Sub
-
     <Fact>
     Public Sub NewUserIsRefusedAShortPasswordAndAConfirmationThatDiffers()
-        Dim main As New frmMain
-        main.Show()
+        Dim main = MainWindow()
         Dim userForm As Form = Nothing
         Dim seen = Answering(Sub() Item(main, "itmNewVaultFile").PerformClick(),
                              ChooseFile(IO.Path.Combine(NewFolder(), "new.pvf")),
@@ -82,9 +52,9 @@ Public Class FileJobTests
                              End Sub,
                              Sub(f)
                                  f.DialogResult = DialogResult.OK
-                                 userForm.BeginInvoke(New MethodInvoker(Sub() NewUser("alice", AlicePassword)(userForm)))
+                                 userForm.BeginInvoke(New MethodInvoker(Sub() NewUser("alice", Secret)(userForm)))
                              End Sub,
-                             Typed(AlicePassword.ToLowerInvariant()), Choose(DialogResult.OK), Typed(AlicePassword))
+                             TypePassword(Secret.ToLowerInvariant()), Choose(DialogResult.OK), TypePassword(Secret))
 
         Assert.Contains("8", seen(2))
         Assert.Contains("not correct", seen(4))
@@ -96,15 +66,14 @@ Public Class FileJobTests
     <Fact>
     Public Sub OpenLogsInAfterAWrongPasswordAndRecentFilesOpensItAgain()
         Dim path = IO.Path.Combine(NewFolder(), "open.pvf")
-        Dim main As New frmMain
-        main.Show()
+        Dim main = MainWindow()
         NewVault(main, path)
         Save(main)
         Item(main, "itmCloseVaultFile").PerformClick()
         Assert.Null(Users.CurrentUser)
 
         Dim seen = Answering(Sub() Item(main, "itmOpenVaultFile").PerformClick(),
-                             ChooseFile(path), Typed("Wrong-Horse-9"), Choose(DialogResult.OK), Typed(AlicePassword))
+                             ChooseFile(path), TypePassword("Wrong-Horse-9"), Choose(DialogResult.OK), TypePassword(Secret))
 
         Assert.Contains("not correct", seen(2))
         Assert.Equal("alice", Users.CurrentUser.Name)
@@ -115,7 +84,7 @@ Public Class FileJobTests
         Dim fileMenu = DirectCast(Item(main, "headFile"), ToolStripMenuItem)
         fileMenu.ShowDropDown()
         Dim recent = DirectCast(Item(main, "itmOpenMfuFile"), ToolStripMenuItem).DropDownItems.Cast(Of ToolStripItem)()
-        Answering(Sub() recent.First(Function(i) path.Equals(i.Tag)).PerformClick(), Typed(AlicePassword))
+        Answering(Sub() recent.First(Function(i) path.Equals(i.Tag)).PerformClick(), TypePassword(Secret))
         fileMenu.HideDropDown()
 
         Assert.Equal(path, File.CurrentFile.Path)
@@ -125,8 +94,7 @@ Public Class FileJobTests
     <Fact>
     Public Sub SaveAndSaveAsWriteTheVault()
         Dim folder = NewFolder()
-        Dim main As New frmMain
-        main.Show()
+        Dim main = MainWindow()
         Dim vault = NewVault(main, IO.Path.Combine(folder, "first.pvf"))
 
         Save(main)
@@ -143,8 +111,7 @@ Public Class FileJobTests
 
     <Fact>
     Public Sub AutoSaveWritesAChangedFileOnceTheUsersIntervalHasPassed()
-        Dim main As New frmMain
-        main.Show()
+        Dim main = MainWindow()
         Dim vault = NewVault(main, IO.Path.Combine(NewFolder(), "auto.pvf"))
         Users.CurrentUser.AutoSaveInterval = 1
         File.AutoSave.StartTimer()
@@ -165,8 +132,7 @@ Public Class FileJobTests
 
     <Fact>
     Public Sub AutoSaveLeavesFilesThatAreUnchangedChangedOnDiskReadOnlyOrWithoutInterval()
-        Dim main As New frmMain
-        main.Show()
+        Dim main = MainWindow()
         Dim vault = NewVault(main, IO.Path.Combine(NewFolder(), "auto.pvf"))
         Users.CurrentUser.AutoSaveInterval = 1
         File.AutoSave.StartTimer()
@@ -203,8 +169,7 @@ Public Class FileJobTests
 
     <Fact>
     Public Sub CloseAsksToSaveAChangedFileThenShowsTheStartPage()
-        Dim main As New frmMain
-        main.Show()
+        Dim main = MainWindow()
         Dim vault = NewVault(main, IO.Path.Combine(NewFolder(), "close.pvf"))
 
         Dim seen = Answering(Sub() Item(main, "itmCloseVaultFile").PerformClick(), Choose(DialogResult.Cancel))
@@ -220,8 +185,7 @@ Public Class FileJobTests
 
     <Fact>
     Public Sub FileChangedOnDiskIsReportedAndReloaded()
-        Dim main As New frmMain
-        main.Show()
+        Dim main = MainWindow()
         Dim vault = NewVault(main, IO.Path.Combine(NewFolder(), "shared.pvf"))
         vault.OpenExclusive = False
         Save(main)
@@ -238,7 +202,7 @@ Public Class FileJobTests
         vault.Modified = True
         Answering(Sub() DirectCast(Field(pane, "btnReloadFile"), Button).PerformClick(), Choose(DialogResult.Cancel))
         Assert.Same(vault, File.CurrentFile)
-        Answering(Sub() DirectCast(Field(pane, "btnReloadFile"), Button).PerformClick(), Choose(DialogResult.No), Typed(AlicePassword))
+        Answering(Sub() DirectCast(Field(pane, "btnReloadFile"), Button).PerformClick(), Choose(DialogResult.No), TypePassword(Secret))
 
         Assert.NotSame(vault, File.CurrentFile)
         Assert.False(File.CurrentFile.ModifiedExternal)
@@ -247,8 +211,7 @@ Public Class FileJobTests
 
     <Fact>
     Public Sub SavingOverChangesOnDiskOffersMergeOverwriteOrDiscard()
-        Dim main As New frmMain
-        main.Show()
+        Dim main = MainWindow()
         Dim vault = NewVault(main, IO.Path.Combine(NewFolder(), "shared.pvf"))
         vault.OpenExclusive = False
         Save(main)
@@ -289,14 +252,13 @@ Public Class FileJobTests
     <Fact>
     Public Sub FileOpenForWritingElsewhereOpensReadOnlyAndRefusesToSave()
         Dim path = IO.Path.Combine(NewFolder(), "locked.pvf")
-        Dim main As New frmMain
-        main.Show()
+        Dim main = MainWindow()
         NewVault(main, path)
         Save(main)
         Item(main, "itmCloseVaultFile").PerformClick()
 
         Using otherUser As New IO.FileStream(path, IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.Read)
-            Dim seen = Answering(Sub() Item(main, "itmOpenVaultFile").PerformClick(), ChooseFile(path), Link(0), Typed(AlicePassword))
+            Dim seen = Answering(Sub() Item(main, "itmOpenVaultFile").PerformClick(), ChooseFile(path), Link(0), TypePassword(Secret))
             Assert.StartsWith("frmCommandLinkDialog", seen(1))
             Assert.True(File.CurrentFile.IsReadOnly)
             Assert.Contains("Read-Only", main.Text)
@@ -312,7 +274,7 @@ Public Class FileJobTests
 
     <Fact>
     Public Sub ChangesOnDiskAreReportedForTheFileSavedUnderAnotherFolder()
-        File.FileOperations.NewVaultFile(IO.Path.Combine(NewFolder(), "first.pvf"), New Users.User("alice", AlicePassword), False)
+        File.FileOperations.NewVaultFile(IO.Path.Combine(NewFolder(), "first.pvf"), New Users.User("alice", Secret), False)
         Dim vault = File.CurrentFile
         vault.OpenExclusive = False
         vault.BackupParams.BackupOnSave = False
@@ -328,7 +290,7 @@ Public Class FileJobTests
 
     <Fact>
     Public Sub BackupIsNamedForItsTimeListedNewestFirstAndRestoredOverTheVault()
-        File.FileOperations.NewVaultFile(IO.Path.Combine(NewFolder(), "kept.pvf"), New Users.User("alice", AlicePassword), False)
+        File.FileOperations.NewVaultFile(IO.Path.Combine(NewFolder(), "kept.pvf"), New Users.User("alice", Secret), False)
         Dim vault = File.CurrentFile
         vault.BackupParams.BackupOnSave = False
         vault.Save()
@@ -365,8 +327,7 @@ Public Class FileJobTests
     <Fact>
     Public Sub BackUpMakesACopyThatViewBackupsLists()
         Dim backups = NewFolder()
-        Dim main As New frmMain
-        main.Show()
+        Dim main = MainWindow()
         Dim vault = NewVault(main, IO.Path.Combine(NewFolder(), "kept.pvf"))
         vault.BackupParams.BackupDir = backups
         Save(main)

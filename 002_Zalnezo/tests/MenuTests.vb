@@ -8,30 +8,6 @@ Imports Zalnezo
 Public Class MenuTests
     Inherits VaultTest
 
-    Private Const Password As String = "Correct-Horse-9"
-
-    ''' <summary>A new vault file with its first user, made through the File menu.</summary>
-    Private Shared Function NewVault(ByVal main As frmMain) As File.VaultFile
-        Answering(Sub() Item(main, "itmNewVaultFile").PerformClick(),
-                  ChooseFile(IO.Path.Combine(NewFolder(), "menus.pvf")),
-                  Sub(f)
-                      Dim user = DirectCast(Field(f, "NewUserControl"), NewUserControl)
-                      DirectCast(Field(user, "txtUsername"), TextBox).Text = "alice"
-                      DirectCast(Field(user, "txtPassword"), TextBox).Text = Password
-                      DirectCast(Field(f, "btnOK"), Button).PerformClick()
-                  End Sub,
-                  SignIn())
-        Return File.Files.Item(0)
-    End Function
-
-    ''' <summary>Answers the password dialog with the user's password and OK.</summary>
-    Private Shared Function SignIn() As Action(Of Form)
-        Return Sub(f)
-                   DirectCast(Field(f, "txtPassword"), TextBox).Text = Password
-                   DirectCast(Field(f, "btnOK"), Button).PerformClick()
-               End Sub
-    End Function
-
     Private Shared Function Item(ByVal owner As Object, ByVal name As String) As ToolStripItem
         Return DirectCast(Field(owner, name), ToolStripItem)
     End Function
@@ -79,7 +55,7 @@ Public Class MenuTests
         Dim recent = DirectCast(Item(main, "itmOpenMfuFile"), ToolStripMenuItem)
         DirectCast(Item(main, "headFile"), ToolStripMenuItem).ShowDropDown()
         Dim entry = recent.DropDownItems.Cast(Of ToolStripItem)().Single(Function(i) Equals(i.Tag, vault.Path))
-        Dim seen = Answering(Sub() entry.PerformClick(), SignIn())
+        Dim seen = Answering(Sub() entry.PerformClick(), TypePassword(Secret))
         Assert.StartsWith("frmPassword:", seen.Single())
         Assert.NotSame(vault, File.CurrentFile)
         Assert.Equal(vault.Path, File.CurrentFile.Path)
@@ -87,7 +63,7 @@ Public Class MenuTests
         Assert.Single(recent.DropDownItems)
 
         vault = File.CurrentFile
-        seen = Answering(Sub() Item(main, "itmReloadVaultFile").PerformClick(), SignIn())
+        seen = Answering(Sub() Item(main, "itmReloadVaultFile").PerformClick(), TypePassword(Secret))
         Assert.StartsWith("frmPassword:", seen.Single())
         Assert.NotSame(vault, File.CurrentFile)
 
@@ -162,7 +138,7 @@ Public Class MenuTests
         Assert.Equal("frmPasswordGenerator", Opens(main, "itmGeneratePassword"))
         Assert.Equal("frmSelectUser", Opens(main, "itmManageUsers"))
         Assert.Equal("frmOptions", Opens(main, "itmOptions"))
-        Dim seen = Answering(Sub() Item(main, "itmChangePasswordCode").PerformClick(), SignIn(), Choose(DialogResult.Cancel))
+        Dim seen = Answering(Sub() Item(main, "itmChangePasswordCode").PerformClick(), TypePassword(Secret), Choose(DialogResult.Cancel))
         Assert.Equal({"frmPassword", "frmNewUser"}, seen.Select(Function(s) s.Split(":"c)(0)))
 
         Item(main, "itmWipeKeyIV").PerformClick()
@@ -213,7 +189,7 @@ Public Class MenuTests
 
         lock.PerformButtonClick()
         Assert.True(Marshal.Security.IsApplicationLocked)
-        Dim seen = Answering(Sub() lock.PerformButtonClick(), SignIn())
+        Dim seen = Answering(Sub() lock.PerformButtonClick(), TypePassword(Secret))
         Assert.StartsWith("frmPassword:", seen.Single())
         Assert.False(Marshal.Security.IsApplicationLocked)
 

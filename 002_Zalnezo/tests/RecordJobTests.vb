@@ -8,23 +8,6 @@ Imports Zalnezo
 Public Class RecordJobTests
     Inherits VaultTest
 
-    ''' <summary>A new vault file with its first user, made through the File menu.</summary>
-    Private Shared Function NewVault(ByVal main As frmMain) As File.VaultFile
-        Answering(Sub() Item(main, "itmNewVaultFile").PerformClick(),
-                  ChooseFile(IO.Path.Combine(NewFolder(), "records.pvf")),
-                  Sub(f)
-                      Dim user = DirectCast(Field(f, "NewUserControl"), NewUserControl)
-                      DirectCast(Field(user, "txtUsername"), TextBox).Text = "alice"
-                      DirectCast(Field(user, "txtPassword"), TextBox).Text = "Correct-Horse-9"
-                      DirectCast(Field(f, "btnOK"), Button).PerformClick()
-                  End Sub,
-                  Sub(f)
-                      DirectCast(Field(f, "txtPassword"), TextBox).Text = "Correct-Horse-9"
-                      DirectCast(Field(f, "btnOK"), Button).PerformClick()
-                  End Sub)
-        Return File.Files.Item(0)
-    End Function
-
     Private Shared Function Item(ByVal owner As Object, ByVal name As String) As ToolStripItem
         Return DirectCast(Field(owner, name), ToolStripItem)
     End Function
@@ -60,8 +43,7 @@ Public Class RecordJobTests
 
     <Fact>
     Public Sub GroupIsMadeEditedCollapsedAndDeleted()
-        Dim main As New frmMain
-        main.Show()
+        Dim main = MainWindow()
         Dim vault = NewVault(main)
 
         Answering(Sub() Item(main, "itmAddGroup").PerformClick(), GroupNamed("Banking"))
@@ -90,8 +72,7 @@ Public Class RecordJobTests
     Public Sub PasswordIsMadeWithEveryTabEditedAndDeleted()
         Dim attachment As String = IO.Path.Combine(NewFolder(), "note.txt")
         IO.File.WriteAllText(attachment, "attached")
-        Dim main As New frmMain
-        main.Show()
+        Dim main = MainWindow()
         Dim vault = NewVault(main)
         Users.CurrentUser.AllowMultipleUrls = True
 
@@ -151,8 +132,7 @@ Public Class RecordJobTests
 
     <Fact>
     Public Sub IdentityIsMadeWithItsSettingsEditedAndDeleted()
-        Dim main As New frmMain
-        main.Show()
+        Dim main = MainWindow()
         Dim vault = NewVault(main)
         Dim code As Globalization.CallingCode = Nothing, language As Globalization.Language = Nothing
 
@@ -214,8 +194,7 @@ Public Class RecordJobTests
 
     <Fact>
     Public Sub CutCopyAndPasteMoveAndCopyRecordsAndGroups()
-        Dim main As New frmMain
-        main.Show()
+        Dim main = MainWindow()
         Dim vault = NewVault(main)
         Answering(Sub() Item(main, "itmAddGroup").PerformClick(), GroupNamed("Bank"))
         AddPassword(main, "MyBank")
@@ -260,8 +239,7 @@ Public Class RecordJobTests
 
     <Fact>
     Public Sub SortOrdersRecordsByNameOrDateEitherWayAndGroupsByNameApartFromThem()
-        Dim main As New frmMain
-        main.Show()
+        Dim main = MainWindow()
         Dim vault = NewVault(main)
         For Each name In {"b", "c", "a"}
             Tree(main).SelectedNode = Tree(main).Nodes(0)
@@ -293,8 +271,7 @@ Public Class RecordJobTests
 
     <Fact>
     Public Sub FieldsAreCopiedClearedMaskedAndTheUrlOpened()
-        Dim main As New frmMain
-        main.Show()
+        Dim main = MainWindow()
         Dim vault = NewVault(main)
         Answering(Sub() Item(main, "itmAddPassword").PerformClick(),
                   Sub(f)
@@ -350,8 +327,7 @@ Public Class RecordJobTests
 
     <Fact>
     Public Sub BulkPermissionsShareTheTickedRecordsAndBulkDeleteRemovesThem()
-        Dim main As New frmMain
-        main.Show()
+        Dim main = MainWindow()
         Dim vault = NewVault(main)
         Dim bob As New Users.User("bob", "Battery-Staple-7")
         vault.Users.Add(bob)
@@ -392,8 +368,7 @@ Public Class RecordJobTests
         Version.Release = Version.ReleaseType.RTM
         Answering(Sub() Version.ProductKey.StartupValidateProductKey(), Choose(DialogResult.Cancel))
         Assert.Equal(Version.ReleaseType.Trial, Version.Release)
-        Dim main As New frmMain
-        main.Show()
+        Dim main = MainWindow()
         Dim vault = NewVault(main)
         For i = 1 To 14
             vault.Items.Items.Add(New List.ListItem.Password(Users.CurrentUser, vault))
@@ -418,8 +393,7 @@ Public Class RecordJobTests
 
     <Fact>
     Public Sub RecordsOfAnotherUserAreNotShownDeletedOrPasted()
-        Dim main As New frmMain
-        main.Show()
+        Dim main = MainWindow()
         Dim vault = NewVault(main)
         vault.Logging.Enabled = True
         Dim bob As New Users.User("bob", "Battery-Staple-7")
@@ -448,8 +422,7 @@ Public Class RecordJobTests
 
     <Fact>
     Public Sub GroupDroppedOnTheTreeIsAddedThereBesideItsNamesake()
-        Dim main As New frmMain
-        main.Show()
+        Dim main = MainWindow()
         Dim vault = NewVault(main)
         Answering(Sub() Item(main, "itmAddGroup").PerformClick(), GroupNamed("Bank"))
         AddPassword(main, "MyBank")

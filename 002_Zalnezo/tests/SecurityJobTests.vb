@@ -9,64 +9,7 @@ Imports Zalnezo.List.ListItem
 Public Class SecurityJobTests
     Inherits VaultTest
 
-    Private Const Secret As String = "Correct-Horse-9"
-
 #Region "Helpers"
-
-    ''' <summary>
-    ''' A main window as modMain shows it; the test's end closes it, so it leaves the vault's events.
-    ''' </summary>
-    Private Shared Function MainWindow() As frmMain
-        Dim main As New frmMain
-        main.Show()
-        Return main
-    End Function
-
-    ''' <summary>A new vault file with its first user, alice, made through the File menu.</summary>
-    Private Shared Function NewVault(ByVal main As frmMain) As File.VaultFile
-        Answering(Sub() Click(main, "itmNewVaultFile"),
-                  ChooseFile(IO.Path.Combine(NewFolder(), "security.pvf")),
-                  NewUser("alice", Secret),
-                  TypePassword(Secret))
-        Return File.Files.Item(0)
-    End Function
-
-    ''' <summary>Clicks a menu item, tool button or button of a form or control.</summary>
-    Private Shared Sub Click(ByVal owner As Object, ByVal name As String)
-        Dim target As Object = Field(owner, name)
-        If TypeOf target Is ToolStripItem Then
-            DirectCast(target, ToolStripItem).PerformClick()
-        Else
-            DirectCast(target, Button).PerformClick()
-        End If
-    End Sub
-
-    ''' <summary>Answers frmNewUser with a name and password, as typed, and OK.</summary>
-    Private Shared Function NewUser(ByVal name As String, ByVal password As String) As Action(Of Form)
-        Return Sub(f)
-                   Dim user = DirectCast(Field(f, "NewUserControl"), NewUserControl)
-                   DirectCast(Field(user, "txtUsername"), TextBox).Text = name
-                   DirectCast(Field(user, "txtPassword"), TextBox).Text = password
-                   Click(f, "btnOK")
-               End Sub
-    End Function
-
-    ''' <summary>Answers frmPassword with a password and OK.</summary>
-    Private Shared Function TypePassword(ByVal password As String) As Action(Of Form)
-        Return Sub(f)
-                   DirectCast(Field(f, "txtPassword"), TextBox).Text = password
-                   Click(f, "btnOK")
-               End Sub
-    End Function
-
-    ''' <summary>Answers frmPassword of an opened file: the user picked by name, and a password.</summary>
-    Private Shared Function LogOn(ByVal name As String, ByVal password As String) As Action(Of Form)
-        Return Sub(f)
-                   Dim users = DirectCast(Field(f, "comUser"), ComboBox)
-                   users.SelectedItem = users.Items.Cast(Of Users.User)().First(Function(u) u.Name = name)
-                   TypePassword(password)(f)
-               End Sub
-    End Function
 
     ''' <summary>Brings forward the tab page that holds a control of a properties form.</summary>
     Private Shared Sub ShowTabOf(ByVal form As Form, ByVal name As String)
@@ -77,20 +20,6 @@ Public Class SecurityJobTests
         DirectCast(page.Parent, TabControl).SelectedTab = DirectCast(page, TabPage)
     End Sub
 
-    Private Shared Function AddPassword(ByVal group As Group, ByVal description As String, Optional ByVal username As String = "", Optional ByVal notes As String = "", Optional ByVal user As Users.User = Nothing) As Password
-        Dim p As New Password(If(user, Users.CurrentUser), description, username, "", "", "", "", "", "", "", "", "", "", "", notes,
-                              AutoComplete.AutoCompleteMode.Smart, False, 0, 0, 0, 8, 0, 0, 0, 0, -1, "", group.File)
-        group.Items.Add(p)
-        Return p
-    End Function
-
-    Private Shared Function AddGroup(ByVal parent As Group, ByVal description As String) As Group
-        Dim g As New Group(parent.File) With {.Description = description}
-        parent.Items.Add(g)
-        Return g
-    End Function
-
-    ''' <summary>Lists the records added outside the window, as a refresh (F5) does.</summary>
     Private Shared Sub Refresh(ByVal main As frmMain)
         Invoke(main, "RefreshList", Users.CurrentUser, False, True)
     End Sub
@@ -149,17 +78,17 @@ Public Class SecurityJobTests
         Next
 
         Assert.True(DirectCast(Field(main, "SearchResultsHeader"), Control).Visible)
-        Assert.Equal({"security.pvf", "Bank-Card Login", "Shopping", "Store card"}, Shown(main))
+        Assert.Equal({"vault.pvf", "Bank-Card Login", "Shopping", "Store card"}, Shown(main))
         Assert.Equal("Bank-Card Login", Tree(main).SelectedNode.Text)
 
         Invoke(text, "OnKeyDown", New KeyEventArgs(Keys.Down))
         Assert.Equal("Shopping", Tree(main).SelectedNode.Text)
         Invoke(text, "OnKeyDown", New KeyEventArgs(Keys.Up))
         Invoke(text, "OnKeyDown", New KeyEventArgs(Keys.Up))
-        Assert.Equal("security.pvf", Tree(main).SelectedNode.Text)
+        Assert.Equal("vault.pvf", Tree(main).SelectedNode.Text)
 
         text.SetText("mail")
-        Assert.Equal({"security.pvf", "Mail Server"}, Shown(main))
+        Assert.Equal({"vault.pvf", "Mail Server"}, Shown(main))
 
         Click(Field(main, "SearchResultsHeader"), "btnCancelSearch")
         Assert.False(DirectCast(Field(main, "SearchResultsHeader"), Control).Visible)
@@ -171,7 +100,7 @@ Public Class SecurityJobTests
         Dim main = MainWindow()
         Dim vault = NewVault(main)
         AddPassword(vault.Items, "Bank-Card Login", "bob")
-        AddPassword(vault.Items, "Mail Server", "carol", "the cardinal note")
+        AddPassword(vault.Items, "Mail Server", "carol", notes:="the cardinal note")
         Refresh(main)
 
         Answering(Sub() Click(main, "itmFind"),
@@ -182,7 +111,7 @@ Public Class SecurityJobTests
                   End Sub)
 
         Assert.True(DirectCast(Field(main, "SearchResultsHeader"), Control).Visible)
-        Assert.Equal({"security.pvf", "Mail Server"}, Shown(main))
+        Assert.Equal({"vault.pvf", "Mail Server"}, Shown(main))
         Assert.Equal("Mail Server", Tree(main).SelectedNode.Text)
     End Sub
 
@@ -191,7 +120,7 @@ Public Class SecurityJobTests
         Dim main = MainWindow()
         Dim vault = NewVault(main)
         Dim bank = AddPassword(vault.Items, "Bank-Card Login", "Bob")
-        Dim mail = AddPassword(AddGroup(vault.Items, "Work"), "Mail Server", "carol", "cardinal, red")
+        Dim mail = AddPassword(AddGroup(vault.Items, "Work"), "Mail Server", "carol", notes:="cardinal, red")
         Dim person As New Identity(Users.CurrentUser, vault)
         Dim cache As New Marshal.Security.RecordKeyIVCache(person, Users.CurrentUser)
         person(cache) = "Card holder"

@@ -23,19 +23,7 @@ Public Class StartTests
     <Fact>
     Public Sub NewVaultFileCreatesTheFileWithItsFirstUser()
         Dim path As String = IO.Path.Combine(NewFolder(), "new.pvf")
-        Dim main = MainWindow()
-        Answering(Sub() DirectCast(Field(main, "itmNewVaultFile"), ToolStripMenuItem).PerformClick(),
-                  ChooseFile(path),
-                  Sub(f)
-                      Dim user = DirectCast(Field(f, "NewUserControl"), NewUserControl)
-                      DirectCast(Field(user, "txtUsername"), TextBox).Text = "alice"
-                      DirectCast(Field(user, "txtPassword"), TextBox).Text = "Correct-Horse-9"
-                      DirectCast(Field(f, "btnOK"), Button).PerformClick()
-                  End Sub,
-                  Sub(f)
-                      DirectCast(Field(f, "txtPassword"), TextBox).Text = "Correct-Horse-9"
-                      DirectCast(Field(f, "btnOK"), Button).PerformClick()
-                  End Sub)
+        NewVault(MainWindow(), path)
 
         Assert.Equal("alice", Users.CurrentUser.Name)
         Assert.Equal(path, File.Files.Item(0).Path)

@@ -90,6 +90,73 @@ Public Module TestSupport
         Return seen
     End Function
 
+    ''' <summary>The password of the tests' users.</summary>
+    Public Const Secret As String = "Correct-Horse-9"
+
+    ''' <summary>A new vault file of alice's, made through File, New Vault File; not saved yet.</summary>
+    Public Function NewVault(ByVal main As Zalnezo.frmMain, Optional ByVal path As String = Nothing) As Zalnezo.File.VaultFile
+        Answering(Sub() Click(main, "itmNewVaultFile"), ChooseFile(If(path, IO.Path.Combine(NewFolder(), "vault.pvf"))), NewUser("alice", Secret), TypePassword(Secret))
+        Return Zalnezo.File.CurrentFile
+    End Function
+
+    ''' <summary>Clicks a menu item, tool button or button of a form or control.</summary>
+    Public Sub Click(ByVal owner As Object, ByVal name As String)
+        Dim target As Object = Field(owner, name)
+        If TypeOf target Is ToolStripItem Then DirectCast(target, ToolStripItem).PerformClick() Else DirectCast(target, Button).PerformClick()
+    End Sub
+
+    ''' <summary>Answers frmNewUser with a name and password, as typed, and OK.</summary>
+    Public Function NewUser(ByVal name As String, ByVal password As String) As Action(Of Form)
+        Return Sub(f)
+                   Dim user As Object = Field(f, "NewUserControl")
+                   DirectCast(Field(user, "txtUsername"), TextBox).Text = name
+                   DirectCast(Field(user, "txtPassword"), TextBox).Text = password
+                   Click(f, "btnOK")
+               End Sub
+    End Function
+
+    ''' <summary>Answers a password window (frmPassword) with a password, as typed, and OK.</summary>
+    Public Function TypePassword(ByVal password As String) As Action(Of Form)
+        Return Sub(f)
+                   DirectCast(Field(f, "txtPassword"), TextBox).Text = password
+                   Click(f, "btnOK")
+               End Sub
+    End Function
+
+    ''' <summary>Answers frmPassword of an opened file: the user picked by name, and a password.</summary>
+    Public Function LogOn(ByVal name As String, ByVal password As String) As Action(Of Form)
+        Return Sub(f)
+                   Dim users = DirectCast(Field(f, "comUser"), ComboBox)
+                   users.SelectedItem = users.Items.Cast(Of Zalnezo.Users.User)().Single(Function(u) u.Name = name)
+                   TypePassword(password)(f)
+               End Sub
+    End Function
+
+    ''' <summary>A password record of the current user (or of the one given) added to a group.</summary>
+    Public Function AddPassword(ByVal group As Zalnezo.List.ListItem.Group, ByVal description As String, Optional ByVal username As String = "", Optional ByVal password As String = "",
+                                Optional ByVal url As String = "", Optional ByVal notes As String = "", Optional ByVal user As Zalnezo.Users.User = Nothing) As Zalnezo.List.ListItem.Password
+        Dim p As New Zalnezo.List.ListItem.Password(If(user, Zalnezo.Users.CurrentUser), description, username, "", password, url, "", "", "", "", "", "", "", "", notes,
+                                                    Zalnezo.AutoComplete.AutoCompleteMode.Smart, False, 0, 0, 0, 12, 0, 0, 0, 0, -1, "", group.File)
+        group.Items.Add(p)
+        Return p
+    End Function
+
+    Public Function AddGroup(ByVal parent As Zalnezo.List.ListItem.Group, ByVal description As String) As Zalnezo.List.ListItem.Group
+        Dim g As New Zalnezo.List.ListItem.Group(parent.File) With {.Description = description}
+        parent.Items.Add(g)
+        Return g
+    End Function
+
+    ''' <summary>Pumps the window messages until the condition holds (a worker's Invoke needs them).</summary>
+    Public Sub WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 30)
+        Dim until As Date = Date.Now.AddSeconds(seconds)
+        Do Until condition()
+            If Date.Now > until Then Throw New TimeoutException()
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+    End Sub
+
     ''' <summary>Closes a window with the given result, as its OK or Cancel button does.</summary>
     Public Function Choose(ByVal result As DialogResult) As Action(Of Form)
         Return Sub(f) f.DialogResult = result
