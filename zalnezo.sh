@@ -8,6 +8,8 @@ port=${STANDIN_PORT:-8731}
 mono stubs/server/bin/Debug/server.exe --port "$port" --ignore-stdin --log-dir stubs/server > /dev/null 2>&1 &
 server=$!
 trap 'kill $server 2>/dev/null' EXIT
+# Mono takes the C locale for the invariant culture, which has no region for the print dialog.
+case "${LC_ALL:-${LANG:-C}}" in C|C.*|POSIX) unset LC_ALL; export LANG=en_US.UTF-8 ;; esac
 # Mono's web requests honour http_proxy: the update feed's fixed address reaches the stand-in.
 export http_proxy=http://127.0.0.1:$port MONO_IOMAP=all
 mono 002_Zalnezo/src/bin/Debug/Zalnezo.exe "$@"

@@ -52,8 +52,8 @@ Public Class frmPrint
                 PopulatePaperSizesAndSources()
             End If
 
-            'maximum copies
-            numCopies.Maximum = currentDocument.PrinterSettings.MaximumCopies
+            'maximum copies (Mono fills MaximumCopies on Windows only and leaves it 0 elsewhere)
+            numCopies.Maximum = If(currentDocument.PrinterSettings.MaximumCopies > 0, currentDocument.PrinterSettings.MaximumCopies, Short.MaxValue)
 
             'set orientation
             If currentDocument.DefaultPageSettings.Landscape = True Then
@@ -360,7 +360,7 @@ Public Class frmPrint
         If currentDocument.PrinterSettings.IsValid Then PopulatePaperSizesAndSources()
 
         'maximum copies
-        numCopies.Maximum = currentDocument.PrinterSettings.MaximumCopies
+        numCopies.Maximum = If(currentDocument.PrinterSettings.MaximumCopies > 0, currentDocument.PrinterSettings.MaximumCopies, Short.MaxValue)
     End Sub
 
     Private Sub rbPrintSelection_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbPrintSelection.CheckedChanged

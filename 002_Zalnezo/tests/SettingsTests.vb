@@ -62,6 +62,29 @@ Public Class SettingsTests
     End Function
 
     <Fact>
+    Public Sub PrintFromTheFileMenuWritesThePagesThroughThePrintDialog()
+        Dim main = MainWindow()
+        AddPassword(NewVault(main).Items, "Bank", "bob")
+        ' The job goes to a file, as the printer's "print to file" does, not to the printer queue.
+        Dim output As String = IO.Path.Combine(NewFolder(), "vault.ps"), settings = Printing.Document.PrinterSettings
+        settings.PrintToFile = True
+        settings.PrintFileName = output
+        ' Mono's C locale is the invariant culture, whose missing region the dialog's units need.
+        Dim culture = Thread.CurrentThread.CurrentCulture
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US")
+        Try
+            Dim seen = Answering(Sub() Click(main, "itmPrint"), Sub(f) Click(f, "btnPrint"))
+            Assert.Equal("frmPrint", seen.Single().Split(":"c)(0))
+        Finally
+            Thread.CurrentThread.CurrentCulture = culture
+            settings.PrintToFile = False
+        End Try
+        Dim printed As String = IO.File.ReadAllText(output)
+        Assert.StartsWith("%!PS", printed)
+        Assert.Contains("%%Pages: 1", printed)
+    End Sub
+
+    <Fact>
     Public Sub PrintSelectionPrintsOnlyTheTickedRecordsEachFieldUnderItsLabel()
         Dim main = MainWindow()
         Dim vault = NewVault(main, IO.Path.Combine(NewFolder(), "selection.pvf"))
@@ -79,7 +102,7 @@ Public Class SettingsTests
         vault.Items.Items.Add(mail)
         vault.Items.Items.Add(home)
 
-        ' Shown as the print dialog's "..." button shows it (that dialog needs a printer).
+        ' Shown as the print dialog's "..." button shows it.
         Using selection As New frmPrintSelection
             Answering(Sub() selection.ShowDialog(),
                       Sub(f)
