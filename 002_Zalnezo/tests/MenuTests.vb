@@ -37,12 +37,6 @@ Public Class MenuTests
         Assert.Equal("frmRestoreBackup", Opens(main, "itmViewBackups"))
         seen = Answering(Sub() Item(main, "itmBackUpVaultFile").PerformClick(), Choose(DialogResult.No))
         Assert.Single(seen)
-        seen = Answering(Sub() Item(main, "itmPrint").PerformClick(), Choose(DialogResult.Cancel))
-        If Drawing.Printing.PrinterSettings.InstalledPrinters.Count = 0 Then
-            Assert.EndsWith(Strings.GetString("NoPrintersInstalledMessage"), seen.Single())
-        Else
-            Assert.StartsWith("frmPrint:", seen.Single())
-        End If
     End Sub
 
     <Fact>

@@ -238,6 +238,9 @@ Module Server
     Private Function Send(response As HttpListenerResponse, status As Integer, contentType As String, content As Byte()) As Integer
         response.StatusCode = status
         response.ContentType = contentType
+        ' Each answer closes its connection: a client of Mono's that reuses a kept-alive connection
+        ' this listener has dropped waits out its whole timeout.
+        response.KeepAlive = False
         response.ContentLength64 = content.Length
         response.OutputStream.Write(content, 0, content.Length)
         Return status
