@@ -40,6 +40,10 @@ Partial Public Class frmMain
         End With
 
         ' Add any initialization after the InitializeComponent() call
+#If DEBUG Then
+        ' A debug build shows the Debug menu, which the designer hides.
+        headDebug.Visible = True
+#End If
 
         UpdateUIFonts()
         UpdateUIColors()

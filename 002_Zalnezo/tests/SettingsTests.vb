@@ -435,6 +435,8 @@ Public Class SettingsTests
     <Fact>
     Public Sub DebugMenuShowsTheChosenCommandLinkAndTheControlUnderThePointer()
         Dim main = MainWindow()
+        ' The tests are a debug build, which shows the Debug menu.
+        Assert.True(Item(main, "headDebug").Visible)
         Dim links = Answering(Sub() Item(main, "itmCommandLinksSample").PerformClick(),
                               Sub(f) Invoke(DirectCast(Field(f, "pnlCommandLinks"), Control).Controls(1), "OnClick", EventArgs.Empty),
                               Choose(DialogResult.OK))
