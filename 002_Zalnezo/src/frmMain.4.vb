@@ -108,146 +108,7 @@ Partial Public Class frmMain
                         ' Get user properties
                         With frmIdentityProperties
 
-                            ' One key cache serves every field set with (keyIV) below. Plain
-                            ' properties such as DisplayNameForm and the default selections are
-                            ' set without it.
-                            Dim keyIV As New Marshal.Security.RecordKeyIVCache(newIdentity, Users.CurrentUser)
-                            newIdentity(keyIV) = CType(.txtDescription, TextBox).Text
-
-                            newIdentity.Comments(keyIV) = .txtNotes.Text
-
-                            newIdentity.Custom1Descriptor(keyIV) = .txtCustom1Descriptor.GetText
-                            newIdentity.Custom1(keyIV) = .txtCustom1.GetText
-                            newIdentity.Custom2Descriptor(keyIV) = .txtCustom2Descriptor.GetText
-                            newIdentity.Custom2(keyIV) = .txtCustom2.GetText
-                            newIdentity.Custom3Descriptor(keyIV) = .txtCustom3Descriptor.GetText
-                            newIdentity.Custom3(keyIV) = .txtCustom3.GetText
-                            newIdentity.Custom4Descriptor(keyIV) = .txtCustom4Descriptor.GetText
-                            newIdentity.Custom4(keyIV) = .txtCustom4.GetText
-
-                            ' Set names
-                            newIdentity.NameTitle(keyIV) = CStr(.comNameTitle.Text)
-                            newIdentity.NameFirst(keyIV) = .txtNameFirst.Text
-                            newIdentity.NameMiddle(keyIV) = .txtNameMiddle.Text
-                            newIdentity.NameLast(keyIV) = .txtNameLast.Text
-                            newIdentity.NameSuffix(keyIV) = CStr(.comNameSuffix.Text)
-                            newIdentity.DisplayNameForm = .comDisplayName.SelectedIndex
-                            newIdentity.CompanyName(keyIV) = .txtCompanyName.Text
-                            newIdentity.TaxId(keyIV) = .txtTaxId.Text
-
-
-                            ' Set identification
-                            newIdentity.Birthdate(keyIV) = .dateBirthdate.Value.Ticks.ToString
-                            newIdentity.Gender(keyIV) = CStr(.comGender.Text)
-
-                            ' Set telephone and email
-                            newIdentity.TelephoneHomeCallingCode(keyIV) = .lblTelephoneHomeCountryCode.Text
-                            newIdentity.TelephoneHome(keyIV) = .txtTelephoneHome.Text
-                            newIdentity.TelephoneHomeExt(keyIV) = .txtTelephoneHomeExt.Text
-                            newIdentity.TelephoneWorkCallingCode(keyIV) = .lblTelephoneWorkCountryCode.Text
-                            newIdentity.TelephoneWork(keyIV) = .txtTelephoneWork.Text
-                            newIdentity.TelephoneWorkExt(keyIV) = .txtTelephoneWorkExt.Text
-                            newIdentity.TelephoneMobileCallingCode(keyIV) = .lblTelephoneMobileCountryCode.Text
-                            newIdentity.TelephoneMobile(keyIV) = .txtTelephoneMobile.Text
-                            newIdentity.TelephoneMobileExt(keyIV) = .txtTelephoneMobileExt.Text
-                            newIdentity.TelephoneFaxCallingCode(keyIV) = .lblTelephoneFaxCountryCode.Text
-                            newIdentity.TelephoneFax(keyIV) = .txtTelephoneFax.Text
-                            newIdentity.TelephoneFaxExt(keyIV) = .txtTelephoneFaxExt.Text
-                            newIdentity.TelephonePagerCallingCode(keyIV) = .lblTelephonePagerCountryCode.Text
-                            newIdentity.TelephonePager(keyIV) = .txtTelephonePager.Text
-                            newIdentity.TelephonePagerExt(keyIV) = .txtTelephonePagerExt.Text
-                            ' The first checked button wins. If none is checked, the default is
-                            ' TelephoneNone, and the email, address and card choices below follow
-                            ' the same rule.
-                            If .rbTelephoneHome.Checked Then
-                                newIdentity.TelephoneDefault = SmartAutoComplete.TelephoneSelection.TelephoneHome
-                            ElseIf .rbTelephoneWork.Checked Then
-                                newIdentity.TelephoneDefault = SmartAutoComplete.TelephoneSelection.TelephoneWork
-                            ElseIf .rbTelephoneMobile.Checked Then
-                                newIdentity.TelephoneDefault = SmartAutoComplete.TelephoneSelection.TelephoneMobile
-                            ElseIf .rbTelephoneFax.Checked Then
-                                newIdentity.TelephoneDefault = SmartAutoComplete.TelephoneSelection.TelephoneFax
-                            ElseIf .rbTelephonePager.Checked Then
-                                newIdentity.TelephoneDefault = SmartAutoComplete.TelephoneSelection.TelephonePager
-                            Else
-                                newIdentity.TelephoneDefault = SmartAutoComplete.TelephoneSelection.TelephoneNone
-                            End If
-
-                            newIdentity.Email1(keyIV) = .txtEmail1.Text
-                            newIdentity.Email2(keyIV) = .txtEmail2.Text
-                            newIdentity.Email3(keyIV) = .txtEmail3.Text
-                            If .rbEmail1.Checked Then
-                                newIdentity.EmailDefault = AutoComplete.SmartAutoComplete.EmailSelection.Email1
-                            ElseIf .rbEmail2.Checked Then
-                                newIdentity.EmailDefault = AutoComplete.SmartAutoComplete.EmailSelection.Email2
-                            ElseIf .rbEmail3.Checked Then
-                                newIdentity.EmailDefault = AutoComplete.SmartAutoComplete.EmailSelection.Email3
-                            Else
-                                newIdentity.EmailDefault = AutoComplete.SmartAutoComplete.EmailSelection.EmailNone
-                            End If
-
-                            ' Set addresses
-                            newIdentity.AddressMailing1(keyIV) = .txtAddressMailingAddress1.Text
-                            newIdentity.AddressMailing2(keyIV) = .txtAddressMailingAddress2.Text
-                            newIdentity.AddressMailingCity(keyIV) = .txtAddressMailingCity.Text
-                            newIdentity.AddressMailingState(keyIV) = .comAddressMailingState.Text
-                            newIdentity.AddressMailingPostal(keyIV) = .txtAddressMailingPostal.Text
-                            newIdentity.AddressMailingCountry(keyIV) = .comAddressMailingCountry.Text
-                            newIdentity.AddressMailingLanguage = .AddressMailingLanguage
-
-                            ' Both address sets are saved in full whatever this flag says. Only
-                            ' the flag itself records the link between them.
-                            newIdentity.SynchronizeAddresses = .chkSynchronizeAddresses.Checked
-
-                            newIdentity.AddressBilling1(keyIV) = .txtAddressBillingAddress1.Text
-                            newIdentity.AddressBilling2(keyIV) = .txtAddressBillingAddress2.Text
-                            newIdentity.AddressBillingCity(keyIV) = .txtAddressBillingCity.Text
-                            newIdentity.AddressBillingState(keyIV) = .comAddressBillingState.Text
-                            newIdentity.AddressBillingPostal(keyIV) = .txtAddressBillingPostal.Text
-                            newIdentity.AddressBillingCountry(keyIV) = .comAddressBillingCountry.Text
-                            newIdentity.AddressBillingLanguage = .AddressBillingLanguage
-                            If .rbAddressMailing.Checked Then
-                                newIdentity.AddressDefault = AutoComplete.SmartAutoComplete.AddressSelection.AddressMailing
-                            ElseIf .rbAddressBilling.Checked Then
-                                newIdentity.AddressDefault = AutoComplete.SmartAutoComplete.AddressSelection.AddressBilling
-                            Else
-                                newIdentity.AddressDefault = AutoComplete.SmartAutoComplete.AddressSelection.AddressNone
-                            End If
-
-
-                            ' Set credit card information
-                            newIdentity.CreditCard1Type(keyIV) = CStr(.comCreditCard1Type.Text)
-                            newIdentity.CreditCard1Number(keyIV) = .txtCreditCard1Number.Text
-
-                            newIdentity.CreditCard1Chv(keyIV) = .txtCreditCard1Chv.Text
-                            ' The decimal value is stored as text, so a month of 7 is saved as
-                            ' "7", not "07".
-                            newIdentity.CreditCard1ExpiryMonth(keyIV) = .numCreditCard1ExpiryMonth.Value.ToString
-                            newIdentity.CreditCard1ExpiryYear(keyIV) = .numCreditCard1ExpiryYear.Value.ToString
-                            newIdentity.CreditCard2Type(keyIV) = CStr(.comCreditCard2Type.Text)
-                            newIdentity.CreditCard2Number(keyIV) = .txtCreditCard2Number.Text
-
-                            newIdentity.CreditCard2Chv(keyIV) = .txtCreditCard2Chv.Text
-                            newIdentity.CreditCard2ExpiryMonth(keyIV) = .numCreditCard2ExpiryMonth.Value.ToString
-                            newIdentity.CreditCard2ExpiryYear(keyIV) = .numCreditCard2ExpiryYear.Value.ToString
-                            newIdentity.CreditCard3Type(keyIV) = CStr(.comCreditCard3Type.Text)
-                            newIdentity.CreditCard3Number(keyIV) = .txtCreditCard3Number.Text
-
-                            newIdentity.CreditCard3Chv(keyIV) = .txtCreditCard3Chv.Text
-                            newIdentity.CreditCard3ExpiryMonth(keyIV) = .numCreditCard3ExpiryMonth.Value.ToString
-                            newIdentity.CreditCard3ExpiryYear(keyIV) = .numCreditCard3ExpiryYear.Value.ToString
-                            If .rbCreditCard1.Checked Then
-                                newIdentity.CreditCardDefault = SmartAutoComplete.CreditCardSelection.CreditCard1
-                            ElseIf .rbCreditCard2.Checked Then
-                                newIdentity.CreditCardDefault = SmartAutoComplete.CreditCardSelection.CreditCard2
-                            ElseIf .rbCreditCard3.Checked Then
-                                newIdentity.CreditCardDefault = SmartAutoComplete.CreditCardSelection.CreditCard3
-                            Else
-                                newIdentity.CreditCardDefault = SmartAutoComplete.CreditCardSelection.CreditCardNone
-                            End If
-                            ' The cache is disposed straight after the last keyed setter. Any
-                            ' field that is set with keyIV must be assigned above this line.
-                            keyIV.Dispose()
+                            StoreIdentityFields(newIdentity, frmIdentityProperties)
 
                             ' Get parent group and set
                             ' Don't verify parents; this function can be called
@@ -563,131 +424,7 @@ Partial Public Class frmMain
 
                         ' Set identity properties
                         With frm
-
-                            Dim keyIV As New Marshal.Security.RecordKeyIVCache(identity, Users.CurrentUser)
-                            identity(keyIV) = CType(.txtDescription, TextBox).Text
-
-                            identity.Comments(keyIV) = .txtNotes.Text
-
-                            identity.Custom1Descriptor(keyIV) = .txtCustom1Descriptor.GetText
-                            identity.Custom1(keyIV) = .txtCustom1.GetText
-                            identity.Custom2Descriptor(keyIV) = .txtCustom2Descriptor.GetText
-                            identity.Custom2(keyIV) = .txtCustom2.GetText
-                            identity.Custom3Descriptor(keyIV) = .txtCustom3Descriptor.GetText
-                            identity.Custom3(keyIV) = .txtCustom3.GetText
-                            identity.Custom4Descriptor(keyIV) = .txtCustom4Descriptor.GetText
-                            identity.Custom4(keyIV) = .txtCustom4.GetText
-
-                            ' Set names
-                            identity.NameTitle(keyIV) = CStr(.comNameTitle.Text)
-                            identity.NameFirst(keyIV) = .txtNameFirst.Text
-                            identity.NameMiddle(keyIV) = .txtNameMiddle.Text
-                            identity.NameLast(keyIV) = .txtNameLast.Text
-                            identity.NameSuffix(keyIV) = CStr(.comNameSuffix.Text)
-                            identity.DisplayNameForm = .comDisplayName.SelectedIndex
-                            identity.CompanyName(keyIV) = .txtCompanyName.Text
-                            identity.TaxId(keyIV) = .txtTaxId.Text
-
-                            ' Set identification
-                            identity.Birthdate(keyIV) = .dateBirthdate.Value.Ticks.ToString
-                            identity.Gender(keyIV) = CStr(.comGender.Text)
-
-                            ' Set telephone and email
-                            identity.TelephoneHomeCallingCode(keyIV) = .lblTelephoneHomeCountryCode.Text
-                            identity.TelephoneHome(keyIV) = .txtTelephoneHome.Text
-                            identity.TelephoneHomeExt(keyIV) = .txtTelephoneHomeExt.Text
-                            identity.TelephoneWorkCallingCode(keyIV) = .lblTelephoneWorkCountryCode.Text
-                            identity.TelephoneWork(keyIV) = .txtTelephoneWork.Text
-                            identity.TelephoneWorkExt(keyIV) = .txtTelephoneWorkExt.Text
-                            identity.TelephoneMobileCallingCode(keyIV) = .lblTelephoneMobileCountryCode.Text
-                            identity.TelephoneMobile(keyIV) = .txtTelephoneMobile.Text
-                            identity.TelephoneMobileExt(keyIV) = .txtTelephoneMobileExt.Text
-                            identity.TelephoneFaxCallingCode(keyIV) = .lblTelephoneFaxCountryCode.Text
-                            identity.TelephoneFax(keyIV) = .txtTelephoneFax.Text
-                            identity.TelephoneFaxExt(keyIV) = .txtTelephoneFaxExt.Text
-                            identity.TelephonePagerCallingCode(keyIV) = .lblTelephonePagerCountryCode.Text
-                            identity.TelephonePager(keyIV) = .txtTelephonePager.Text
-                            identity.TelephonePagerExt(keyIV) = .txtTelephonePagerExt.Text
-                            If .rbTelephoneHome.Checked Then
-                                identity.TelephoneDefault = SmartAutoComplete.TelephoneSelection.TelephoneHome
-                            ElseIf .rbTelephoneWork.Checked Then
-                                identity.TelephoneDefault = SmartAutoComplete.TelephoneSelection.TelephoneWork
-                            ElseIf .rbTelephoneMobile.Checked Then
-                                identity.TelephoneDefault = SmartAutoComplete.TelephoneSelection.TelephoneMobile
-                            ElseIf .rbTelephoneFax.Checked Then
-                                identity.TelephoneDefault = SmartAutoComplete.TelephoneSelection.TelephoneFax
-                            ElseIf .rbTelephonePager.Checked Then
-                                identity.TelephoneDefault = SmartAutoComplete.TelephoneSelection.TelephonePager
-                            Else
-                                identity.TelephoneDefault = SmartAutoComplete.TelephoneSelection.TelephoneNone
-                            End If
-
-                            identity.Email1(keyIV) = .txtEmail1.Text
-                            identity.Email2(keyIV) = .txtEmail2.Text
-                            identity.Email3(keyIV) = .txtEmail3.Text
-                            If .rbEmail1.Checked Then
-                                identity.EmailDefault = AutoComplete.SmartAutoComplete.EmailSelection.Email1
-                            ElseIf .rbEmail2.Checked Then
-                                identity.EmailDefault = AutoComplete.SmartAutoComplete.EmailSelection.Email2
-                            ElseIf .rbEmail3.Checked Then
-                                identity.EmailDefault = AutoComplete.SmartAutoComplete.EmailSelection.Email3
-                            Else
-                                identity.EmailDefault = AutoComplete.SmartAutoComplete.EmailSelection.EmailNone
-                            End If
-
-                            ' Set addresses
-                            identity.AddressMailing1(keyIV) = .txtAddressMailingAddress1.Text
-                            identity.AddressMailing2(keyIV) = .txtAddressMailingAddress2.Text
-                            identity.AddressMailingCity(keyIV) = .txtAddressMailingCity.Text
-                            identity.AddressMailingState(keyIV) = .comAddressMailingState.Text
-                            identity.AddressMailingPostal(keyIV) = .txtAddressMailingPostal.Text
-                            identity.AddressMailingCountry(keyIV) = .comAddressMailingCountry.Text
-                            identity.AddressMailingLanguage = .AddressMailingLanguage
-
-                            identity.SynchronizeAddresses = .chkSynchronizeAddresses.Checked
-
-                            identity.AddressBilling1(keyIV) = .txtAddressBillingAddress1.Text
-                            identity.AddressBilling2(keyIV) = .txtAddressBillingAddress2.Text
-                            identity.AddressBillingCity(keyIV) = .txtAddressBillingCity.Text
-                            identity.AddressBillingState(keyIV) = .comAddressBillingState.Text
-                            identity.AddressBillingPostal(keyIV) = .txtAddressBillingPostal.Text
-                            identity.AddressBillingCountry(keyIV) = .comAddressBillingCountry.Text
-                            identity.AddressBillingLanguage = .AddressBillingLanguage
-                            If .rbAddressMailing.Checked Then
-                                identity.AddressDefault = AutoComplete.SmartAutoComplete.AddressSelection.AddressMailing
-                            ElseIf .rbAddressBilling.Checked Then
-                                identity.AddressDefault = AutoComplete.SmartAutoComplete.AddressSelection.AddressBilling
-                            Else
-                                identity.AddressDefault = AutoComplete.SmartAutoComplete.AddressSelection.AddressNone
-                            End If
-
-                            ' Set credit card information
-                            identity.CreditCard1Type(keyIV) = CStr(.comCreditCard1Type.Text)
-                            identity.CreditCard1Number(keyIV) = .txtCreditCard1Number.Text
-                            identity.CreditCard1Chv(keyIV) = .txtCreditCard1Chv.Text
-                            identity.CreditCard1ExpiryMonth(keyIV) = .numCreditCard1ExpiryMonth.Value.ToString
-                            identity.CreditCard1ExpiryYear(keyIV) = .numCreditCard1ExpiryYear.Value.ToString
-                            identity.CreditCard2Type(keyIV) = CStr(.comCreditCard2Type.Text)
-                            identity.CreditCard2Number(keyIV) = .txtCreditCard2Number.Text
-                            identity.CreditCard2Chv(keyIV) = .txtCreditCard2Chv.Text
-                            identity.CreditCard2ExpiryMonth(keyIV) = .numCreditCard2ExpiryMonth.Value.ToString
-                            identity.CreditCard2ExpiryYear(keyIV) = .numCreditCard2ExpiryYear.Value.ToString
-                            identity.CreditCard3Type(keyIV) = CStr(.comCreditCard3Type.Text)
-                            identity.CreditCard3Number(keyIV) = .txtCreditCard3Number.Text
-                            identity.CreditCard3Chv(keyIV) = .txtCreditCard3Chv.Text
-                            identity.CreditCard3ExpiryMonth(keyIV) = .numCreditCard3ExpiryMonth.Value.ToString
-                            identity.CreditCard3ExpiryYear(keyIV) = .numCreditCard3ExpiryYear.Value.ToString
-                            If .rbCreditCard1.Checked Then
-                                identity.CreditCardDefault = SmartAutoComplete.CreditCardSelection.CreditCard1
-                            ElseIf .rbCreditCard2.Checked Then
-                                identity.CreditCardDefault = SmartAutoComplete.CreditCardSelection.CreditCard2
-                            ElseIf .rbCreditCard3.Checked Then
-                                identity.CreditCardDefault = SmartAutoComplete.CreditCardSelection.CreditCard3
-                            Else
-                                identity.CreditCardDefault = SmartAutoComplete.CreditCardSelection.CreditCardNone
-                            End If
-                            ' Every field set with keyIV must be assigned above this line.
-                            keyIV.Dispose()
+                            StoreIdentityFields(identity, frm)
 
                             ' Set icon
                             If .btnIcon.ImageIndex = -1 Then
@@ -744,6 +481,155 @@ Partial Public Class frmMain
 
         Me.Cursor = Cursors.Default
 
+    End Sub
+
+    ''' <summary>
+    ''' Stores the fields of the identity properties form in the identity, encrypted for the current
+    ''' user; the caller holds the lock on the user and has checked the keys.
+    ''' </summary>
+    Private Shared Sub StoreIdentityFields(ByVal identity As ListItem.Identity, ByVal form As frmIdentityProperties)
+        With form
+            ' One key cache serves every field set with (keyIV) below. Plain
+            ' properties such as DisplayNameForm and the default selections are
+            ' set without it.
+            Dim keyIV As New Marshal.Security.RecordKeyIVCache(identity, Users.CurrentUser)
+            identity(keyIV) = CType(.txtDescription, TextBox).Text
+
+            identity.Comments(keyIV) = .txtNotes.Text
+
+            identity.Custom1Descriptor(keyIV) = .txtCustom1Descriptor.GetText
+            identity.Custom1(keyIV) = .txtCustom1.GetText
+            identity.Custom2Descriptor(keyIV) = .txtCustom2Descriptor.GetText
+            identity.Custom2(keyIV) = .txtCustom2.GetText
+            identity.Custom3Descriptor(keyIV) = .txtCustom3Descriptor.GetText
+            identity.Custom3(keyIV) = .txtCustom3.GetText
+            identity.Custom4Descriptor(keyIV) = .txtCustom4Descriptor.GetText
+            identity.Custom4(keyIV) = .txtCustom4.GetText
+
+            ' Set names
+            identity.NameTitle(keyIV) = CStr(.comNameTitle.Text)
+            identity.NameFirst(keyIV) = .txtNameFirst.Text
+            identity.NameMiddle(keyIV) = .txtNameMiddle.Text
+            identity.NameLast(keyIV) = .txtNameLast.Text
+            identity.NameSuffix(keyIV) = CStr(.comNameSuffix.Text)
+            identity.DisplayNameForm = .comDisplayName.SelectedIndex
+            identity.CompanyName(keyIV) = .txtCompanyName.Text
+            identity.TaxId(keyIV) = .txtTaxId.Text
+
+
+            ' Set identification
+            identity.Birthdate(keyIV) = .dateBirthdate.Value.Ticks.ToString
+            identity.Gender(keyIV) = CStr(.comGender.Text)
+
+            ' Set telephone and email
+            identity.TelephoneHomeCallingCode(keyIV) = .lblTelephoneHomeCountryCode.Text
+            identity.TelephoneHome(keyIV) = .txtTelephoneHome.Text
+            identity.TelephoneHomeExt(keyIV) = .txtTelephoneHomeExt.Text
+            identity.TelephoneWorkCallingCode(keyIV) = .lblTelephoneWorkCountryCode.Text
+            identity.TelephoneWork(keyIV) = .txtTelephoneWork.Text
+            identity.TelephoneWorkExt(keyIV) = .txtTelephoneWorkExt.Text
+            identity.TelephoneMobileCallingCode(keyIV) = .lblTelephoneMobileCountryCode.Text
+            identity.TelephoneMobile(keyIV) = .txtTelephoneMobile.Text
+            identity.TelephoneMobileExt(keyIV) = .txtTelephoneMobileExt.Text
+            identity.TelephoneFaxCallingCode(keyIV) = .lblTelephoneFaxCountryCode.Text
+            identity.TelephoneFax(keyIV) = .txtTelephoneFax.Text
+            identity.TelephoneFaxExt(keyIV) = .txtTelephoneFaxExt.Text
+            identity.TelephonePagerCallingCode(keyIV) = .lblTelephonePagerCountryCode.Text
+            identity.TelephonePager(keyIV) = .txtTelephonePager.Text
+            identity.TelephonePagerExt(keyIV) = .txtTelephonePagerExt.Text
+            ' The first checked button wins. If none is checked, the default is
+            ' TelephoneNone, and the email, address and card choices below follow
+            ' the same rule.
+            If .rbTelephoneHome.Checked Then
+                identity.TelephoneDefault = SmartAutoComplete.TelephoneSelection.TelephoneHome
+            ElseIf .rbTelephoneWork.Checked Then
+                identity.TelephoneDefault = SmartAutoComplete.TelephoneSelection.TelephoneWork
+            ElseIf .rbTelephoneMobile.Checked Then
+                identity.TelephoneDefault = SmartAutoComplete.TelephoneSelection.TelephoneMobile
+            ElseIf .rbTelephoneFax.Checked Then
+                identity.TelephoneDefault = SmartAutoComplete.TelephoneSelection.TelephoneFax
+            ElseIf .rbTelephonePager.Checked Then
+                identity.TelephoneDefault = SmartAutoComplete.TelephoneSelection.TelephonePager
+            Else
+                identity.TelephoneDefault = SmartAutoComplete.TelephoneSelection.TelephoneNone
+            End If
+
+            identity.Email1(keyIV) = .txtEmail1.Text
+            identity.Email2(keyIV) = .txtEmail2.Text
+            identity.Email3(keyIV) = .txtEmail3.Text
+            If .rbEmail1.Checked Then
+                identity.EmailDefault = AutoComplete.SmartAutoComplete.EmailSelection.Email1
+            ElseIf .rbEmail2.Checked Then
+                identity.EmailDefault = AutoComplete.SmartAutoComplete.EmailSelection.Email2
+            ElseIf .rbEmail3.Checked Then
+                identity.EmailDefault = AutoComplete.SmartAutoComplete.EmailSelection.Email3
+            Else
+                identity.EmailDefault = AutoComplete.SmartAutoComplete.EmailSelection.EmailNone
+            End If
+
+            ' Set addresses
+            identity.AddressMailing1(keyIV) = .txtAddressMailingAddress1.Text
+            identity.AddressMailing2(keyIV) = .txtAddressMailingAddress2.Text
+            identity.AddressMailingCity(keyIV) = .txtAddressMailingCity.Text
+            identity.AddressMailingState(keyIV) = .comAddressMailingState.Text
+            identity.AddressMailingPostal(keyIV) = .txtAddressMailingPostal.Text
+            identity.AddressMailingCountry(keyIV) = .comAddressMailingCountry.Text
+            identity.AddressMailingLanguage = .AddressMailingLanguage
+
+            ' Both address sets are saved in full whatever this flag says. Only
+            ' the flag itself records the link between them.
+            identity.SynchronizeAddresses = .chkSynchronizeAddresses.Checked
+
+            identity.AddressBilling1(keyIV) = .txtAddressBillingAddress1.Text
+            identity.AddressBilling2(keyIV) = .txtAddressBillingAddress2.Text
+            identity.AddressBillingCity(keyIV) = .txtAddressBillingCity.Text
+            identity.AddressBillingState(keyIV) = .comAddressBillingState.Text
+            identity.AddressBillingPostal(keyIV) = .txtAddressBillingPostal.Text
+            identity.AddressBillingCountry(keyIV) = .comAddressBillingCountry.Text
+            identity.AddressBillingLanguage = .AddressBillingLanguage
+            If .rbAddressMailing.Checked Then
+                identity.AddressDefault = AutoComplete.SmartAutoComplete.AddressSelection.AddressMailing
+            ElseIf .rbAddressBilling.Checked Then
+                identity.AddressDefault = AutoComplete.SmartAutoComplete.AddressSelection.AddressBilling
+            Else
+                identity.AddressDefault = AutoComplete.SmartAutoComplete.AddressSelection.AddressNone
+            End If
+
+
+            ' Set credit card information
+            identity.CreditCard1Type(keyIV) = CStr(.comCreditCard1Type.Text)
+            identity.CreditCard1Number(keyIV) = .txtCreditCard1Number.Text
+
+            identity.CreditCard1Chv(keyIV) = .txtCreditCard1Chv.Text
+            ' The decimal value is stored as text, so a month of 7 is saved as
+            ' "7", not "07".
+            identity.CreditCard1ExpiryMonth(keyIV) = .numCreditCard1ExpiryMonth.Value.ToString
+            identity.CreditCard1ExpiryYear(keyIV) = .numCreditCard1ExpiryYear.Value.ToString
+            identity.CreditCard2Type(keyIV) = CStr(.comCreditCard2Type.Text)
+            identity.CreditCard2Number(keyIV) = .txtCreditCard2Number.Text
+
+            identity.CreditCard2Chv(keyIV) = .txtCreditCard2Chv.Text
+            identity.CreditCard2ExpiryMonth(keyIV) = .numCreditCard2ExpiryMonth.Value.ToString
+            identity.CreditCard2ExpiryYear(keyIV) = .numCreditCard2ExpiryYear.Value.ToString
+            identity.CreditCard3Type(keyIV) = CStr(.comCreditCard3Type.Text)
+            identity.CreditCard3Number(keyIV) = .txtCreditCard3Number.Text
+
+            identity.CreditCard3Chv(keyIV) = .txtCreditCard3Chv.Text
+            identity.CreditCard3ExpiryMonth(keyIV) = .numCreditCard3ExpiryMonth.Value.ToString
+            identity.CreditCard3ExpiryYear(keyIV) = .numCreditCard3ExpiryYear.Value.ToString
+            If .rbCreditCard1.Checked Then
+                identity.CreditCardDefault = SmartAutoComplete.CreditCardSelection.CreditCard1
+            ElseIf .rbCreditCard2.Checked Then
+                identity.CreditCardDefault = SmartAutoComplete.CreditCardSelection.CreditCard2
+            ElseIf .rbCreditCard3.Checked Then
+                identity.CreditCardDefault = SmartAutoComplete.CreditCardSelection.CreditCard3
+            Else
+                identity.CreditCardDefault = SmartAutoComplete.CreditCardSelection.CreditCardNone
+            End If
+            ' The cache is disposed straight after the last keyed setter. Any
+            ' field that is set with keyIV must be assigned above this line.
+            keyIV.Dispose()
+        End With
     End Sub
 
     Private Sub EditIdentityEventHandler(ByVal sender As Object, ByVal e As pnlIdentityDetail.EditIdentityEventArgs)
