@@ -886,6 +886,45 @@ Namespace Marshal
         End Function
 
         ''' <summary>
+        ''' Reads what a record's serializer writes first: its Guid, its access list (each entry the
+        ''' user Guid, then the length-prefixed key and IV) and its image.
+        ''' </summary>
+        Private Shared Sub DeserializeRecordHeader(ByVal br As BinaryReader, ByVal record As ListItem.Record, ByVal users As UserCollection)
+            With record
+                .Guid = New Guid(br.ReadBytes(16))
+                For i As Integer = 1 To br.ReadInt32
+                    .AccessControlList.Add(New AccessControlListEntry(users(New Guid(br.ReadBytes(16))), New SecureKey(br.ReadBytes(br.ReadInt32)), New SecureKey(br.ReadBytes(br.ReadInt32))))
+                Next
+                .ImageIndex = br.ReadInt32
+                If .ImageIndex = -1 Then
+                    Dim b As New Bitmap(br.ReadInt32, br.ReadInt32)
+                    For y As Integer = 0 To b.Height - 1
+                        For x As Integer = 0 To b.Width - 1
+                            b.SetPixel(x, y, Color.FromArgb(br.ReadInt32))
+                        Next
+                    Next
+                    .Image = b
+                Else
+                    .Image = Nothing
+                End If
+            End With
+        End Sub
+
+        ''' <summary>
+        ''' Reads a record's saved hot key, which goes to hotKeys bound to the record; modifiers of -1
+        ''' mean none was saved, and the key and flag that follow are skipped.
+        ''' </summary>
+        Private Shared Sub DeserializeHotKey(ByVal br As BinaryReader, ByVal record As ListItem.Record, ByVal hotKeys As List(Of UI.HotKeys.HotKey))
+            Dim modifiers As Integer = br.ReadInt32
+            If modifiers = -1 Then
+                br.ReadInt32()
+                br.ReadBoolean()
+            Else
+                hotKeys.Add(New UI.HotKeys.HotKey(CType(modifiers, Win32.RegisterHotKeyModifier), CType(br.ReadInt32, Keys), br.ReadBoolean, UI.HotKeys.HotKeyMode.DedicatedRecord, record))
+            End If
+        End Sub
+
+        ''' <summary>
         ''' Expects the reader positioned just after the 1 tag and reads back, in the same order,
         ''' what SerializePassword wrote. Access-list entries are matched by Guid to the users read
         ''' from the buffer, and the encrypted fields are kept as they are, still under the record
@@ -896,23 +935,7 @@ Namespace Marshal
             Try
                 Dim p As New ListItem.Password(file)
                 With p
-                    .Guid = New Guid(br.ReadBytes(16))
-                    ' Each entry is the user Guid, then the length-prefixed key and IV, read in that order.
-                    For i As Integer = 1 To br.ReadInt32
-                        .AccessControlList.Add(New AccessControlListEntry(users(New Guid(br.ReadBytes(16))), New SecureKey(br.ReadBytes(br.ReadInt32)), New SecureKey(br.ReadBytes(br.ReadInt32))))
-                    Next
-                    .ImageIndex = br.ReadInt32
-                    If .ImageIndex = -1 Then
-                        Dim b As New Bitmap(br.ReadInt32, br.ReadInt32)
-                        For y As Integer = 0 To b.Height - 1
-                            For x As Integer = 0 To b.Width - 1
-                                b.SetPixel(x, y, Color.FromArgb(br.ReadInt32))
-                            Next
-                        Next
-                        .Image = b
-                    Else
-                        .Image = Nothing
-                    End If
+                    DeserializeRecordHeader(br, p, users)
                     ' A bare 0 length reads back as an empty field.
                     .m_Description = New SecureData(p, br.ReadBytes(br.ReadInt32))
                     .m_Username = New SecureData(p, br.ReadBytes(br.ReadInt32))
@@ -934,14 +957,7 @@ Namespace Marshal
                         .SimpleAutoCompleteScript.Add(New AutoComplete.SimpleAutoComplete.AutoCompleteScriptElement(CType(br.ReadInt32, AutoComplete.SimpleAutoComplete.AutoCompleteScriptElementTypes)))
                     Next
                     .AutoCompletes = br.ReadInt32
-                    Dim modifiers As Integer, key As Integer, extendedFlag As Boolean
-                    modifiers = br.ReadInt32
-                    If modifiers = -1 Then
-                        key = br.ReadInt32
-                        extendedFlag = br.ReadBoolean
-                    Else
-                        hotKeys.Add(New UI.HotKeys.HotKey(CType(modifiers, Win32.RegisterHotKeyModifier), CType(br.ReadInt32, Keys), br.ReadBoolean, UI.HotKeys.HotKeyMode.DedicatedRecord, p))
-                    End If
+                    DeserializeHotKey(br, p, hotKeys)
                     .PasswordExpirationEnabled = br.ReadBoolean
                     .PasswordExpirationDate = br.ReadInt64
                     .PasswordExpirationDaysDefault = br.ReadInt32
@@ -973,22 +989,7 @@ Namespace Marshal
             Try
                 Dim i As New ListItem.Identity(file)
                 With i
-                    .Guid = New Guid(br.ReadBytes(16))
-                    For n As Integer = 1 To br.ReadInt32
-                        .AccessControlList.Add(New AccessControlListEntry(users(New Guid(br.ReadBytes(16))), New SecureKey(br.ReadBytes(br.ReadInt32)), New SecureKey(br.ReadBytes(br.ReadInt32))))
-                    Next
-                    .ImageIndex = br.ReadInt32
-                    If .ImageIndex = -1 Then
-                        Dim b As New Bitmap(br.ReadInt32, br.ReadInt32)
-                        For y As Integer = 0 To b.Height - 1
-                            For x As Integer = 0 To b.Width - 1
-                                b.SetPixel(x, y, Color.FromArgb(br.ReadInt32))
-                            Next
-                        Next
-                        .Image = b
-                    Else
-                        .Image = Nothing
-                    End If
+                    DeserializeRecordHeader(br, i, users)
                     .m_Description = New SecureData(i, br.ReadBytes(br.ReadInt32))
                     .m_Comments = New SecureData(i, br.ReadBytes(br.ReadInt32))
                     .m_Custom1Descriptor = New SecureData(i, br.ReadBytes(br.ReadInt32))
@@ -1062,14 +1063,7 @@ Namespace Marshal
                     .m_CreditCard3ExpiryYear = New SecureData(i, br.ReadBytes(br.ReadInt32))
                     .CreditCardDefault = CType(br.ReadInt32, AutoComplete.SmartAutoComplete.CreditCardSelection)
                     .AutoCompletes = br.ReadInt32
-                    Dim modifiers As Integer, key As Integer, extendedFlag As Boolean
-                    modifiers = br.ReadInt32
-                    If modifiers = -1 Then
-                        key = br.ReadInt32
-                        extendedFlag = br.ReadBoolean
-                    Else
-                        hotKeys.Add(New UI.HotKeys.HotKey(CType(modifiers, Win32.RegisterHotKeyModifier), CType(br.ReadInt32, Keys), br.ReadBoolean, UI.HotKeys.HotKeyMode.DedicatedRecord, i))
-                    End If
+                    DeserializeHotKey(br, i, hotKeys)
                     .DateCreated = br.ReadInt64
                     .DateLastModified = br.ReadInt64
                 End With
