@@ -848,21 +848,7 @@ Namespace Marshal
                 Dim g As New ListItem.Group(file)
                 With g
                     .Description = br.ReadString
-                    .ImageIndex = br.ReadInt32
-                    If .ImageIndex = -1 Then
-                        ' Width is read before height, matching the writer. A zero or negative
-                        ' size makes the Bitmap constructor throw. That exception is rewrapped
-                        ' here and ends with DeserializeListItem returning Nothing.
-                        Dim b As New Bitmap(br.ReadInt32, br.ReadInt32)
-                        For y As Integer = 0 To b.Height - 1
-                            For x As Integer = 0 To b.Width - 1
-                                b.SetPixel(x, y, Color.FromArgb(br.ReadInt32))
-                            Next
-                        Next
-                        .Image = b
-                    Else
-                        .Image = Nothing
-                    End If
+                    DeserializeImage(br, g)
                     .Expanded = br.ReadBoolean
                     ' The upper bound of a For loop is evaluated once, so the child count is read
                     ' a single time, before the first child's tag. Each pass then reads one tag
@@ -886,17 +872,15 @@ Namespace Marshal
         End Function
 
         ''' <summary>
-        ''' Reads what a record's serializer writes first: its Guid, its access list (each entry the
-        ''' user Guid, then the length-prefixed key and IV) and its image.
+        ''' Reads an item's image index and, for index -1, its own image pixel by pixel.
         ''' </summary>
-        Private Shared Sub DeserializeRecordHeader(ByVal br As BinaryReader, ByVal record As ListItem.Record, ByVal users As UserCollection)
-            With record
-                .Guid = New Guid(br.ReadBytes(16))
-                For i As Integer = 1 To br.ReadInt32
-                    .AccessControlList.Add(New AccessControlListEntry(users(New Guid(br.ReadBytes(16))), New SecureKey(br.ReadBytes(br.ReadInt32)), New SecureKey(br.ReadBytes(br.ReadInt32))))
-                Next
+        Private Shared Sub DeserializeImage(ByVal br As BinaryReader, ByVal item As ListItem)
+            With item
                 .ImageIndex = br.ReadInt32
                 If .ImageIndex = -1 Then
+                    ' Width is read before height, matching the writer. A zero or negative
+                    ' size makes the Bitmap constructor throw. The caller rewraps that
+                    ' exception, and DeserializeListItem then returns Nothing.
                     Dim b As New Bitmap(br.ReadInt32, br.ReadInt32)
                     For y As Integer = 0 To b.Height - 1
                         For x As Integer = 0 To b.Width - 1
@@ -908,6 +892,20 @@ Namespace Marshal
                     .Image = Nothing
                 End If
             End With
+        End Sub
+
+        ''' <summary>
+        ''' Reads what a record's serializer writes first: its Guid, its access list (each entry the
+        ''' user Guid, then the length-prefixed key and IV) and its image.
+        ''' </summary>
+        Private Shared Sub DeserializeRecordHeader(ByVal br As BinaryReader, ByVal record As ListItem.Record, ByVal users As UserCollection)
+            With record
+                .Guid = New Guid(br.ReadBytes(16))
+                For i As Integer = 1 To br.ReadInt32
+                    .AccessControlList.Add(New AccessControlListEntry(users(New Guid(br.ReadBytes(16))), New SecureKey(br.ReadBytes(br.ReadInt32)), New SecureKey(br.ReadBytes(br.ReadInt32))))
+                Next
+            End With
+            DeserializeImage(br, record)
         End Sub
 
         ''' <summary>
