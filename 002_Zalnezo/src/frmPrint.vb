@@ -52,8 +52,8 @@ Public Class frmPrint
                 PopulatePaperSizesAndSources()
             End If
 
-            'maximum copies (Mono fills MaximumCopies on Windows only and leaves it 0 elsewhere)
-            numCopies.Maximum = If(currentDocument.PrinterSettings.MaximumCopies > 0, currentDocument.PrinterSettings.MaximumCopies, Short.MaxValue)
+            'maximum copies
+            numCopies.Maximum = MaximumCopies()
 
             'set orientation
             If currentDocument.DefaultPageSettings.Landscape = True Then
@@ -360,8 +360,17 @@ Public Class frmPrint
         If currentDocument.PrinterSettings.IsValid Then PopulatePaperSizesAndSources()
 
         'maximum copies
-        numCopies.Maximum = If(currentDocument.PrinterSettings.MaximumCopies > 0, currentDocument.PrinterSettings.MaximumCopies, Short.MaxValue)
+        numCopies.Maximum = MaximumCopies()
     End Sub
+
+    ''' <summary>
+    ''' The printer's maximum number of copies. Mono fills MaximumCopies on Windows only and leaves it
+    ''' 0 elsewhere; the copies box then takes up to Short.MaxValue, which Copies can hold.
+    ''' </summary>
+    Private Function MaximumCopies() As Integer
+        If currentDocument.PrinterSettings.MaximumCopies > 0 Then Return currentDocument.PrinterSettings.MaximumCopies
+        Return Short.MaxValue
+    End Function
 
     Private Sub rbPrintSelection_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbPrintSelection.CheckedChanged
         If CType(sender, RadioButton).Checked Then btnPrintSelection.Enabled = True Else btnPrintSelection.Enabled = False
