@@ -8,10 +8,6 @@ Imports Zalnezo
 Public Class FileJobTests
     Inherits VaultTest
 
-    Private Shared Function Item(ByVal owner As Object, ByVal name As String) As ToolStripItem
-        Return DirectCast(Field(owner, name), ToolStripItem)
-    End Function
-
     Private Shared Function Detail(ByVal main As frmMain) As Control
         Return DirectCast(Field(main, "pnlDetail"), Panel).Controls(0)
     End Function

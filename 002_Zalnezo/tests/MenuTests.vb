@@ -8,10 +8,6 @@ Imports Zalnezo
 Public Class MenuTests
     Inherits VaultTest
 
-    Private Shared Function Item(ByVal owner As Object, ByVal name As String) As ToolStripItem
-        Return DirectCast(Field(owner, name), ToolStripItem)
-    End Function
-
     ''' <summary>Clicks a command and closes what it opens with Cancel; returns the window's type name.</summary>
     Private Shared Function Opens(ByVal main As frmMain, ByVal command As String) As String
         Return Answering(Sub() Item(main, command).PerformClick(), Choose(DialogResult.Cancel)).Single().Split(":"c)(0)

@@ -8,10 +8,6 @@ Imports Zalnezo
 Public Class RecordJobTests
     Inherits VaultTest
 
-    Private Shared Function Item(ByVal owner As Object, ByVal name As String) As ToolStripItem
-        Return DirectCast(Field(owner, name), ToolStripItem)
-    End Function
-
     Private Shared Function Tree(ByVal main As frmMain) As TreeView
         Return DirectCast(Field(main, "TreeView"), TreeView)
     End Function

@@ -28,10 +28,6 @@ Public Class SettingsTests
         End Using
     End Sub
 
-    Private Shared Function Item(ByVal owner As Object, ByVal name As String) As ToolStripItem
-        Return DirectCast(Field(owner, name), ToolStripItem)
-    End Function
-
     ''' <summary>Opens the options dialog from the Tools menu on a tab, and hands it to answer.</summary>
     Private Shared Function WithOptions(ByVal main As frmMain, ByVal tab As String, ByVal answer As Action(Of Form), ByVal ParamArray more As Action(Of Form)()) As List(Of String)
         Dim first As Action(Of Form) = Sub(f)

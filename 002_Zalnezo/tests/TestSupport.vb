@@ -99,6 +99,11 @@ Public Module TestSupport
         Return Zalnezo.File.CurrentFile
     End Function
 
+    ''' <summary>A menu item or tool button of a form or control.</summary>
+    Public Function Item(ByVal owner As Object, ByVal name As String) As ToolStripItem
+        Return DirectCast(Field(owner, name), ToolStripItem)
+    End Function
+
     ''' <summary>Clicks a menu item, tool button or button of a form or control.</summary>
     Public Sub Click(ByVal owner As Object, ByVal name As String)
         Dim target As Object = Field(owner, name)
