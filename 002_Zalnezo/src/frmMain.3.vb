@@ -556,6 +556,9 @@ ShowIdentity:
         SetStatus(rm.GetString("ApplicationReadyStatus"))
         lblStatus.Image = Nothing
         Application.DoEvents()
+        ' A click handled in these DoEvents can close the last window (File > Exit). Mono's
+        ' DoEvents then takes the quit message that Application.Exit posted, so it is posted again.
+        If UI.LoadedContexts = 0 Then Application.Exit()
     End Sub
 
     ''' <summary>
