@@ -430,6 +430,15 @@ Public Class Printing
          Replace("{1}", Application.ProductVersion.ToString). _
          Replace("{2}", Version.Release.ToString)
 
+        ' Mono's libgdiplus draws text on a printer page without the page unit's scale (hundredths
+        ' of an inch to the page's points), so text came out 100/72 times too large and too far
+        ' down: outside the rectangle that clips it, or off the page. Drawn in points at a 72/100
+        ' scale, text, lines and measures all keep the hundredths used below.
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then
+            e.Graphics.PageUnit = GraphicsUnit.Point
+            e.Graphics.ScaleTransform(0.72F, 0.72F)
+        End If
+
         ' Define the default font for printing
         Dim defaultFont As Font = UI.Fonts.DefaultWindowFont
 

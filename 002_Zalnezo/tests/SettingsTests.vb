@@ -78,6 +78,11 @@ Public Class SettingsTests
         Dim printed As String = IO.File.ReadAllText(output)
         Assert.StartsWith("%!PS", printed)
         Assert.Contains("%%Pages: 1", printed)
+        ' The page's text as Ghostscript (which the printer's PDF driver uses) reads it.
+        Dim gs = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("gs", "-q -sDEVICE=txtwrite -o - """ & output & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim text As String = gs.StandardOutput.ReadToEnd()
+        gs.WaitForExit()
+        Assert.Matches("Bank\s+User name:\s+bob\s", text)
     End Sub
 
     <Fact>
