@@ -246,7 +246,9 @@ Partial Public Class UI
 			End With
 		End Sub
 		Private Sub Icon_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
-			If e.Button = MouseButtons.Left Then
+			' Mono raises DoubleClick on the second press, so a restore has already hidden the icon
+			' and dropped the timer when that click's MouseUp arrives.
+			If e.Button = MouseButtons.Left AndAlso DoubleClickTimer IsNot Nothing Then
 
 				' A second left click within the timer interval stops the pending timer, so
 				' the menu is shown only for a single click and never for a double click.
@@ -270,8 +272,13 @@ Partial Public Class UI
 			'Show the icon menu
 			Dim showContextMenu As Reflection.MethodInfo = GetType(NotifyIcon).GetMethod("ShowContextMenu", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
 			' NotifyIcon has no public member that shows its context menu, so the non-public
-			' method is called to open it the same way a right-click would.
-			showContextMenu.Invoke(Icon, Nothing)
+			' method is called to open it the same way a right-click would. Mono's NotifyIcon has no
+			' such method; its right-click shows the menu above and to the left of the pointer.
+			If showContextMenu IsNot Nothing Then
+				showContextMenu.Invoke(Icon, Nothing)
+			Else
+				Icon.ContextMenuStrip.Show(Control.MousePosition, ToolStripDropDownDirection.AboveLeft)
+			End If
 		End Sub
 		Private Sub itmAutoCompletePassword_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 			' If this application is in the foreground, focus moves to the next window so the

@@ -36,11 +36,14 @@ Partial Public Class frmBulkPermissions
         Me.Font = Zalnezo.UI.Fonts.WindowFont
 
         Me.PermissionColumn.HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
-        ' Cells store PermissionLevel values rather than Booleans, so btnOK_Click can read each
-        ' row with CInt and a Select Case on the enum.
-        Me.PermissionColumn.TrueValue = PermissionLevel.FullAccess
-        Me.PermissionColumn.FalseValue = PermissionLevel.NoAccess
-        Me.PermissionColumn.IndeterminateValue = PermissionLevel.SomeAccess
+        ' Cells store CheckState values rather than Booleans, so btnOK_Click can read each row
+        ' with CInt and a Select Case on PermissionLevel, whose numbers are the CheckState ones.
+        ' Mono's check box cells show only Boolean and CheckState values, and commit a click on a
+        ' two-state cell as a Boolean, which a CheckState value type would refuse.
+        Me.PermissionColumn.CellTemplate.ValueType = GetType(Object)
+        Me.PermissionColumn.TrueValue = CheckState.Checked
+        Me.PermissionColumn.FalseValue = CheckState.Unchecked
+        Me.PermissionColumn.IndeterminateValue = CheckState.Indeterminate
 
         Me.SelectedRecords = records
 
@@ -116,14 +119,14 @@ Partial Public Class frmBulkPermissions
             If UserAccessCount = Me.SelectedRecords.Length Then
                 ' With no selected records both counts are zero, so every user shows as full
                 ' access.
-                Me.dgvPermissions.Rows(RowIndex).Cells(1).Value = PermissionLevel.FullAccess
+                Me.dgvPermissions.Rows(RowIndex).Cells(1).Value = CheckState.Checked
                 ' Two states here, so clicking moves only between all and none.
                 CType(Me.dgvPermissions.Rows(RowIndex).Cells(1), DataGridViewCheckBoxCell).ThreeState = False
             ElseIf UserAccessCount = 0 Then
-                Me.dgvPermissions.Rows(RowIndex).Cells(1).Value = PermissionLevel.NoAccess
+                Me.dgvPermissions.Rows(RowIndex).Cells(1).Value = CheckState.Unchecked
                 CType(Me.dgvPermissions.Rows(RowIndex).Cells(1), DataGridViewCheckBoxCell).ThreeState = False
             Else
-                Me.dgvPermissions.Rows(RowIndex).Cells(1).Value = PermissionLevel.SomeAccess
+                Me.dgvPermissions.Rows(RowIndex).Cells(1).Value = CheckState.Indeterminate
                 ' Only mixed rows keep three states, so a click can cycle back to SomeAccess,
                 ' which leaves each item's access for that user as it is.
                 CType(Me.dgvPermissions.Rows(RowIndex).Cells(1), DataGridViewCheckBoxCell).ThreeState = True
@@ -154,6 +157,8 @@ Partial Public Class frmBulkPermissions
             SyncLock Zalnezo.Users.CurrentUser
                 ' If the keys check fails the dialog stays open and nothing is changed.
                 If Not Zalnezo.Marshal.Security.CheckKeys(Users.CurrentUser, Nothing, False) Then Return
+                ' A click still being edited counts too.
+                Me.dgvPermissions.EndEdit()
 
                 Dim User As Users.User = Nothing
                 For Each Record As List.ListItem.Record In Me.SelectedRecords
@@ -165,7 +170,10 @@ Partial Public Class frmBulkPermissions
                             ' go on, so several messages can appear before the dialog closes with
                             ' OK.
                             Try
-                                Select Case CInt(Me.dgvPermissions.Rows(RowIndex).Cells(1).Value)
+                                Dim Level As Object = Me.dgvPermissions.Rows(RowIndex).Cells(1).Value
+                                ' Mono's two-state cells hold a Boolean once clicked.
+                                If TypeOf Level Is Boolean Then Level = If(CBool(Level), CheckState.Checked, CheckState.Unchecked)
+                                Select Case CInt(Level)
                                     Case PermissionLevel.FullAccess
                                         Record.AddUserAccess(Users.CurrentUser, User)
                                         ' Marks the file as changed.

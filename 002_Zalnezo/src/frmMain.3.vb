@@ -551,6 +551,9 @@ ShowIdentity:
     ''' type name plus ".Strings".
     ''' </summary>
     Private Sub ResetStatus(ByVal sender As Object, ByVal e As EventArgs)
+        ' Mono raises Idle inside its drag-and-drop loop. Pumping messages there would hand the
+        ' drag's mouse messages to the tree, which starts a second drag or clears the drag state.
+        If DragItemSource IsNot Nothing Then Return
         Dim rm As New ResourceManager(GetType(frmMain).FullName + ".Strings", _
                                       GetType(frmMain).Assembly)
         SetStatus(rm.GetString("ApplicationReadyStatus"))

@@ -393,8 +393,9 @@ Partial Public Class frmMain
         Else
 
             ' holding CTRL forces copy operation. Holding right mouse button
-            ' and otherwise valid operation will show the drop menu
-            If (e.KeyState And 8) = 8 AndAlso (e.AllowedEffect And DragDropEffects.Copy) = DragDropEffects.Copy Then
+            ' and otherwise valid operation will show the drop menu. Mono leaves KeyState 0, so
+            ' the CTRL key is also read from ModifierKeys.
+            If ((e.KeyState And 8) = 8 OrElse (ModifierKeys And Keys.Control) = Keys.Control) AndAlso (e.AllowedEffect And DragDropEffects.Copy) = DragDropEffects.Copy Then
                 e.Effect = DragDropEffects.Copy
             ElseIf (e.AllowedEffect And DragDropEffects.Move) = DragDropEffects.Move Then
                 e.Effect = DragDropEffects.Move

@@ -339,7 +339,12 @@ Public Class RecordJobTests
                   Sub(f)
                       Dim grid = DirectCast(Field(f, "dgvPermissions"), DataGridView)
                       rows = String.Join(",", grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) r.Cells(0).Value.ToString() & "=" & CInt(r.Cells(1).Value)))
-                      grid.Rows(1).Cells(1).Value = 1
+                      ' bob's box ticked as a click ticks it.
+                      Dim box = grid.GetCellDisplayRectangle(1, 1, False)
+                      Dim click As New MouseEventArgs(MouseButtons.Left, 1, box.X + box.Width \ 2, box.Y + box.Height \ 2, 0)
+                      For Each handler In {"OnMouseDown", "OnMouseClick", "OnMouseUp"}
+                          Invoke(grid, handler, click)
+                      Next
                       DirectCast(Field(f, "btnOK"), Button).PerformClick()
                   End Sub)
         Assert.Equal("alice=1,bob=0", rows)
@@ -348,6 +353,36 @@ Public Class RecordJobTests
         Answering(Sub() Item(main, "itmBulkDelete").PerformClick(), Tick("a", "c"), Choose(DialogResult.Yes))
         Assert.Equal({"b"}, vault.Items.Items.Cast(Of List.ListItem.Password)().Select(Function(p) p.DescriptionCached()))
         Assert.Equal("b", Names(Tree(main).Nodes(0)))
+    End Sub
+
+    <Fact>
+    Public Sub CtrlDraggingARecordOntoAGroupCopiesIt()
+        Dim main = MainWindow()
+        Dim vault = NewVault(main)
+        Dim record = TestSupport.AddPassword(vault.Items, "Forum", "bob")
+        Dim work = AddGroup(vault.Items, "Work")
+        Refresh(main)
+        Dim at = Function(item As List.ListItem)
+                     Dim node = DirectCast(Invoke(main, "FindNodeByTag", item, Nothing), TreeNode)
+                     node.EnsureVisible()
+                     Dim box = node.Bounds
+                     Dim p = Tree(main).PointToScreen(New Drawing.Point(box.X + 5, box.Y + box.Height \ 2))
+                     Return p.X & " " & p.Y
+                 End Function
+        Dim errors As New List(Of Exception)
+        Dim recordError As Threading.ThreadExceptionEventHandler = Sub(o, e) errors.Add(e.Exception)
+        AddHandler Application.ThreadException, recordError
+        Try
+            ' The user (xdotool on this display) drags the record, holds Ctrl and drops it on Work.
+            Dim user = Diagnostics.Process.Start("sh", "-c ""xdotool mousemove " & at(record) & " mousedown 1 sleep 0.3 mousemove_relative 0 6; sleep 0.3; xdotool keydown ctrl; " &
+                                                 "xdotool mousemove_relative 0 6 sleep 0.3 mousemove " & at(work) & " sleep 0.5 mouseup 1; sleep 0.5; xdotool keyup ctrl""")
+            WaitFor(Function() user.HasExited AndAlso work.Items.Count > 0)
+        Finally
+            RemoveHandler Application.ThreadException, recordError
+        End Try
+        Assert.Empty(errors)
+        Assert.Contains(record, vault.Items.Items.Cast(Of List.ListItem)())
+        Assert.Equal("Forum", DirectCast(work.Items.Cast(Of List.ListItem)().Single(), List.ListItem.Password).DescriptionCached())
     End Sub
 
     Private Shared Function Message(ByVal table As String, ByVal name As String) As String

@@ -48,6 +48,21 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub DoubleClickingTheTrayIconRestoresTheMainWindow()
+        Dim tray As New UI.SystemTrayIcon
+        tray.Show()
+        Dim icon = Field(tray, "Icon"), press As New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)
+        ' Two clicks as Mono's NotifyIcon reports them: the second press raises DoubleClick.
+        Invoke(icon, "OnMouseDown", press)
+        Invoke(icon, "OnMouseUp", press)
+        Invoke(icon, "OnMouseDown", press)
+        Invoke(icon, "OnDoubleClick", EventArgs.Empty)
+        Invoke(icon, "OnMouseUp", press)
+        Assert.True(Application.OpenForms.OfType(Of frmMain)().Single().Visible)
+        Assert.Equal(1, UI.LoadedContexts)
+    End Sub
+
+    <Fact>
     Public Sub NewVaultFileCreatesTheFileWithItsFirstUser()
         Dim path As String = IO.Path.Combine(NewFolder(), "new.pvf")
         NewVault(MainWindow(), path)
