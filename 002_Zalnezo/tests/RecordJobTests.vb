@@ -385,6 +385,47 @@ Public Class RecordJobTests
         Assert.Equal("Forum", DirectCast(work.Items.Cast(Of List.ListItem)().Single(), List.ListItem.Password).DescriptionCached())
     End Sub
 
+    <Fact>
+    Public Sub IconFromALibraryBecomesTheRecordsIconAndAProgramWithoutIconsIsRefused()
+        ' The build puts a library with 11 icon groups beside the tests, which are four folders
+        ' below the repository.
+        Dim folder As String = IO.Path.GetDirectoryName(GetType(RecordJobTests).Assembly.Location)
+        Dim gpedit As String = IO.Path.GetFullPath(IO.Path.Combine(folder, "..", "..", "..", "..", "001_gpedit", "src", "bin", "Debug", "gpedit.exe"))
+        Dim library As String = IO.Path.Combine(folder, "IconLibrary", "System.dll")
+        Assert.Equal({11, 0}, {frmExtractIcon.GetIconCount(library), frmExtractIcon.GetIconCount(gpedit)})
+        Dim main = MainWindow()
+        Dim vault = NewVault(main)
+        Dim selectIcon As Form = Nothing, listed As Integer
+        Dim seen = Answering(Sub() Item(main, "itmAddPassword").PerformClick(),
+                             Sub(f)
+                                 Type(f, "txtDescription", "Tools")
+                                 DirectCast(Field(f, "btnIcon"), Button).PerformClick()
+                                 DirectCast(Field(f, "btnOK"), Button).PerformClick()
+                             End Sub,
+                             Sub(f)
+                                 selectIcon = f
+                                 DirectCast(Field(f, "btnAddIcon"), Button).PerformClick()
+                             End Sub,
+                             ChooseFile(gpedit),
+                             Sub(f)
+                                 Choose(DialogResult.OK)(f)
+                                 selectIcon.BeginInvoke(New MethodInvoker(Sub() DirectCast(Field(selectIcon, "btnAddIcon"), Button).PerformClick()))
+                             End Sub,
+                             ChooseFile(library),
+                             Sub(f)
+                                 Dim icons = DirectCast(Field(f, "lvIcons"), ListView)
+                                 listed = icons.Items.Count
+                                 icons.Items(3).Selected = True
+                                 Invoke(icons, "OnDoubleClick", EventArgs.Empty)
+                             End Sub)
+
+        Assert.EndsWith(New Resources.ResourceManager("Zalnezo.Strings", GetType(frmMain).Assembly).GetString("ExtractIconNoIconsMessage").Replace("{0}", gpedit), seen(3))
+        Assert.Equal(11, listed)
+        Dim icon = DirectCast(DirectCast(vault.Items.Items(0), List.ListItem.Password).Image, Drawing.Bitmap)
+        Assert.Equal(New Drawing.Size(16, 16), icon.Size)
+        Assert.Contains(Enumerable.Range(0, 256), Function(i) icon.GetPixel(i Mod 16, i \ 16).A > 0)
+    End Sub
+
     Private Shared Function Message(ByVal table As String, ByVal name As String) As String
         Return Strings.GetString(table, GetType(frmMain).Assembly, name)
     End Function

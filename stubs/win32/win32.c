@@ -12,16 +12,26 @@
  * CryptoAPI's little-endian byte order, SHA-1 hashes and PKCS#1 v1.5 SHA-1 signature checks.
  * Failures set a per-thread last error that GetLastError returns.
  *
- * The window, shell, session and accessibility entries stand in for a desktop that Linux lacks:
- * they answer "no such window", "nothing found" or plain success, as their callers expect. Only
- * the foreground window can be given: WIN32STUB_FOREGROUND_PID names the process that owns it.
+ * ExtractIconEx reads a file's icons with Debian's icoutils and makes libgdiplus images of them,
+ * which are Mono's icon handles; DestroyIcon frees them.
+ *
+ * The other window, shell, session and accessibility entries stand in for a desktop that Linux
+ * lacks: they answer "no such window", "nothing found" or plain success, as their callers expect.
+ * Only the foreground window can be given: WIN32STUB_FOREGROUND_PID names the process that owns it.
  */
 
+#define _GNU_SOURCE
 #include <stdint.h>
 #include <stdlib.h>
 #include <string.h>
 #include <strings.h>
 #include <pthread.h>
+#include <errno.h>
+#include <fcntl.h>
+#include <spawn.h>
+#include <stdio.h>
+#include <unistd.h>
+#include <sys/wait.h>
 
 #include <openssl/bn.h>
 #include <openssl/core_names.h>
@@ -31,6 +41,19 @@
 #include <openssl/rsa.h>
 
 #define EXPORT __attribute__((visibility("default")))
+
+/* The libgdiplus calls that make and free icon handles (see shell32 below). */
+#define PixelFormat32bppARGB 0x26200A
+#define InterpolationModeHighQualityBicubic 7
+int GdipCreateBitmapFromFile(const uint16_t *filename, void **bitmap);
+int GdipCreateBitmapFromScan0(int width, int height, int stride, int format, uint8_t *scan0, void **bitmap);
+int GdipGetImageGraphicsContext(void *image, void **graphics);
+int GdipSetInterpolationMode(void *graphics, int mode);
+int GdipDrawImageRectI(void *graphics, void *image, int x, int y, int width, int height);
+int GdipDeleteGraphics(void *graphics);
+int GdipCreateHICONFromBitmap(void *bitmap, void **hicon);
+int GdipDisposeImage(void *image);
+extern char **environ;
 
 typedef int32_t BOOL;
 #define TRUE 1
@@ -811,10 +834,10 @@ EXPORT int32_t SendInput(int32_t nInputs, void *pInputs, int32_t cbSize)
 	return 0;
 }
 
+/* The handles are ExtractIconEx's libgdiplus images (see shell32 below). */
 EXPORT BOOL DestroyIcon(void *hIcon)
 {
-	(void)hIcon;
-	return FALSE;
+	return hIcon && GdipDisposeImage(hIcon) == 0;
 }
 
 EXPORT BOOL GetScrollBarInfo(void *hwnd, int32_t idObject, void *psbi)
@@ -874,15 +897,164 @@ EXPORT BOOL WTSUnRegisterSessionNotification(void *hWnd)
 
 /* ---------------------------------------------------------------- shell32 */
 
+/*
+ * ExtractIconEx hands the reading of the file's icon resources to Debian's icoutils: wrestool
+ * lists the icon groups (RT_GROUP_ICON) and writes one as an .ico file, icotool lists its images
+ * and writes one as PNG. Each handle is a libgdiplus image of the requested size, which is what
+ * an HICON is under Mono: Bitmap.GetHicon makes one and Icon.FromHandle takes one.
+ */
+
+/* Runs argv[0] from PATH with its errors discarded; returns what it wrote as a malloc'd string,
+   or NULL where it could not run or failed. */
+static char *run_tool(char *const argv[])
+{
+	posix_spawn_file_actions_t actions;
+	char *out = NULL;
+	size_t len = 0, cap = 0;
+	int fds[2], status = -1;
+	pid_t pid;
+	ssize_t n;
+
+	if (pipe2(fds, O_CLOEXEC) != 0)
+		return NULL;
+	posix_spawn_file_actions_init(&actions);
+	posix_spawn_file_actions_adddup2(&actions, fds[1], 1);
+	posix_spawn_file_actions_addopen(&actions, 2, "/dev/null", O_WRONLY, 0);
+	if (posix_spawnp(&pid, argv[0], &actions, NULL, argv, environ) != 0)
+		pid = -1;
+	posix_spawn_file_actions_destroy(&actions);
+	close(fds[1]);
+	for (;;) {
+		if (len + 1 >= cap) {
+			char *grown = realloc(out, cap += 4096);
+			if (!grown)
+				break;
+			out = grown;
+		}
+		n = read(fds[0], out + len, cap - len - 1);
+		if (n < 0 && errno == EINTR)
+			continue;
+		if (n <= 0)
+			break;
+		len += n;
+	}
+	close(fds[0]);
+	while (pid > 0 && waitpid(pid, &status, 0) < 0 && errno == EINTR)
+		;
+	if (!out || len + 1 > cap || !WIFEXITED(status) || WEXITSTATUS(status) != 0) {
+		free(out);
+		return NULL;
+	}
+	out[len] = 0;
+	return out;
+}
+
+/* The icon groups as wrestool lists them, one line each: "--type=14 --name=N --language=L [...]". */
+static int icon_groups(const char *file, char **list)
+{
+	char *argv[] = { "wrestool", "-l", "-t14", "--", (char *)file, NULL };
+	int count = 0;
+
+	for (char *line = *list = run_tool(argv); line && (line = strstr(line, "--type=")) != NULL; line++)
+		count++;
+	return count;
+}
+
+/* Loads the group's image of size x size from the .ico at ico, scaled where it has no such
+   image (the largest one is taken then), as an HICON; NULL where it fails. */
+static void *icon_image(char *ico, char *png, int size)
+{
+	char *list_argv[] = { "icotool", "-l", ico, NULL }, index[16], *list, *line, *out;
+	char *extract_argv[] = { "icotool", "-x", "-i", index, "-o", png, ico, NULL };
+	int best = 0, best_width = 0, best_depth = 0, i, width, depth;
+	void *image = NULL, *scaled = NULL, *graphics = NULL, *hicon = NULL;
+	uint16_t wide[256];
+
+	if (!(list = run_tool(list_argv)))
+		return NULL;
+	for (line = strstr(list, "--index="); line; line = strstr(line + 1, "--index=")) {
+		if (sscanf(line, "--index=%d --width=%d --height=%*d --bit-depth=%d", &i, &width, &depth) != 3)
+			continue;
+		/* The image of that size with the most colours, else the largest. */
+		if (best_width == size ? (width == size && depth > best_depth) : (width == size || width > best_width)) {
+			best = i;
+			best_width = width;
+			best_depth = depth;
+		}
+	}
+	free(list);
+	snprintf(index, sizeof(index), "%d", best);
+	if (!best || !(out = run_tool(extract_argv)))
+		return NULL;
+	free(out);
+	for (i = 0; png[i] && i < 255; i++)
+		wide[i] = (unsigned char)png[i];
+	wide[i] = 0;
+	if (GdipCreateBitmapFromFile(wide, &image) == 0 &&
+	    GdipCreateBitmapFromScan0(size, size, 0, PixelFormat32bppARGB, NULL, &scaled) == 0 &&
+	    GdipGetImageGraphicsContext(scaled, &graphics) == 0) {
+		GdipSetInterpolationMode(graphics, InterpolationModeHighQualityBicubic);
+		if (GdipDrawImageRectI(graphics, image, 0, 0, size, size) != 0 || GdipCreateHICONFromBitmap(scaled, &hicon) != 0)
+			hicon = NULL;
+	}
+	if (graphics)
+		GdipDeleteGraphics(graphics);
+	if (scaled)
+		GdipDisposeImage(scaled);
+	if (image)
+		GdipDisposeImage(image);
+	return hicon;
+}
+
 EXPORT int32_t ExtractIconEx(const char *lpszFile, int32_t nIconIndex, void **phiconLarge, void **phiconSmall,
 			     int32_t nIcons)
 {
-	(void)lpszFile;
-	(void)nIconIndex;
-	(void)phiconLarge;
-	(void)phiconSmall;
-	(void)nIcons;
-	return 0;
+	char *list, *line, *next, dir[] = "/tmp/iconsXXXXXX", ico[64], png[64];
+	int count = icon_groups(lpszFile, &list), extracted = 0, group = 0;
+
+	if (nIconIndex == -1 && !phiconLarge && !phiconSmall) {
+		free(list);
+		return count;
+	}
+	if (nIconIndex < 0 || !mkdtemp(dir)) {
+		free(list);
+		return 0;
+	}
+	snprintf(ico, sizeof(ico), "%s/group.ico", dir);
+	snprintf(png, sizeof(png), "%s/image.png", dir);
+	for (line = list; line && *line && extracted < nIcons; line = next) {
+		char *language, *quote, *out;
+
+		if ((next = strchr(line, '\n')) != NULL)
+			*next++ = 0;
+		else
+			next = line + strlen(line);
+		if (strncmp(line, "--type=14 --name=", 17) != 0 || !(language = strstr(line, " --language=")) ||
+		    group++ < nIconIndex)
+			continue;
+		/* Cuts "--name=N" and "--language=L" out of the line; a string name is listed in
+		   quotes, and wrestool takes it back with a leading '+'. */
+		*language++ = 0;
+		language[strcspn(language, " ")] = 0;
+		if (line[17] == '\'' && (quote = strrchr(line + 18, '\'')) != NULL) {
+			*quote = 0;
+			line[17] = '+';
+		}
+		char *argv[] = { "wrestool", "-x", "-t14", line + 10, language, "-o", ico, "--", (char *)lpszFile, NULL };
+		if (!(out = run_tool(argv)))
+			break;
+		free(out);
+		if (phiconLarge)
+			phiconLarge[extracted] = icon_image(ico, png, 32);
+		if (phiconSmall)
+			phiconSmall[extracted] = icon_image(ico, png, 16);
+		extracted++;
+	}
+	free(list);
+	unlink(png);
+	unlink(ico);
+	rmdir(dir);
+	return extracted;
 }
 
 EXPORT void *SHGetFileInfo(const char *pszPath, int32_t dwFileAttributes, void *psfi, int32_t cbFileInfo,
