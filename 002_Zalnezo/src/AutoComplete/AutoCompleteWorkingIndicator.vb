@@ -80,7 +80,9 @@ Public Class AutoCompleteWorkingIndicator
             'Attempt to lock
             SyncLock (SyncRoot)
                 ' Creating the form under the lock means StopTimer sees either no form or a fully
-                ' constructed one.
+                ' constructed one. A timer that StopTimer has already stopped creates no form, as
+                ' nothing would close it and the Finally below waits for the lock StopTimer holds.
+                If Timer Is Nothing Then Return
                 frmAutoCompleteWorking = New frmAutoCompleteWorking()
             End SyncLock ' syncroot
 
@@ -94,12 +96,14 @@ Public Class AutoCompleteWorkingIndicator
             End If
 
         Finally
-            If frmAutoCompleteWorking IsNot Nothing Then
-                frmAutoCompleteWorking.Dispose()
-                ' Setting the form to Nothing makes a later StopTimer skip RequestClose instead of
-                ' calling it on a disposed form.
-                frmAutoCompleteWorking = Nothing
-            End If
+            SyncLock (SyncRoot)
+                If frmAutoCompleteWorking IsNot Nothing Then
+                    frmAutoCompleteWorking.Dispose()
+                    ' Setting the form to Nothing makes a later StopTimer skip RequestClose instead of
+                    ' calling it on a disposed form.
+                    frmAutoCompleteWorking = Nothing
+                End If
+            End SyncLock ' syncroot
         End Try
     End Sub
 
