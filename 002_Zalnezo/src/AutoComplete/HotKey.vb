@@ -139,7 +139,7 @@ Namespace AutoComplete
                     Dim url As String = frm.SelectedPassword.Url(user)
                     If String.IsNullOrEmpty(url) Then
                         Dim resources As New ResourceManager("Zalnezo.Strings", Assembly.GetExecutingAssembly)
-                        MsgBox(resources.GetString("LaunchUrlNullUrlMessage"), MsgBoxStyle.Critical Or MsgBoxStyle.Question Or MsgBoxStyle.SystemModal, Application.ProductName)
+                        MsgBox(resources.GetString("LaunchUrlNullUrlMessage"), MsgBoxStyle.Critical Or MsgBoxStyle.SystemModal, Application.ProductName)
                     Else
                         Try
                             ' The URL string is handed to the shell, and any failure is reported
