@@ -602,7 +602,7 @@ Public Class SimpleAutoComplete
                                 AutoCompleteScriptElementTypes.Email, AutoCompleteScriptElementTypes.Password, _
                                 AutoCompleteScriptElementTypes.Custom1, AutoCompleteScriptElementTypes.Custom2, AutoCompleteScriptElementTypes.Custom3, _
                                 AutoCompleteScriptElementTypes.Custom4
-                            Dim value As String = Nothing
+                            Dim value As String = String.Empty
                             Select Case element.Type
                                 Case AutoCompleteScriptElementTypes.Username
                                     value = password.Username(rkc)
