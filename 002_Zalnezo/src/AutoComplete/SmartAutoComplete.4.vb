@@ -172,10 +172,10 @@ Namespace AutoComplete
                             End If
                         Else
                             ' No specific kind is in the group, so the kind is taken from a
-                            ' caption before the first field. The loop moves back once more before
-                            ' it tests anything. The node directly before the first field is
-                            ' therefore never read as a label.
-                            thisElement = telephoneGroup(0).PreviousElement
+                            ' caption before the first field. The loop starts at the first field
+                            ' and moves back before it tests anything, so the node directly before
+                            ' the first field is the first one read as a label.
+                            thisElement = telephoneGroup(0)
                             If thisElement IsNot Nothing Then
                                 While True
                                     thisElement = thisElement.PreviousElement
