@@ -29,13 +29,14 @@ Namespace AutoComplete
                 Dim companyName As String = identity.CompanyName(cache)
                 Dim taxId As String = identity.TaxId(cache)
                 Dim birthDate As System.DateTime
+                Dim hasBirthDate As Boolean = False
                 Try
                     ' The birth date is stored as a DateTime tick count, in 100-nanosecond units
                     ' since 1 January 0001. Nothing, empty or non-numeric text, or a count outside
-                    ' DateTime's range, throws and is caught. That leaves DateTime's default of 1
-                    ' January 0001, so the birth date fields then receive day 1, month 1 and year
-                    ' 1 rather than nothing.
+                    ' DateTime's range, throws and is caught. That leaves hasBirthDate False, so
+                    ' the birth date fields are then left unwritten.
                     birthDate = New DateTime(Long.Parse(identity.Birthdate(cache)))
+                    hasBirthDate = True
                 Catch ex As Exception
                     birthDate = New DateTime
                 End Try
@@ -721,16 +722,16 @@ skipAll:
 
                         Case ControlFunction.BirthdateFull
                             ' Birthdate (in short date format)
-                            SetControlText(determinateControl, birthDate.ToShortDateString)
+                            If hasBirthDate Then SetControlText(determinateControl, birthDate.ToShortDateString)
                         Case ControlFunction.BirthdateMonth
                             ' Birthdate Month (in human month format)
-                            SetControlText(determinateControl, birthDate.Month.ToString, System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat.GetMonthName(birthDate.Month))
+                            If hasBirthDate Then SetControlText(determinateControl, birthDate.Month.ToString, System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat.GetMonthName(birthDate.Month))
                         Case ControlFunction.BirthdateDay
                             ' Birthdate Day (in human day of the month format)
-                            SetControlText(determinateControl, birthDate.Day.ToString)
+                            If hasBirthDate Then SetControlText(determinateControl, birthDate.Day.ToString)
                         Case ControlFunction.BirthdateYear
                             ' Birthdate Year
-                            SetControlText(determinateControl, birthDate.Year.ToString)
+                            If hasBirthDate Then SetControlText(determinateControl, birthDate.Year.ToString)
 
                         Case ControlFunction.Gender
                             ' Gender (string already in proper language)
