@@ -531,21 +531,24 @@ Partial Public Class SmartAutoComplete
             Dim stateObject As ReadStateObject
             stateObject = CType(ar.AsyncState, ReadStateObject)
             networkStream = stateObject.Client.GetStream()
+            Dim bytesRead As Integer
             readDataLength = stateObject.Buffer.Length
             readBufferOffset = 0
 
             Try
-                If networkStream.EndRead(ar) = 0 Then
+                readBufferOffset = networkStream.EndRead(ar)
+                If readBufferOffset = 0 Then
                     stateObject.DisconnectClient = True
                 End If
 
                 Do While networkStream.DataAvailable
-                    ReDim Preserve stateObject.Buffer(stateObject.Buffer.Length + readDataLength - 1)
-                    readBufferOffset += readDataLength
-                    If networkStream.Read(stateObject.Buffer, readBufferOffset, readDataLength) = 0 Then
+                    ReDim Preserve stateObject.Buffer(readBufferOffset + readDataLength - 1)
+                    bytesRead = networkStream.Read(stateObject.Buffer, readBufferOffset, readDataLength)
+                    If bytesRead = 0 Then
                         stateObject.DisconnectClient = True
                         Exit Do
                     End If
+                    readBufferOffset += bytesRead
                 Loop
             Catch e As Exception
                 stateObject.DisconnectClient = True
@@ -572,7 +575,7 @@ Partial Public Class SmartAutoComplete
                         ' Persistent connection
                         If operationInProgress Then
                             SendResponse(ServerResponseErrorServerBusy, networkStream, stateObject.Protocol)
-                            MsgBox(Strings.GetString("AutoCompleteListenerOperationInProgressMessage"), vbCritical Or vbQuestion Or vbSystemModal, Application.ProductName)
+                            MsgBox(Strings.GetString("AutoCompleteListenerOperationInProgressMessage"), vbCritical Or vbSystemModal, Application.ProductName)
                         Else
                             ChromeInterface.ConnectionManager.ConnectExistingTcpClient(stateObject.Client)
                             AutoCompletePassword(networkStream, stateObject.Protocol, ServerResponseOkSwitchingProtocols)
@@ -583,7 +586,7 @@ Partial Public Class SmartAutoComplete
                         ' Persistent connection
                         If operationInProgress Then
                             SendResponse(ServerResponseErrorServerBusy, networkStream, stateObject.Protocol)
-                            MsgBox(Strings.GetString("AutoCompleteListenerOperationInProgressMessage"), vbCritical Or vbQuestion Or vbSystemModal, Application.ProductName)
+                            MsgBox(Strings.GetString("AutoCompleteListenerOperationInProgressMessage"), vbCritical Or vbSystemModal, Application.ProductName)
                         Else
                             ChromeInterface.ConnectionManager.ConnectExistingTcpClient(stateObject.Client)
                             AutoCompleteIdentity(networkStream, stateObject.Protocol, ServerResponseOkSwitchingProtocols)
@@ -602,14 +605,14 @@ Partial Public Class SmartAutoComplete
                 Case "autocomplete-password"
                     If operationInProgress Then
                         SendResponse(ServerResponseErrorServerBusy, networkStream, stateObject.Protocol)
-                        MsgBox(Strings.GetString("AutoCompleteListenerOperationInProgressMessage"), vbCritical Or vbQuestion Or vbSystemModal, Application.ProductName)
+                        MsgBox(Strings.GetString("AutoCompleteListenerOperationInProgressMessage"), vbCritical Or vbSystemModal, Application.ProductName)
                     Else
                         AutoCompletePassword(networkStream, stateObject.Protocol)
                     End If
                 Case "autocomplete-identity"
                     If operationInProgress Then
                         SendResponse(ServerResponseErrorServerBusy, networkStream, stateObject.Protocol)
-                        MsgBox(Strings.GetString("AutoCompleteListenerOperationInProgressMessage"), vbCritical Or vbQuestion Or vbSystemModal, Application.ProductName)
+                        MsgBox(Strings.GetString("AutoCompleteListenerOperationInProgressMessage"), vbCritical Or vbSystemModal, Application.ProductName)
                     Else
                         AutoCompleteIdentity(networkStream, stateObject.Protocol)
                     End If
@@ -663,7 +666,7 @@ Partial Public Class SmartAutoComplete
                         If Not SendResponse(ServerResponseErrorNoLogin, ns, protocol) Then
                             Return False
                         End If
-                        MsgBox(Strings.GetString("AutoCompleteListenerNoLoginMessage"), vbCritical Or vbQuestion Or vbSystemModal, Application.ProductName)
+                        MsgBox(Strings.GetString("AutoCompleteListenerNoLoginMessage"), vbCritical Or vbSystemModal, Application.ProductName)
                         Return True
                     Else
                         If Not SendResponse(response, ns, protocol) Then
@@ -705,7 +708,7 @@ Partial Public Class SmartAutoComplete
                         If Not SendResponse(ServerResponseErrorNoLogin, ns, protocol) Then
                             Return False
                         End If
-                        MsgBox(Strings.GetString("AutoCompleteListenerNoLoginMessage"), vbCritical Or vbQuestion Or vbSystemModal, Application.ProductName)
+                        MsgBox(Strings.GetString("AutoCompleteListenerNoLoginMessage"), vbCritical Or vbSystemModal, Application.ProductName)
                         Return True
                     Else
                         If Not SendResponse(response, ns, protocol) Then
