@@ -194,16 +194,18 @@ Partial Public Class SmartAutoComplete
                         Try
                             Do
 
-                                frameBytesRead = stream.Read(allFramesBytes, offset, ConnectionManager.TcpClient.ReceiveBufferSize)
+                                frameBytesRead = stream.Read(allFramesBytes, offset, allFramesBytes.Length - offset)
 
                                 If frameBytesRead > 0 Then
 
-                                    ' The loop stops once the last byte of the buffer is still
-                                    ' zero, meaning this read did not reach the end of the buffer.
+                                    offset += frameBytesRead
+                                    ' The loop stops once the buffer is not yet full and no more
+                                    ' data is waiting on the stream.
                                     ' With a ReceiveBufferSize of 8192, a reply that fills all
                                     ' 8192 bytes grows the buffer to 16384 and reads again at
                                     ' offset 8192.
-                                    If allFramesBytes(allFramesBytes.Length - 1) = 0 Then
+                                    If offset < allFramesBytes.Length Then
+                                        If stream.DataAvailable Then Continue Do
                                         'final message frame completely read
                                         Exit Do
 
@@ -211,9 +213,8 @@ Partial Public Class SmartAutoComplete
                                         'message may contain multiple frames
                                         '...increase buffer
                                         ReDim Preserve allFramesBytes(allFramesBytes.Length + ConnectionManager.TcpClient.ReceiveBufferSize - 1)
-                                        ' The offset moves by the full block size, so the next
-                                        ' read lands in the block just added.
-                                        offset += ConnectionManager.TcpClient.ReceiveBufferSize
+                                        ' The offset already sits at the end of the old block, so
+                                        ' the next read lands in the block just added.
 
                                         'reset stop watch
                                         stopWatch = DateTime.Now
@@ -598,12 +599,10 @@ Partial Public Class SmartAutoComplete
         Friend Shared Sub Disconnect()
 
             If tcpClient IsNot Nothing Then
-                ' The stream and client are closed only while still connected. The fields are
+                ' The stream and client are closed whether or not still connected. The fields are
                 ' cleared in either case, so a later Connect starts fresh.
-                If tcpClient.Connected Then
-                    If networkStream IsNot Nothing Then networkStream.Close()
-                    tcpClient.Close()
-                End If
+                If networkStream IsNot Nothing Then networkStream.Close()
+                tcpClient.Close()
             End If
             networkStream = Nothing
             tcpClient = Nothing
@@ -709,22 +708,23 @@ Partial Public Class SmartAutoComplete
                         Try
                             Do
 
-                                frameBytesRead = networkStream.Read(allFramesBytes, offset, tcpClient.ReceiveBufferSize)
+                                frameBytesRead = networkStream.Read(allFramesBytes, offset, allFramesBytes.Length - offset)
 
                                 If frameBytesRead > 0 Then
-                                    ' The loop stops once the last byte of the buffer is still
-                                    ' zero, meaning this read did not reach the end of the buffer.
+                                    offset += frameBytesRead
+                                    ' The loop stops once the buffer is not yet full and no more
+                                    ' data is waiting on the stream.
                                     ' With a ReceiveBufferSize of 8192, a reply that fills all
                                     ' 8192 bytes grows the buffer to 16384 and reads again at
                                     ' offset 8192.
-                                    If allFramesBytes(allFramesBytes.Length - 1) = 0 Then
+                                    If offset < allFramesBytes.Length Then
+                                        If networkStream.DataAvailable Then Continue Do
                                         'final message frame completely read
                                         Exit Do
                                     Else
                                         'message may contain multiple frames
                                         '...increase buffer
                                         ReDim Preserve allFramesBytes(allFramesBytes.Length + tcpClient.ReceiveBufferSize - 1)
-                                        offset += tcpClient.ReceiveBufferSize
                                         'reset stop watch
                                         stopWatch = DateTime.Now
                                     End If
