@@ -447,7 +447,7 @@ Partial Public Class SmartAutoComplete
         Public ReadOnly Property ReadyState() As String Implements IHTMLDocument.ReadyState
             Get
                 Try
-                    Return ChromeInterface.WriteString(String.Empty, _
+                    Return ChromeInterface.WriteString(FramePath, _
                         ChromeInterface.WriteFromMasterIndex(_MasterIndex) & ".readyState")
                 Catch ex As ChromeInterface.ChromeJavaScriptEvalException
                     ' Callers get "unknown" instead of an exception when the bridge cannot
