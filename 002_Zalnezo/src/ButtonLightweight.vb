@@ -125,8 +125,15 @@ Public Class ButtonLightweight
         MyBase.OnMouseCaptureChanged(e)
     End Sub
 
+    Private m_HookedContextMenuStrip As ContextMenuStrip
+
     Protected Overrides Sub OnContextMenuStripChanged(ByVal e As EventArgs)
         MyBase.OnContextMenuStripChanged(e)
+
+        If m_HookedContextMenuStrip IsNot Nothing Then
+            RemoveHandler m_HookedContextMenuStrip.Closed, AddressOf OnContextMenuStripClosed
+        End If
+        m_HookedContextMenuStrip = Me.ContextMenuStrip
 
         Try
             ' AddHandler on a Nothing ContextMenuStrip throws, and the empty Catch ignores it.
