@@ -123,9 +123,9 @@ Partial Public Class File
                   .WriteElementString("passwordmodified", Date.FromFileTimeUtc(passwordRecord.DatePasswordLastModified).ToString(DateFormat))
                   .WriteStartElement("expiry")
                   If passwordRecord.PasswordExpirationEnabled Then
-                    ' The expiration date is stored as .NET ticks, not a file time. It is
-                    ' converted to UTC before only the date part is kept.
-                    .WriteString(New Date(passwordRecord.PasswordExpirationDate).ToUniversalTime().ToString(DateFormatShort))
+                    ' The expiration date is stored as .NET ticks, not a file time. Only the
+                    ' date part is kept.
+                    .WriteString(New Date(passwordRecord.PasswordExpirationDate).ToString(DateFormatShort))
                   Else
                     ' When expiration is disabled the element holds the word Never rather than
                     ' being left empty.
@@ -543,6 +543,7 @@ Partial Public Class File
 
 
         'yes, so restore
+        IO.File.SetAttributes(backupPath, IO.File.GetAttributes(backupPath) And Not FileAttributes.ReadOnly)
         IO.File.Copy(backupPath, sourceFilePath, True)
 
         'delete the backup
