@@ -60,32 +60,33 @@ Partial Public Class File
                                 Dim mainInstruction = resourceManager.GetString("VaultFileLockedMainInstruction").Replace("{0}", file.Name)
                                 Dim additionalText = String.Empty
                                 Dim linkParams = {New UI.CommandLinkParams(resourceManager.GetString("VaultFileLockedOption1MainInstruction"), String.Empty), New UI.CommandLinkParams(resourceManager.GetString("VaultFileLockedOption2MainInstruction"), String.Empty)}
-                                Dim dialog = New frmCommandLinkDialog(task, mainInstruction, additionalText, linkParams)
-                                Select Case dialog.ShowDialog
-                                    Case DialogResult.OK
-                                        Select Case dialog.SelectedLink
-                                            Case 0
-                                                Try
-                                                    ' FileShare.ReadWrite is needed here because another
-                                                    ' handle already holds write access. A narrower
-                                                    ' share mode would conflict with it and the open
-                                                    ' would fail again.
-                                                    fileStream = New FileStream(file.Path, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
-                                                    ' From here on the file is read-only, so the Finally
-                                                    ' closes this stream instead of keeping it.
-                                                    file.MakeReadOnly()
-                                                Catch exception As Exception
-                                                    Throw New Exception(exception.Message, exception)
-                                                End Try
-                                            ' The second link and Cancel both abandon the open
-                                            ' without reading anything.
-                                            Case 1
-                                                Return False
-                                        End Select
+                                Using dialog As New frmCommandLinkDialog(task, mainInstruction, additionalText, linkParams)
+                                    Select Case dialog.ShowDialog
+                                        Case DialogResult.OK
+                                            Select Case dialog.SelectedLink
+                                                Case 0
+                                                    Try
+                                                        ' FileShare.ReadWrite is needed here because another
+                                                        ' handle already holds write access. A narrower
+                                                        ' share mode would conflict with it and the open
+                                                        ' would fail again.
+                                                        fileStream = New FileStream(file.Path, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
+                                                        ' From here on the file is read-only, so the Finally
+                                                        ' closes this stream instead of keeping it.
+                                                        file.MakeReadOnly()
+                                                    Catch exception As Exception
+                                                        Throw New Exception(exception.Message, exception)
+                                                    End Try
+                                                ' The second link and Cancel both abandon the open
+                                                ' without reading anything.
+                                                Case 1
+                                                    Return False
+                                            End Select
 
-                                    Case DialogResult.Cancel
-                                        Return False
-                                End Select
+                                        Case DialogResult.Cancel
+                                            Return False
+                                    End Select
+                                End Using
                             Else
                                 Throw New IOException(ioEx.Message, ioEx)
                             End If
@@ -525,10 +526,10 @@ Partial Public Class File
                 CurrentUser.GlobalPasswordManualHotKey = New UI.HotKeys.HotKey(user.GlobalPasswordManualHotKey.Modifiers, user.GlobalPasswordManualHotKey.Key, user.GlobalPasswordManualHotKey.ExtendedFlag, UI.HotKeys.HotKeyMode.GlobalPasswordManualSelect, Nothing)
                 CurrentUser.LaunchUrlHotKey = New UI.HotKeys.HotKey(user.LaunchUrlHotKey.Modifiers, user.LaunchUrlHotKey.Key, user.LaunchUrlHotKey.ExtendedFlag, UI.HotKeys.HotKeyMode.LaunchUrl, Nothing)
                 CurrentUser.CreatePasswordHotKey = New UI.HotKeys.HotKey(user.CreatePasswordHotKey.Modifiers, user.CreatePasswordHotKey.Key, user.CreatePasswordHotKey.ExtendedFlag, UI.HotKeys.HotKeyMode.CreatePassword, Nothing)
-                AutoComplete.HotKey.HotKeys.Add(user.GlobalPasswordAutoHotKey)
-                AutoComplete.HotKey.HotKeys.Add(user.GlobalPasswordManualHotKey)
-                AutoComplete.HotKey.HotKeys.Add(user.LaunchUrlHotKey)
-                AutoComplete.HotKey.HotKeys.Add(user.CreatePasswordHotKey)
+                AutoComplete.HotKey.HotKeys.Add(CurrentUser.GlobalPasswordAutoHotKey)
+                AutoComplete.HotKey.HotKeys.Add(CurrentUser.GlobalPasswordManualHotKey)
+                AutoComplete.HotKey.HotKeys.Add(CurrentUser.LaunchUrlHotKey)
+                AutoComplete.HotKey.HotKeys.Add(CurrentUser.CreatePasswordHotKey)
                 ' The options stamp is copied last, after every option and hotkey has been taken
                 ' over.
                 CurrentUser.UserOptionsLastModified = user.UserOptionsLastModified
