@@ -92,8 +92,7 @@ Partial Public Class File
                                     End Select
                                 Case 1
                                     'Save changes in current file
-                                    file.Save()
-                                    Return True
+                                    Return file.Save()
                                 Case 2
                                     'Discard external changes
                                     Return True
@@ -261,6 +260,7 @@ Partial Public Class File
                             Return SyncFilesResult.FileError
                         End If
                     End If
+                    Return syncResult
                 Catch ex As Exception
                     ' The exception is rewrapped with the same message. AskSaveExternalChanges
                     ' shows that message to the user.
