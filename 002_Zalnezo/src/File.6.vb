@@ -512,7 +512,7 @@ Partial Public Class File
                             OnFileOpenProgress(curProgress / maxProgress)
 
                             ' If we've read the entire vault inner text, exit the loop.
-                            If i1 = decryptedData.Length Then Exit Do
+                            If i1 = decryptedData.Length - 1 Then Exit Do
 
                             i2 = i1 + 1
 
