@@ -30,7 +30,10 @@ Partial Public Class File
                             If .NodeType = XmlNodeType.Element Then
                                 Select Case .Name.ToLowerInvariant()
                                     Case "description"
-                                        group.Description = .ReadElementContentAsString()
+                                        Using descTree As XmlReader = .ReadSubtree()
+                                            descTree.Read()
+                                            group.Description = descTree.ReadElementContentAsString()
+                                        End Using
                                     Case "group"
                                         ' Disposing the subtree reader leaves xr on the nested
                                         ' group's end tag, so the next Read moves on to the
@@ -303,7 +306,6 @@ Partial Public Class File
                                                 ' No point in attempting to parse, we already know it's never
                                                 Continue Do
                                             Else
-                                                expiryEnabled = True
                                                 ' Retrieve in Local time
                                                 Dim expiryDate As DateTime = DateTime.Parse(tmp)
                                                 ' Unlike the three dates above, this stores DateTime
@@ -311,6 +313,7 @@ Partial Public Class File
                                                 ' conversion. Keep the two scales apart when reading
                                                 ' these fields back.
                                                 expiryTime = expiryDate.Ticks
+                                                expiryEnabled = True
                                             End If
                                         Catch
                                         End Try
