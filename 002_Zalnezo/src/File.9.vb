@@ -749,6 +749,9 @@ Partial Public Class File
                                                                                 Case 4
                                                                                     customField4Name = .ReadElementContentAsString
 
+                                                                                Case Else
+                                                                                    .Skip()
+
                                                                             End Select
 
                                                                         Case "value"
@@ -766,6 +769,9 @@ Partial Public Class File
 
                                                                                 Case 4
                                                                                     customField4Value = .ReadElementContentAsString
+
+                                                                                Case Else
+                                                                                    .Skip()
 
                                                                             End Select
 
