@@ -409,7 +409,7 @@ Partial Public Class Globalization
                 End If
             Next
 
-            Return sbInitials.ToString
+            Return sbInitials.ToString.TrimEnd(" "c)
         End Function
     End Class
 End Class
