@@ -100,9 +100,9 @@ Public Class HotKeyCompositeControl
         Set(ByVal value As Keys)
             ' Setting the selection raises SelectedIndexChanged, so validation is held off for the
             ' change.
+            If (value And Keys.Control) = Keys.Control OrElse (value And Keys.Alt) = Keys.Alt OrElse (value And Keys.Shift) = Keys.Shift Then Throw New Exception("Modifier keys may not be set through the Key property. Use the HotKeyModifiers property instead.")
             Dim ValidateSave As Boolean = Me.ValidateHotKey
             Me.ValidateHotKey = False
-            If (value And Keys.Control) = Keys.Control OrElse (value And Keys.Alt) = Keys.Alt OrElse (value And Keys.Shift) = Keys.Shift Then Throw New Exception("Modifier keys may not be set through the Key property. Use the HotKeyModifiers property instead.")
             ' A value that is not in the list is ignored and the current selection stays.
             If comKey.Items.Contains(value) Then comKey.SelectedItem = value
             Me.ValidateHotKey = ValidateSave
