@@ -302,8 +302,8 @@ Public Class Icons
             Catch ex As Exception
                 OnDownloadCompleted(ex, False)
             Finally
-                ' Clears the reference once this worker ends, which is what IsBusy checks.
-                DownloadFaviconsThread = Nothing
+                ' Clears the reference once this worker ends, if it still refers to this worker; that is what IsBusy checks.
+                Interlocked.CompareExchange(DownloadFaviconsThread, Nothing, Thread.CurrentThread)
             End Try
         End Sub
 
