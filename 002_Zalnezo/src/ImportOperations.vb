@@ -408,7 +408,10 @@ Partial Public Class File
                         ' Skip this element.
                         .Read()
 
-                        While .Read()
+                        ' Set when a read has already moved the reader to the next node.
+                        Dim blnAdvanced As Boolean = False
+                        While blnAdvanced OrElse .Read()
+                            blnAdvanced = False
 
                             ' Entries and child groups are consumed through ReadSubtree, so their
                             ' inner "title" elements never reach this Select. Only the group's own
@@ -419,6 +422,7 @@ Partial Public Class File
                                     ' title element sets it.
                                     Case "title"
                                         group.Description = .ReadElementContentAsString
+                                        blnAdvanced = True
                                     Case "group"
 
                                         Dim xrOuter As XmlReader = .ReadSubtree
@@ -558,7 +562,6 @@ Partial Public Class File
                                         If String.Compare(strDateExpires, "Never", StringComparison.InvariantCultureIgnoreCase) = 0 Then
                                             blnHasExpiryDate = False
                                         Else
-                                            blnHasExpiryDate = True
                                             ' DateTime.Parse uses the current culture, so the same
                                             ' text can parse differently on machines with other
                                             ' regional settings. A parse failure is swallowed by
@@ -569,6 +572,7 @@ Partial Public Class File
                                             ' dates. Keep this unit if the Password constructor is
                                             ' changed.
                                             longDateExpires = dateExpires.Ticks
+                                            blnHasExpiryDate = True
                                         End If
                                     Catch ex As Exception
 
