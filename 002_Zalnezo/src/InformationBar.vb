@@ -187,15 +187,17 @@ Public Class InformationBar
     Protected Overrides Sub OnPaint(ByVal pevent As System.Windows.Forms.PaintEventArgs)
         OnPaintBackground(pevent)
 
-        Using brush As New SolidBrush(ForeColor)
+        Using brush As New SolidBrush(ForeColor), sf As New StringFormat(StringFormatFlags.NoWrap Or StringFormatFlags.NoClip)
             ' The text starts 19 px after the left padding (16 px icon plus a gap) and ends before
             ' the 16 px close glyph: 300 - 6 - 19 - 16 = 259 px wide at default size.
             pevent.Graphics.DrawString(Text, Font, brush, _
                                New RectangleF(Padding.Left + 19, (ClientSize.Height - Font.Height - 2) \ 2, ClientSize.Width - Padding.Horizontal - 19 - 16, Font.Height), _
-                               New StringFormat(StringFormatFlags.NoWrap Or StringFormatFlags.NoClip))
+                               sf)
         End Using
 
-        pevent.Graphics.DrawImage(My.Resources.information_16_16_16M, New PointF(Padding.Left, (ClientSize.Height - My.Resources.information_16_16_16M.Height) \ 2))
+        Using info As Bitmap = My.Resources.information_16_16_16M
+            pevent.Graphics.DrawImage(info, New PointF(Padding.Left, (ClientSize.Height - info.Height) \ 2))
+        End Using
 
         ' Should InformationBar be painted as focused?
         If Focused Then
@@ -205,9 +207,13 @@ Public Class InformationBar
 
         If Active Then
             ' White glyph on the Highlight background, black on the normal one.
-            pevent.Graphics.DrawImage(My.Resources.infobar_close_white_16_16_16, New PointF(ClientRectangle.Right - Padding.Right - 16, (ClientSize.Height - 16) \ 2))
+            Using close As Bitmap = My.Resources.infobar_close_white_16_16_16
+                pevent.Graphics.DrawImage(close, New PointF(ClientRectangle.Right - Padding.Right - 16, (ClientSize.Height - 16) \ 2))
+            End Using
         Else
-            pevent.Graphics.DrawImage(My.Resources.infobar_close_black_16_16_16, New PointF(ClientRectangle.Right - Padding.Right - 16, (ClientSize.Height - 16) \ 2))
+            Using close As Bitmap = My.Resources.infobar_close_black_16_16_16
+                pevent.Graphics.DrawImage(close, New PointF(ClientRectangle.Right - Padding.Right - 16, (ClientSize.Height - 16) \ 2))
+            End Using
         End If
     End Sub
 
@@ -224,6 +230,7 @@ Public Class InformationBar
     Public Sub Flash()
         m_FlashCounter = 0
 
+        StopFlashTimer()
         m_FlashTimer = New System.Windows.Forms.Timer
         m_FlashTimer.Interval = FlashLength
         m_FlashTimer.Start()
@@ -243,6 +250,18 @@ Public Class InformationBar
             m_FlashTimer.Dispose()
             m_FlashTimer = Nothing
         End If
+    End Sub
+
+    Private Sub StopFlashTimer()
+        If m_FlashTimer IsNot Nothing Then
+            m_FlashTimer.Stop()
+            m_FlashTimer.Dispose()
+            m_FlashTimer = Nothing
+        End If
+    End Sub
+
+    Private Sub InformationBar_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Disposed
+        StopFlashTimer()
     End Sub
 
 End Class
