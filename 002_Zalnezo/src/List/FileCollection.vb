@@ -79,7 +79,7 @@ Namespace List
                 Do
                     ' Read may return fewer bytes than requested, so reading continues until the
                     ' running total equals the file length.
-                    iFile += fs.Read(s, iFile, fs.Length)
+                    iFile += fs.Read(s, iFile, CInt(fs.Length) - iFile)
                 Loop While iFile <> fs.Length
 
                 ' Picks a name not yet used as a key, compared case-insensitively. For example,
