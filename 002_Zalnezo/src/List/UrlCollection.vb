@@ -73,10 +73,11 @@ Namespace List
 		End Function
 
 		''' <summary>
-		''' Stores an already-encrypted URL as is. No hash is added and no date is stamped.
+		''' Stores an already-encrypted URL as is. An empty hash is stored at the same index and no date is stamped.
 		''' </summary>
 		Public Function AddSecure(ByVal url As SecureData) As Integer
-			Return Me.List.Add(url)
+			AddSecure = Me.List.Add(url)
+			UrlDomainHashes.Add(String.Empty)
 		End Function
         ''' <summary>
         ''' For URLs whose domain hash is already known. The hash is stored unchanged.
