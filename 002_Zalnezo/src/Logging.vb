@@ -62,14 +62,16 @@ Public Class Logging
                 memStream = New MemoryStream
                 binWriter = New BinaryWriter(memStream)
 
-                binWriter.Write(InternalLog.Count)
-                For Each entry In InternalLog
-                    binWriter.Write(entry.Timestamp)
-                    binWriter.Write(CShort(entry.Action))
-                    binWriter.Write(entry.User)
-                    binWriter.Write(entry.Record)
-                    binWriter.Write(entry.ExtraInfo)
-                Next entry
+                SyncLock InternalLog.SyncRoot
+                    binWriter.Write(InternalLog.Count)
+                    For Each entry In InternalLog
+                        binWriter.Write(entry.Timestamp)
+                        binWriter.Write(CShort(entry.Action))
+                        binWriter.Write(entry.User)
+                        binWriter.Write(entry.Record)
+                        binWriter.Write(entry.ExtraInfo)
+                    Next entry
+                End SyncLock
                 binWriter.Flush()
 
                 Return Marshal.Encryption.EncryptAES(memStream.ToArray, EncryptionKey, EncryptionIV)
@@ -88,10 +90,12 @@ Public Class Logging
                 memStream = New MemoryStream(Marshal.Encryption.DecryptAES(buffer, EncryptionKey, EncryptionIV, -1))
                 binReader = New BinaryReader(memStream)
 
-                InternalLog.Clear()
-                For i As Integer = 1 To binReader.ReadInt32
-                    InternalLog.Add(New LogEntry(binReader.ReadInt64, CType(binReader.ReadInt16, LogEntryAction), binReader.ReadString, binReader.ReadString, binReader.ReadString))
-                Next i
+                SyncLock InternalLog.SyncRoot
+                    InternalLog.Clear()
+                    For i As Integer = 1 To binReader.ReadInt32
+                        InternalLog.Add(New LogEntry(binReader.ReadInt64, CType(binReader.ReadInt16, LogEntryAction), binReader.ReadString, binReader.ReadString, binReader.ReadString))
+                    Next i
+                End SyncLock
             Catch ex As Exception
                 Throw New Exception(ex.Message, ex)
             Finally
