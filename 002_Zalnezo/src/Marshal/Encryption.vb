@@ -75,7 +75,13 @@ Public Class Encryption
                 cs.Read(buffer, 0, length)
             Else
                 ReDim buffer(CInt(ms.Length) - 1)
-                cs.Read(buffer, 0, CInt(ms.Length))
+                Dim total As Integer = 0
+                Dim n As Integer
+                Do
+                    n = cs.Read(buffer, total, buffer.Length - total)
+                    total += n
+                Loop While n > 0 AndAlso total < buffer.Length
+                ReDim Preserve buffer(total - 1)
             End If
 
             Try
