@@ -213,10 +213,11 @@ Public Class KeyGeneration
 
         Try
 
-            Dim RNG As New RNGCryptoServiceProvider()
+            Using RNG As New RNGCryptoServiceProvider()
 
-            'Generates the key
-            RNG.GetBytes(byKey)
+                'Generates the key
+                RNG.GetBytes(byKey)
+            End Using
 
             Return byKey
 
@@ -235,11 +236,12 @@ Public Class KeyGeneration
 
         Try
 
-            Dim RNG As New RNGCryptoServiceProvider()
-            stTemp = New System.Text.StringBuilder()
+            Using RNG As New RNGCryptoServiceProvider()
+                stTemp = New System.Text.StringBuilder()
 
-            'Generates the code
-            RNG.GetBytes(byKey)
+                'Generates the code
+                RNG.GetBytes(byKey)
+            End Using
 
             'Transforms the elements from 0-255 to 0-9
             For i As Integer = 0 To byKey.GetUpperBound(0)
@@ -262,10 +264,11 @@ Public Class KeyGeneration
 
         Try
 
-            Dim RNG As New RNGCryptoServiceProvider()
+            Using RNG As New RNGCryptoServiceProvider()
 
-            'Genera la secure random IV
-            RNG.GetBytes(byKey)
+                'Genera la secure random IV
+                RNG.GetBytes(byKey)
+            End Using
 
             Return byKey
 
