@@ -78,7 +78,7 @@ Namespace Marshal
 						Throw New Exception(ex.Message, ex)
 					End Try
 				Finally
-					If Not IsNothing(parameters) Then
+					If parameters.D IsNot Nothing Then
 						' The decrypted private key parts are zeroed in place before the
 						' references are dropped, so the bytes do not linger until garbage
 						' collection.
@@ -206,6 +206,7 @@ Namespace Marshal
 
 					Exit While
 				Catch ex As Exception
+					frmPassword.Dispose()
 					' After the message the loop prompts again.
 					Dim resmgr As New ResourceManager("Zalnezo.Strings", Reflection.Assembly.GetExecutingAssembly)
 					MsgBox(resmgr.GetString("InvalidPasswordOrSecurityCodeMessage"), MsgBoxStyle.Exclamation, Application.ProductName)
@@ -339,6 +340,7 @@ Namespace Marshal
 
 					Exit While
 				Catch ex As Exception
+					frmPassword.Dispose()
 					Dim resmgr As New ResourceManager("Zalnezo.Strings", Reflection.Assembly.GetExecutingAssembly)
 					MsgBox(resmgr.GetString("InvalidPasswordOrSecurityCodeMessage"), MsgBoxStyle.Exclamation, Application.ProductName)
 					Array.Clear(sessionKey, 0, sessionKey.Length)
