@@ -132,9 +132,9 @@ Namespace Net
                 Next
             End If
 
-            ' Decodes from the payload start to the end of the array, so the buffer must hold a
-            ' single frame. The zero padding that follows is trimmed next.
-            message = Encoding.UTF8.GetString(buffer, index, buffer.Length - index)
+            ' Decodes the payload length from the payload start, so bytes of a following frame are
+            ' not included. Any zero padding left is trimmed next.
+            message = Encoding.UTF8.GetString(buffer, index, Math.Min(length, buffer.Length - index))
 
             ' Null characters begone...
             message = message.Trim(Chr(0))
