@@ -627,6 +627,7 @@ Class Options
                 value = CStr(regKey.GetValue("Regex Password Vault 5"))
                 ' return AutoStartSettings.NoAutoStart if Password Vault startup key not found
                 If value Is Nothing Then
+                    regKey.Close()
                     Return AutoStartSettings.NoAutoStart
                 Else ' else check for all files which should be opened at startup 
                     If Not regKey Is Nothing Then regKey.Close()
