@@ -24,7 +24,7 @@ Public Class PasswordGenerator
         End If
 
         ' no reason to make a test if all length specs are -1
-        If minUppercase = -1 AndAlso minLowercase = -1 AndAlso minNumbers = -1 AndAlso minSpecialChars = -1 AndAlso minCustomChars = -1 Then Return String.Empty
+        If minUppercase < 0 AndAlso minLowercase < 0 AndAlso minNumbers < 0 AndAlso minSpecialChars < 0 AndAlso minCustomChars < 0 Then Return String.Empty
 
         Dim customChars As Char() = customCharacters.ToCharArray()
         Dim unusedLength As Integer = length
@@ -128,8 +128,9 @@ Public Class PasswordGenerator
     ''' </summary>
     Public Shared Function GetRandomByte() As Byte
         Dim buffer(0) As Byte
-        Dim rand As New System.Security.Cryptography.RNGCryptoServiceProvider()
-        rand.GetBytes(buffer)
+        Using rand As New System.Security.Cryptography.RNGCryptoServiceProvider()
+            rand.GetBytes(buffer)
+        End Using
 
         Return buffer(0)
     End Function
@@ -144,7 +145,7 @@ Public Class PasswordGenerator
     ''' in easier-to-guess passwords as not all possible combinations would occur with the same probability.
     ''' </remarks>
     Public Shared Function MaxUnbiasedByteValue(ByVal setLength As Integer) As Integer
-        If setLength >= 255 OrElse setLength < 0 Then
+        If setLength > 256 OrElse setLength < 0 Then
             Return 0
         End If
 
