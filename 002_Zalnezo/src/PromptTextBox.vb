@@ -341,7 +341,7 @@ Public Class PromptTextBox
             ' Cloning is an unbelievable hack, but Microsoft suggests it when you want to 
             ' set the font of Control to the font of Control.Parent.
             Try
-                If Me.Font.FontFamily.IsStyleAvailable(Me.PromptFontStyle) Then
+                If Me.Parent.Font.FontFamily.IsStyleAvailable(Me.PromptFontStyle) Then
                     Me.Font = New Font(Me.Parent.Font, Me.PromptFontStyle)
                 Else
                     Me.Font = Me.Parent.Font.Clone
@@ -350,7 +350,7 @@ Public Class PromptTextBox
             End Try
         Else
             Try
-                If Me.Font.FontFamily.IsStyleAvailable(Me.NormalFontStyle) Then
+                If Me.Parent.Font.FontFamily.IsStyleAvailable(Me.NormalFontStyle) Then
                     Me.Font = New Font(Me.Parent.Font, Me.NormalFontStyle)
                 Else
                     Me.Font = Me.Parent.Font.Clone
