@@ -63,6 +63,7 @@ Public MustInherit Class ScrollBarEx
         End Get
         Set(ByVal value As Integer)
             m_Maximum = value
+            m_ScrollBoxPosition = ValueToScrollBoxPosition(m_Value)
             Me.Invalidate()
         End Set
     End Property
@@ -74,6 +75,7 @@ Public MustInherit Class ScrollBarEx
         End Get
         Set(ByVal value As Integer)
             m_Minimum = value
+            m_ScrollBoxPosition = ValueToScrollBoxPosition(m_Value)
             Me.Invalidate()
         End Set
     End Property
@@ -427,7 +429,14 @@ Public MustInherit Class ScrollBarEx
             End Select
         End With
 
+        AddHandler menu.Closed, AddressOf Me.ContextMenu_Closed
         menu.Show(Me.PointToScreen(ptClient))
+    End Sub
+
+    Private Sub ContextMenu_Closed(ByVal sender As Object, ByVal e As ToolStripDropDownClosedEventArgs)
+        Dim closedMenu As ToolStripDropDown = CType(sender, ToolStripDropDown)
+        RemoveHandler closedMenu.Closed, AddressOf Me.ContextMenu_Closed
+        Me.BeginInvoke(New MethodInvoker(AddressOf closedMenu.Dispose))
     End Sub
 
     Private Sub PerformLineUp()
@@ -442,8 +451,8 @@ Public MustInherit Class ScrollBarEx
             Me.Invoke(d, New Object() {state})
         Else
             If Me.Value > Me.Minimum Then
-                ' Line steps always move by exactly 1.
-                Me.Value -= 1
+                ' Line steps move by SmallChange, stopping at Minimum.
+                Me.Value = Math.Max(Me.Value - Me.SmallChange, Me.Minimum)
                 Me.OnScroll(ScrollEventType.SmallDecrement)
             End If
         End If
@@ -465,7 +474,7 @@ Public MustInherit Class ScrollBarEx
             ' page is in view. With Maximum 100 and LargeChange 10 that is 91. The line, page,
             ' bottom and Scroll Here paths all stop at this same limit.
             If Me.Value < Me.Maximum - Me.LargeChange + 1 Then
-                Me.Value += 1
+                Me.Value = Math.Min(Me.Value + Me.SmallChange, Me.Maximum - Me.LargeChange + 1)
                 Me.OnScroll(ScrollEventType.SmallIncrement)
             End If
         End If
