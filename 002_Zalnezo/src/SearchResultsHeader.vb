@@ -32,7 +32,7 @@ Public Class SearchResultsHeader
         If SystemInformation.HighContrast Then
             e.Graphics.FillRectangle(SystemBrushes.Info, e.ClipRectangle)
         Else
-            Using gradientBrush As New Drawing2D.LinearGradientBrush(e.ClipRectangle, Color.FromArgb(254, 227, 148), Color.FromArgb(255, 160, 66), Drawing2D.LinearGradientMode.Vertical)
+            Using gradientBrush As New Drawing2D.LinearGradientBrush(Me.ClientRectangle, Color.FromArgb(254, 227, 148), Color.FromArgb(255, 160, 66), Drawing2D.LinearGradientMode.Vertical)
                 e.Graphics.FillRectangle(gradientBrush, e.ClipRectangle)
             End Using
         End If
@@ -50,14 +50,20 @@ Public Class SearchResultsHeader
 
     Private Sub btnCancelSearch_MakeActive(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancelSearch.GotFocus, btnCancelSearch.MouseEnter
         ' The cast requires the button to derive from Button.
-        DirectCast(sender, Button).Image = My.Resources.toolband_close_16_16_16M
+        SetButtonImage(DirectCast(sender, Button), My.Resources.toolband_close_16_16_16M)
+    End Sub
+
+    Private Shared Sub SetButtonImage(ByVal target As Button, ByVal newImage As Image)
+        Dim oldImage As Image = target.Image
+        target.Image = newImage
+        If oldImage IsNot Nothing Then oldImage.Dispose()
     End Sub
 
     Private Sub btnCancelSearch_MakeInactive(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancelSearch.MouseLeave, btnCancelSearch.LostFocus
         ' A focused button keeps its active image when the mouse leaves, so keyboard focus stays
         ' visible.
         If Not DirectCast(sender, Button).Focused Then
-            DirectCast(sender, Button).Image = My.Resources.toolband_close_inactive_16_16_16M
+            SetButtonImage(DirectCast(sender, Button), My.Resources.toolband_close_inactive_16_16_16M)
         End If
     End Sub
 
