@@ -20,7 +20,10 @@ Public Class ShadowPanel
 
         ' Shadow thickness comes from the north image height, so all edge and corner images must
         ' share that thickness.
-        Dim shadowSize As Integer = My.Resources.drop_shadow_n.Height
+        Dim shadowSize As Integer
+        Using res_n As Bitmap = My.Resources.drop_shadow_n
+          shadowSize = res_n.Height
+        End Using
         Dim shrinkFactor As Integer = 0
 
         ' Shrink into control
@@ -38,8 +41,8 @@ Public Class ShadowPanel
                         Me.ClientRectangle.Bottom - Me.Padding.Bottom - shrinkFactor)
 
         ' Draw horizontal regions
-        Using shadow_n As New Bitmap(My.Resources.drop_shadow_n)
-          Using shadow_s As New Bitmap(My.Resources.drop_shadow_s)
+        Using res_n As Bitmap = My.Resources.drop_shadow_n, shadow_n As New Bitmap(res_n)
+          Using res_s As Bitmap = My.Resources.drop_shadow_s, shadow_s As New Bitmap(res_s)
             ' Matching the device DPI makes DrawImageUnscaled draw one image pixel per device
             ' pixel.
             shadow_n.SetResolution(e.Graphics.DpiX, e.Graphics.DpiY)
@@ -55,8 +58,8 @@ Public Class ShadowPanel
         End Using
 
         ' Draw vertical regions
-        Using shadow_w As New Bitmap(My.Resources.drop_shadow_w)
-          Using shadow_e As New Bitmap(My.Resources.drop_shadow_e)
+        Using res_w As Bitmap = My.Resources.drop_shadow_w, shadow_w As New Bitmap(res_w)
+          Using res_e As Bitmap = My.Resources.drop_shadow_e, shadow_e As New Bitmap(res_e)
             shadow_w.SetResolution(e.Graphics.DpiX, e.Graphics.DpiY)
             shadow_e.SetResolution(e.Graphics.DpiX, e.Graphics.DpiY)
 
@@ -68,10 +71,10 @@ Public Class ShadowPanel
         End Using
 
         ' Draw corners
-        Using shadow_nw As New Bitmap(My.Resources.drop_shadow_nw)
-          Using shadow_ne As New Bitmap(My.Resources.drop_shadow_ne)
-            Using shadow_sw As New Bitmap(My.Resources.drop_shadow_sw)
-              Using shadow_se As New Bitmap(My.Resources.drop_shadow_se)
+        Using res_nw As Bitmap = My.Resources.drop_shadow_nw, shadow_nw As New Bitmap(res_nw)
+          Using res_ne As Bitmap = My.Resources.drop_shadow_ne, shadow_ne As New Bitmap(res_ne)
+            Using res_sw As Bitmap = My.Resources.drop_shadow_sw, shadow_sw As New Bitmap(res_sw)
+              Using res_se As Bitmap = My.Resources.drop_shadow_se, shadow_se As New Bitmap(res_se)
                 shadow_nw.SetResolution(e.Graphics.DpiX, e.Graphics.DpiY)
                 shadow_ne.SetResolution(e.Graphics.DpiX, e.Graphics.DpiY)
                 shadow_sw.SetResolution(e.Graphics.DpiX, e.Graphics.DpiY)
