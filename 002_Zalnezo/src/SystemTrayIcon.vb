@@ -395,7 +395,7 @@ Partial Public Class UI
 				' URL is reported to the user instead of being launched.
 				If String.IsNullOrEmpty(url) Then
 					Dim rmStrings As New Resources.ResourceManager("Zalnezo.Strings", Reflection.Assembly.GetExecutingAssembly)
-					MsgBox(rmStrings.GetString("LaunchUrlNullUrlMessage"), MsgBoxStyle.Critical + MsgBoxStyle.Question + MsgBoxStyle.SystemModal, Application.ProductName)
+					MsgBox(rmStrings.GetString("LaunchUrlNullUrlMessage"), MsgBoxStyle.Critical + MsgBoxStyle.SystemModal, Application.ProductName)
 					Exit Sub
 				End If
 
