@@ -203,7 +203,8 @@ Public Class ThemedButtonLightweight
         Dim textSize As Size = TextRenderer.MeasureText(MyBase.Text, MyBase.Font, New Size(Me.Width - imageRect.Right _
          - imageTextSpace - Me.Padding.Horizontal, 0), textFlags)
         Dim textRect As Rectangle = _
-         New Rectangle(imageRect.Right + imageTextSpace, CInt((Me.Height - textSize.Height) / 2), textSize.Width, textSize.Height)
+         New Rectangle(imageRect.Right + imageTextSpace, CInt((Me.Height - textSize.Height) / 2), _
+         Math.Max(0, Math.Min(textSize.Width, Me.Width - imageRect.Right - imageTextSpace - Me.Padding.Horizontal)), textSize.Height)
 
         TextRenderer.DrawText(pevent.Graphics, MyBase.Text, Me.Font, textRect, textColor, Color.Transparent, textFlags)
 
@@ -223,9 +224,16 @@ Public Class ThemedButtonLightweight
 
     End Sub
 
+    Private hookedStrip As ContextMenuStrip
+
     Protected Overrides Sub OnContextMenuStripChanged(ByVal e As System.EventArgs)
 
         MyBase.OnContextMenuStripChanged(e)
+
+        If hookedStrip IsNot Nothing Then
+            RemoveHandler hookedStrip.Closed, AddressOf OnContextMenuStripClosed
+        End If
+        hookedStrip = Me.ContextMenuStrip
 
         ' The Try covers the strip being set to Nothing.
         Try
