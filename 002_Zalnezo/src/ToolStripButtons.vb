@@ -172,6 +172,7 @@ Partial Public Class InstantSearchButton
                 ' The greyed copy is made from Image on every disabled paint.
                 img = ToolStripRenderer.CreateDisabledImage(Me.Image)
                 pevent.Graphics.DrawImage(img, (Me.Width - img.Width) \ 2, (Me.Height - img.Height) \ 2, img.Width, img.Height)
+                img.Dispose()
             End If
         End If
     End Sub
