@@ -30,7 +30,8 @@ Partial Public Class UI
 
                     ' WM_MOUSEWHEEL carries the pointer position in screen coordinates in lParam,
                     ' with x in the low 16 bits and y in the high 16 bits.
-                    Dim p As New System.Drawing.Point(m.LParam.ToInt32 And 65535, m.LParam.ToInt32 >> 16)
+                    Dim lp As Long = m.LParam.ToInt64
+                    Dim p As New System.Drawing.Point(CInt(((lp And &HFFFF) Xor &H8000) - &H8000), CInt((((lp >> 16) And &HFFFF) Xor &H8000) - &H8000))
 
                     ' The wheel message goes to the focused window, so the window under the
                     ' pointer has to be looked up separately from m.HWnd.
