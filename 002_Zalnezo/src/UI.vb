@@ -711,6 +711,7 @@ Partial Public Class UI
                     If img Is Nothing Then Return
                     If Not e.Item.Enabled Then img = CreateDisabledImage(img)
                     e.Graphics.DrawImage(img, e.ImageRectangle)
+                    If img IsNot e.Image Then img.Dispose()
                 End If
             End Sub
 
@@ -734,6 +735,7 @@ Partial Public Class UI
 
                 If img IsNot Nothing Then
                     e.Graphics.DrawImage(img, irect)
+                    If img IsNot e.Image Then img.Dispose()
                 End If
             End Sub
         End Class 'UI.Theming.ThemedToolStripRenderer
