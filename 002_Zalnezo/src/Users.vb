@@ -324,7 +324,7 @@ Public Class Users
             Catch ex As Security.Cryptography.CryptographicException
                 Throw New Security.Cryptography.CryptographicException(ex.Message, ex)
             Catch
-                Return
+                Throw
             Finally
                 Array.Clear(userKey, 0, userKey.Length)
                 Array.Clear(userIV, 0, userIV.Length)
