@@ -326,6 +326,8 @@ Partial Public Class File
 
                     OnFileSaved(Me)
 
+                Catch ex As UnauthorizedAccessException
+                    Throw New UnauthorizedAccessException(ex.Message, ex)
                 Catch ex As Exception
                     Throw New Exception(ex.Message, ex)
                 Finally
