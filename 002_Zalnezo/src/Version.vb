@@ -353,9 +353,9 @@ Public Class Version
             Dim br As Integer, currentSize As Integer
             Dim csp As SHA1CryptoServiceProvider = Nothing
 
-            ' This loop repeats the whole download until the hash matches. A mismatch raises
-            ' VerifyUpdateFailed and downloads again, overwriting the file. Only a match, an abort
-            ' or an error ends it.
+            ' This loop runs the download once. A mismatch deletes the file, raises
+            ' VerifyUpdateFailed and ends the download. A match, an abort or an error also ends
+            ' it.
             Do
                 Try
                     ' download the installer
@@ -414,8 +414,10 @@ Public Class Version
                         End If
 
                         If sha1mismatch Then
+                            ws.Close()
+                            If System.IO.File.Exists(installerPath) Then System.IO.File.Delete(installerPath)
                             OnVerifyUpdateFailed()
-                            Exit Try
+                            Exit Sub
                         End If
                         Exit Do
                     Catch ex As ThreadAbortException
