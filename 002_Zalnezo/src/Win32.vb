@@ -997,7 +997,7 @@ Public Class Win32
 				Me.Reserved = BitConverter.ToInt16(buffer, startIndex + 2)
 				Me.Algorithm = CType(BitConverter.ToInt32(buffer, startIndex + 4), CryptographicProviderAlgorithm)
 			Else
-				Dim reserved(2), algorithm(4) As Byte
+				Dim reserved(1), algorithm(3) As Byte
 
 				Array.Copy(buffer, startIndex + 2, reserved, 0, 2)
 				Array.Copy(buffer, startIndex + 4, algorithm, 0, 4)
