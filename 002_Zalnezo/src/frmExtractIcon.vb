@@ -3,6 +3,7 @@ Imports System.Resources
 
 Public Class frmExtractIcon
     Public SelectedImage As Image
+    Private blnCancelOnLoad As Boolean
 
     Public Sub New(ByVal path As String)
         InitializeComponent()
@@ -42,13 +43,13 @@ Public Class frmExtractIcon
                     Dim rm As New System.Resources.ResourceManager("Zalnezo.Strings", System.Reflection.Assembly.GetExecutingAssembly())
                     MsgBox(rm.GetString("ExtractIconGeneralErrorMessage").Replace("{0}", path), MsgBoxStyle.Critical, Application.ProductName)
                     DialogResult = Windows.Forms.DialogResult.Cancel
-                    Close()
+                    blnCancelOnLoad = True
                 End If
             Catch
                 Dim rm As New System.Resources.ResourceManager("Zalnezo.Strings", System.Reflection.Assembly.GetExecutingAssembly())
                 MsgBox(rm.GetString("ExtractIconGeneralErrorMessage").Replace("{0}", path), MsgBoxStyle.Critical, Application.ProductName)
                 DialogResult = Windows.Forms.DialogResult.Cancel
-                Close()
+                blnCancelOnLoad = True
             Finally
                 For Each hIcon As IntPtr In hIcons
                     Win32.DestroyIcon(hIcon)
@@ -91,6 +92,10 @@ Public Class frmExtractIcon
             SelectedImage = ilIcons.Images(CType(sender, ListView).SelectedIndices(0))
             btnOK.Enabled = True
         End If
+    End Sub
+
+    Private Sub frmExtractIcon_CancelOnLoad(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        If blnCancelOnLoad Then DialogResult = Windows.Forms.DialogResult.Cancel
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
