@@ -73,8 +73,9 @@ Public Class frmFeedback
         Dim errCount As Integer = 0
         While errCount < 3
             errCount += 1
+            Dim feedback As FeedbackSoapClient = Nothing
             Try
-                Dim feedback As New FeedbackSoapClient
+                feedback = New FeedbackSoapClient
                 Dim processorArchitecture As String
                 ' This reports the bitness of the process, not of the operating system.
                 If IntPtr.Size = 8 Then
@@ -104,6 +105,10 @@ Public Class frmFeedback
                     btnOK.Enabled = True
                     btnCancel.Enabled = True
                     Cursor = Cursors.Default
+                End If
+            Finally
+                If feedback IsNot Nothing Then
+                    feedback.Abort()
                 End If
             End Try
         End While
