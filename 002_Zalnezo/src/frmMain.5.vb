@@ -480,10 +480,12 @@ Partial Public Class frmMain
                 End If
             End SyncLock
         Catch ex As Zalnezo.Marshal.AccessDeniedException
-            ' Only access-denied failures show a message. Any other exception is swallowed.
+            ' Access-denied failures show this message. Any other exception shows its own message.
             Dim pasteStrings As New Resources.ResourceManager("Zalnezo.frmMain.Strings", GetType(frmMain).Assembly)
             MsgBox(pasteStrings.GetString("PasteListItemAccessDeniedMessage"), MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly, Application.ProductName)
-        Catch
+        Catch ex As System.Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly, Application.ProductName)
+            RefreshListRetainSelection(Users.CurrentUser, False, True)
         End Try
     End Sub
     
