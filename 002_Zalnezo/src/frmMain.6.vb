@@ -15,6 +15,8 @@ Partial Public Class frmMain
 
 #Region "Methods"
 
+    Private m_TreeViewContextMenu As ContextMenuStripEx
+
     ''' <summary>
     ''' This builds a new menu on each call from the current selection. Expand/collapse is the
     ''' default item for files and groups. Edit is the default for passwords and identities.
@@ -117,6 +119,9 @@ Partial Public Class frmMain
         End With
 
         ' show menu
+        ' The menu of the last call is disposed here, once its item's click has run.
+        If m_TreeViewContextMenu IsNot Nothing Then m_TreeViewContextMenu.Dispose()
+        m_TreeViewContextMenu = cms
         cms.Show(ptScreen)
 
     End Sub
@@ -365,12 +370,13 @@ Partial Public Class frmMain
 
             Dim localization As New System.Resources.ResourceManager("Zalnezo.frmMain.Strings", GetType(frmMain).Assembly)
             ' The drop is cancelled and the drag state cleared after this message.
-            MsgBox(localization.GetString("DropListItemAccessDeniedMessage"), MsgBoxStyle.Critical Or MsgBoxStyle.Question Or MsgBoxStyle.SystemModal, Application.ProductName)
+            MsgBox(localization.GetString("DropListItemAccessDeniedMessage"), MsgBoxStyle.Critical Or MsgBoxStyle.SystemModal, Application.ProductName)
             e.Effect = DragDropEffects.None
             ResetDragState()
 
-        Catch
-            ' Any other exception cancels the drop silently and clears the drag state.
+        Catch ex As Exception
+            ' Any other exception is reported, then cancels the drop and clears the drag state.
+            MsgBox(ex.Message, MsgBoxStyle.Critical, Application.ProductName)
             e.Effect = DragDropEffects.None
             ResetDragState()
         End Try
