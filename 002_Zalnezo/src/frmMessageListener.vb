@@ -6,11 +6,12 @@ Public Class frmMessageListener
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
         Const WM_WTSSESSION_CHANGE As Integer = &H2B1
         Const WTS_SESSION_LOCK As Integer = &H7
-        Const WTS_CONSOLE_DISCONNECT As Integer = &H4
+        Const WTS_CONSOLE_DISCONNECT As Integer = &H2
+        Const WTS_REMOTE_DISCONNECT As Integer = &H4
 
         If m.Msg = WM_WTSSESSION_CHANGE Then
             Select Case m.WParam.ToInt32
-                Case WTS_SESSION_LOCK, WTS_CONSOLE_DISCONNECT
+                Case WTS_SESSION_LOCK, WTS_CONSOLE_DISCONNECT, WTS_REMOTE_DISCONNECT
                     ' Keys are wiped only when a user is signed in and has chosen to wipe on lock.
                     If Users.CurrentUser IsNot Nothing Then
                         If Users.CurrentUser.WipeKeyIVOnLockWorkstation Then
