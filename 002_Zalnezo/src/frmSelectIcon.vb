@@ -111,7 +111,9 @@ Public Class frmSelectIcon
                     ' Bitmap.FromFile throws for files that are not pictures, such as icon
                     ' libraries, so the Catch below tries icon extraction instead. Pictures are
                     ' scaled to 16x16.
-                    Me._SelectedImage = New Bitmap(Bitmap.FromFile(diag.FileName), 16, 16)
+                    Using sourceImage As Image = Bitmap.FromFile(diag.FileName)
+                        Me._SelectedImage = New Bitmap(sourceImage, 16, 16)
+                    End Using
                     ' An index of -1 means the caller must use SelectedImage rather than the
                     ' master image list.
                     Me._SelectedImageIndex = -1
