@@ -22,10 +22,14 @@ Public Class frmSystemTrayIconNotification
     End Sub
 
     Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click
-        ' The checked box turns the option off. This handler is the only place it is saved, and
-        ' Escape also reaches it because btnClose is the CancelButton.
-        Options.UserOptions.ShowSystemTrayIconNotification = Not Me.chkDoNotShowAgain.Checked
+        ' The checked box turns the option off. It is saved in OnFormClosing, so every way of
+        ' closing the dialog keeps it; Escape also reaches here because btnClose is the CancelButton.
         Me.Close()
+    End Sub
+
+    Protected Overrides Sub OnFormClosing(ByVal e As System.Windows.Forms.FormClosingEventArgs)
+        MyBase.OnFormClosing(e)
+        Options.UserOptions.ShowSystemTrayIconNotification = Not Me.chkDoNotShowAgain.Checked
     End Sub
 
     Private Sub lnkShowHelp_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkShowHelp.LinkClicked
