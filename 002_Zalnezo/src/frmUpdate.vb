@@ -341,10 +341,10 @@ Public Class frmUpdate
             If updates.Count > 0 Then
                 lbAvailableUpdates.Items.Clear()
                 lbAvailableUpdates.Items.AddRange(updates.ToArray())
+                Mode = Modes.SelectUpdate
                 ' Selecting the first item raises SelectedIndexChanged, which fills the
                 ' description and sets btnAction.Enabled.
                 lbAvailableUpdates.SelectedIndex = 0
-                Mode = Modes.SelectUpdate
             Else
                 Mode = Modes.NoUpdates
             End If
