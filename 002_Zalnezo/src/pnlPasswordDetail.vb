@@ -468,8 +468,8 @@ Public Class pnlPasswordDetail : Inherits Zalnezo.TransparentUserControl
                 Clipboard.SetText(controlFieldContextMenu.Text)
                 Marshal.Clipboard.StartClearClipboardTimer(Users.CurrentUser)
             End If
-        Catch
-
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, Application.ProductName)
         End Try
 
     End Sub
