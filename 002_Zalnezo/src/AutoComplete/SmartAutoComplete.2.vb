@@ -54,7 +54,7 @@ Partial Public Class SmartAutoComplete
                         ChromeInterface.WriteString(String.Empty, "isValidWindow")
                     Catch ex As ChromeInterface.ChromeJavaScriptEvalException
                         Dim rm As New Resources.ResourceManager("Zalnezo.Strings", System.Reflection.Assembly.GetExecutingAssembly())
-                        MsgBox(rm.GetString("AutoCompleteInvalidChromeWindowMessage"), MsgBoxStyle.SystemModal Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, Application.ProductName)
+                        MsgBox(rm.GetString("AutoCompleteInvalidChromeWindowMessage"), MsgBoxStyle.SystemModal Or MsgBoxStyle.Critical, Application.ProductName)
                         Return
                     End Try
                     documents.AddRange(ChromeInterface.EnumerateFrames())
@@ -82,7 +82,7 @@ Partial Public Class SmartAutoComplete
                                 record = DetermineAutoCompletePassword(String.Empty, user)
                             ElseIf TypeOf record Is ListItem.Identity Then
                                 Dim rm As New Resources.ResourceManager("Zalnezo.Strings", System.Reflection.Assembly.GetExecutingAssembly())
-                                MsgBox(rm.GetString("AutoCompleteCredUIInvalidRecordTypeMessage"), MsgBoxStyle.Critical Or MsgBoxStyle.Question Or MsgBoxStyle.SystemModal, Application.ProductName)
+                                MsgBox(rm.GetString("AutoCompleteCredUIInvalidRecordTypeMessage"), MsgBoxStyle.Critical Or MsgBoxStyle.SystemModal, Application.ProductName)
                                 Return
                             End If
 
@@ -124,7 +124,7 @@ Partial Public Class SmartAutoComplete
                     Else
                         ' Firefox with other window active
                         Dim rm As New Resources.ResourceManager("Zalnezo.Strings", System.Reflection.Assembly.GetExecutingAssembly())
-                        MsgBox(rm.GetString("AutoCompleteInvalidFirefoxWindowMessage"), MsgBoxStyle.SystemModal Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, Application.ProductName)
+                        MsgBox(rm.GetString("AutoCompleteInvalidFirefoxWindowMessage"), MsgBoxStyle.SystemModal Or MsgBoxStyle.Critical, Application.ProductName)
                         Return
                     End If
                 Case Else
@@ -138,7 +138,7 @@ Partial Public Class SmartAutoComplete
                                 record = DetermineAutoCompletePassword(String.Empty, user)
                             ElseIf TypeOf record Is ListItem.Identity Then
                                 Dim rm As New Resources.ResourceManager("Zalnezo.Strings", System.Reflection.Assembly.GetExecutingAssembly())
-                                MsgBox(rm.GetString("AutoCompleteCredUIInvalidRecordTypeMessage"), MsgBoxStyle.Critical Or MsgBoxStyle.Question Or MsgBoxStyle.SystemModal, Application.ProductName)
+                                MsgBox(rm.GetString("AutoCompleteCredUIInvalidRecordTypeMessage"), MsgBoxStyle.Critical Or MsgBoxStyle.SystemModal, Application.ProductName)
                                 Return
                             End If
 
