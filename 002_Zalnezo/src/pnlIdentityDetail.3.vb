@@ -236,8 +236,8 @@ Partial Public Class pnlIdentityDetail
                 Marshal.Clipboard.StartClearClipboardTimer(Users.CurrentUser)
             End If
 
-        Catch
-            ' Do Nothing
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, Application.ProductName)
         End Try
     End Sub
 
@@ -264,8 +264,8 @@ Partial Public Class pnlIdentityDetail
                 If sbCopy.Length > 0 Then sbCopy.Remove(sbCopy.Length - Environment.NewLine.Length, Environment.NewLine.Length)
                 Clipboard.SetText(sbCopy.ToString)
                 Marshal.Clipboard.StartClearClipboardTimer(Users.CurrentUser)
-            Catch
-                ' Do Nothing
+            Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Critical, Application.ProductName)
             End Try
 
         ElseIf sourceControl Is Me.lblAddressBilling1Value OrElse sourceControl Is Me.lblAddressBilling2Value OrElse sourceControl Is Me.lblAddressBillingCityValue OrElse sourceControl Is Me.lblAddressBillingRegionValue OrElse sourceControl Is Me.lblAddressBillingPostalValue OrElse sourceControl Is Me.lblAddressBillingCountryValue Then
@@ -282,8 +282,8 @@ Partial Public Class pnlIdentityDetail
                 If sbCopy.Length > 0 Then sbCopy.Remove(sbCopy.Length - Environment.NewLine.Length, Environment.NewLine.Length)
                 Clipboard.SetText(sbCopy.ToString)
                 Marshal.Clipboard.StartClearClipboardTimer(Users.CurrentUser)
-            Catch
-                ' Do Nothing
+            Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Critical, Application.ProductName)
             End Try
         End If
     End Sub
