@@ -44,6 +44,8 @@ Public Class AutoCompleteTests
             Assert.Equal("Response: " & Process.GetCurrentProcess().Id & vbCrLf, AskFramed(stream, "Command: get-process-id" & vbCrLf))
             Assert.Equal("Response: ERROR_INVALID_COMMAND" & vbCrLf, AskFramed(stream, "Command: open-sesame" & vbCrLf))
         End Using
+        ' A frame read together with the start of the next gives only its own text.
+        Assert.Equal("Command: get-process-id", Net.WebSockets.UnframeMessage(Framed("Command: get-process-id").Concat(Framed("Command: open-sesame")).ToArray()))
     End Sub
 
     <Fact>
@@ -169,14 +171,19 @@ Public Class AutoCompleteTests
         Return Encoding.UTF8.GetString(Exchange(stream, Encoding.UTF8.GetBytes(text)))
     End Function
 
-    ''' <summary>Sends one masked text frame, as a browser does, and reads the one-frame answer.</summary>
-    Private Shared Function AskFramed(ByVal stream As NetworkStream, ByVal text As String) As String
+    ''' <summary>One masked text frame, as a browser sends it.</summary>
+    Private Shared Function Framed(ByVal text As String) As Byte()
         Dim payload As Byte() = Encoding.UTF8.GetBytes(text)
         Dim mask As Byte() = {&H37, &HFA, &H21, &H3D}
         Dim frame As New List(Of Byte) From {&H81, CByte(&H80 Or payload.Length)}
         frame.AddRange(mask)
         frame.AddRange(payload.Select(Function(b, i) CByte(b Xor mask(i Mod 4))))
-        Dim answer As Byte() = Exchange(stream, frame.ToArray())
+        Return frame.ToArray()
+    End Function
+
+    ''' <summary>Sends one masked text frame and reads the one-frame answer.</summary>
+    Private Shared Function AskFramed(ByVal stream As NetworkStream, ByVal text As String) As String
+        Dim answer As Byte() = Exchange(stream, Framed(text))
         Assert.Equal(&H81, CInt(answer(0)))
         Return Encoding.UTF8.GetString(answer, 2, answer(1))
     End Function

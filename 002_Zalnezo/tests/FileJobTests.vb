@@ -310,6 +310,7 @@ Public Class FileJobTests
         File.FileOperations.CloseAll()
         Assert.True(File.BackupOperations.Restore(vault.Path, older.BackupFilePath))
         Assert.Equal(first, IO.File.ReadAllBytes(vault.Path))
+        Assert.False(IO.File.GetAttributes(vault.Path).HasFlag(IO.FileAttributes.ReadOnly))
         Assert.False(IO.File.Exists(older.BackupFilePath))
         Assert.Single(File.BackupOperations.BackupRegistry.GetBackups(vault.Path, folder))
 

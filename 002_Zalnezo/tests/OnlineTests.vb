@@ -132,6 +132,23 @@ Public Class OnlineTests
     End Sub
 
     <Fact>
+    Public Sub AnInstallerThatFailsItsHashIsDeletedAndNotDownloadedAgain()
+        Dim folder As String = NewFolder(), installer As String = IO.Path.Combine(folder, "downloaded", "setup.exe")
+        IO.File.WriteAllText(IO.Path.Combine(folder, "setup.exe"), "installer")
+        Dim update As New Version.Update.UpdateInfo("5.2", "", New System.Version(5, 2), New Uri(IO.Path.Combine(folder, "setup.exe")).AbsoluteUri, 9, Convert.ToBase64String(New Byte(19) {}))
+        Dim failures As Integer
+        Dim failed As Version.Update.VerifyUpdateFailedEventHandler = Sub() failures += 1
+        AddHandler Version.Update.VerifyUpdateFailed, failed
+        Try
+            Assert.True(Threading.Tasks.Task.Run(Sub() Version.Update.DownloadUpdate(update, installer)).Wait(20000))
+        Finally
+            RemoveHandler Version.Update.VerifyUpdateFailed, failed
+        End Try
+        Assert.Equal(1, failures)
+        Assert.False(IO.File.Exists(installer))
+    End Sub
+
+    <Fact>
     Public Sub SendFeedbackDeliversTheTypedText()
         Dim message As String = "The vault is fine, " & Guid.NewGuid().ToString("N")
         Dim main = MainWindow()

@@ -186,6 +186,21 @@ Public Class TransferTests
         Assert.Equal({"http://one", "http://two"}, p.Urls.GetAllUrls(Users.CurrentUser))
         Assert.Equal("PIN=1234", p.CustomFields.GetAllCustomFields(Users.CurrentUser).Select(Function(f) f.Descriptor & "=" & f.Value).Single())
 
+        ' With no whitespace between them, the element after a title or description is read too; an
+        ' unreadable expiry date leaves expiry off; an identity's fifth custom field is passed over.
+        target = MemoryVault(IO.Path.Combine(folder, "e.pvf"))
+        Call New File.ImportOperations.KeePassXXmlFile(WriteText(folder, "e.xml", "<database><group><title>Work</title><entry><title>A</title><expire>soon</expire></entry></group></database>")).Import(target, Users.CurrentUser, AddressOf NoProgress)
+        Assert.Equal({"Work/A: ||||"}, Dump(target.Items))
+        Assert.False(DirectCast(DirectCast(target.Items.Items(0), Group).Items(0), Password).PasswordExpirationEnabled)
+        target = MemoryVault(IO.Path.Combine(folder, "f.pvf"))
+        Dim customFields As String = String.Concat(Enumerable.Range(1, 5).Select(Function(i) "<customfield><name>N" & i & "</name><value>V" & i & "</value></customfield>"))
+        own = WriteText(folder, "f.xml", "<file><group><description>G</description><record type=""password""><description>P</description><expiry>soon</expiry></record></group>" &
+            "<record type=""identity""><description>Me</description><customfields>" & customFields & "</customfields></record></file>")
+        Assert.True(Threading.Tasks.Task.Run(Sub() Call New File.ImportOperations.PasswordVaultXmlFile(own).Import(target, Users.CurrentUser, AddressOf NoProgress)).Wait(20000))
+        Assert.Equal({"G/P: ||||"}, Dump(DirectCast(target.Items.Items(0), Group), False, "G/"))
+        Assert.Equal("Me", DirectCast(target.Items.Items(1), Identity).DescriptionCached(Users.CurrentUser))
+        Assert.False(DirectCast(DirectCast(target.Items.Items(0), Group).Items(0), Password).PasswordExpirationEnabled)
+
         ' A malformed file adds nothing at all.
         For Each broken As File.ImportOperations.IImportableTextFile In {
                 New File.ImportOperations.CharacterDelimitedFile(WriteText(folder, "b.csv", "Bank,""bob" & vbLf & "Mail,""m""x" & vbLf), ","c, reversed, False),
@@ -357,6 +372,13 @@ Public Class TransferTests
         Dim target = MemoryVault(IO.Path.Combine(folder, "b.pvf"))
         v2.ImportVaultFile(target, Users.CurrentUser, AddressOf NoProgress)
         Assert.Equal({"Bank: bob||pw1||", "Mail: m@x||pw2||"}, Dump(target.Items))
+
+        ' Data that ends on the last field's delimiter, with no end mark and no padding, ends the last record.
+        Dim exact As New File.ImportOperations.Version2VaultFile(Version2File(IO.Path.Combine(folder, "e.pv2"), "k3y-one!", Version2Record("Bank-01234", "bob", "pw1")))
+        Assert.True(exact.CheckKeys(New File.ImportOperations.Version2VaultFile.Version2Credentials("k3y-one!")))
+        target = MemoryVault(IO.Path.Combine(folder, "e.pvf"))
+        exact.ImportVaultFile(target, Users.CurrentUser, AddressOf NoProgress)
+        Assert.Equal({"Bank-01234: bob||pw1||"}, Dump(target.Items))
 
         ' A record cut short is reported as an incomplete file.
         Dim cut As New File.ImportOperations.Version2VaultFile(Version2File(IO.Path.Combine(folder, "c.pv2"), "k3y-one!", Version2Record("Bank", "bob", "pw1").Substring(0, 12)))
