@@ -99,7 +99,7 @@ Partial Public Class File
                     .WriteElementString("value", cf.Value)
                     .WriteEndElement()
                   Next
-                  'issue 165: write any missing custom fields (up to 4)
+                  'write any missing custom fields (up to 4)
                   For i As Integer = (1) To (4 - passwordRecord.CustomFields.Count())
                     .WriteStartElement("customfield")
                     .WriteElementString("name", String.Empty)
