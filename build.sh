@@ -4,8 +4,8 @@ set -euo pipefail
 cd "$(dirname "$0")"
 
 make -s -C stubs/win32
-dotnet build 001_gpedit/tests/gpedit.Tests.csproj -nologo -v:q
-dotnet build 002_Zalnezo/tests/Zalnezo.Tests.vbproj -nologo -v:q
+dotnet build gpedit/tests/gpedit.Tests.csproj -nologo -v:q
+dotnet build Zalnezo/tests/Zalnezo.Tests.vbproj -nologo -v:q
 dotnet build stubs/server/server.vbproj -nologo -v:q
 dotnet build stubs/browserhelper/browserhelper.vbproj -nologo -v:q
 
@@ -16,9 +16,9 @@ export MONO_IOMAP=all
 passed=0 failed=0 status=0
 # Each test class of the vault runs in a Mono and an X display of its own: Mono's X11 windowing
 # keeps state across windows that a long run of dialogs can wear out.
-runs=(001_gpedit/tests/bin/Debug/gpedit.Tests.dll)
-for c in $(sed -n 's/^Public Class \([A-Za-z]*Tests\)\r\?$/\1/p' 002_Zalnezo/tests/*.vb); do
-  runs+=("002_Zalnezo/tests/bin/Debug/Zalnezo.Tests.dll -class Zalnezo.Tests.$c")
+runs=(gpedit/tests/bin/Debug/gpedit.Tests.dll)
+for c in $(sed -n 's/^Public Class \([A-Za-z]*Tests\)\r\?$/\1/p' Zalnezo/tests/*.vb); do
+  runs+=("Zalnezo/tests/bin/Debug/Zalnezo.Tests.dll -class Zalnezo.Tests.$c")
 done
 for t in "${runs[@]}"; do
   log=$(mktemp)

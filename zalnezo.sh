@@ -13,4 +13,4 @@ trap 'kill $server 2>/dev/null' EXIT
 case "${LC_ALL:-${LANG:-C}}" in C|C.*|POSIX) unset LC_ALL; export LANG=en_US.UTF-8 ;; esac
 # Mono's web requests honour http_proxy: the update feed's fixed address reaches the stand-in.
 export http_proxy=http://127.0.0.1:$port MONO_IOMAP=all
-mono "$here/002_Zalnezo/src/bin/Debug/Zalnezo.exe" "$@"
+mono "$here/Zalnezo/src/bin/Debug/Zalnezo.exe" "$@"

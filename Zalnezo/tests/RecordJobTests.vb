@@ -390,7 +390,7 @@ Public Class RecordJobTests
         ' The build puts a library with 11 icon groups beside the tests, which are four folders
         ' below the repository.
         Dim folder As String = IO.Path.GetDirectoryName(GetType(RecordJobTests).Assembly.Location)
-        Dim gpedit As String = IO.Path.GetFullPath(IO.Path.Combine(folder, "..", "..", "..", "..", "001_gpedit", "src", "bin", "Debug", "gpedit.exe"))
+        Dim gpedit As String = IO.Path.GetFullPath(IO.Path.Combine(folder, "..", "..", "..", "..", "gpedit", "src", "bin", "Debug", "gpedit.exe"))
         Dim library As String = IO.Path.Combine(folder, "IconLibrary", "System.dll")
         Assert.Equal({11, 0}, {frmExtractIcon.GetIconCount(library), frmExtractIcon.GetIconCount(gpedit)})
         Dim main = MainWindow()
