@@ -237,13 +237,10 @@ Partial Public Class File
 
                 Dim res As ImportVaultFileResult
 
-                ' Load in the string resources for the PasswordVault version 2 exceptions.
-                Dim stringTable As New Resources.ResourceManager("Zalnezo.Strings", System.Reflection.Assembly.GetExecutingAssembly())
-
                 Dim fileStream As StreamReader = Nothing
 
                 Try
-                    Dim autoCompleteMenu As New System.Text.StringBuilder
+                    Dim decryptedText As New System.Text.StringBuilder
 
                     fileStream = New StreamReader(Path)
 
@@ -302,19 +299,19 @@ Partial Public Class File
                             ' Mode 1 uses only Key1Hash. Before version 2.1, Key1Hash holds the
                             ' trimmed and lengthened key rather than a hash, since CheckKeys
                             ' hashes only for 2.1 and later.
-                            autoCompleteMenu.Append(PasswordVault2.DES.WordDec(PasswordVault2.DES.Decrypt(curLine, PasswordVault2.DES.Invert(PasswordVault2.DES.Bin(Parameters.Key1Hash)))))
+                            decryptedText.Append(PasswordVault2.DES.WordDec(PasswordVault2.DES.Decrypt(curLine, PasswordVault2.DES.Invert(PasswordVault2.DES.Bin(Parameters.Key1Hash)))))
                         Else
                             ' The calls nest inside out. The Key3 hash decrypts the line, the Key2
                             ' hash encrypts that result, then the Key1 hash decrypts again.
                             ' Swapping any step or key gives different output. In encryption mode
                             ' 2, Key3Hash equals Key1Hash because CheckKeys copies key1 into key3.
-                            autoCompleteMenu.Append(PasswordVault2.DES.WordDec(PasswordVault2.DES.Decrypt(PasswordVault2.DES.Encrypt(PasswordVault2.DES.Decrypt(curLine, PasswordVault2.DES.Invert(PasswordVault2.DES.Bin(Parameters.Key3Hash))), PasswordVault2.DES.Invert(PasswordVault2.DES.Bin(Parameters.Key2Hash))), PasswordVault2.DES.Invert(PasswordVault2.DES.Bin(Parameters.Key1Hash)))))
+                            decryptedText.Append(PasswordVault2.DES.WordDec(PasswordVault2.DES.Decrypt(PasswordVault2.DES.Encrypt(PasswordVault2.DES.Decrypt(curLine, PasswordVault2.DES.Invert(PasswordVault2.DES.Bin(Parameters.Key3Hash))), PasswordVault2.DES.Invert(PasswordVault2.DES.Bin(Parameters.Key2Hash))), PasswordVault2.DES.Invert(PasswordVault2.DES.Bin(Parameters.Key1Hash)))))
                         End If
                     Loop
 
                     ' Decrypted lines are joined with no separator, so a record may span line
                     ' boundaries. Parsing works only on the joined text.
-                    Dim decryptedData As String = autoCompleteMenu.ToString()
+                    Dim decryptedData As String = decryptedText.ToString()
 
                     Dim maxProgress As Integer = 0
                     Dim recordDelimetersCount As Integer = 0
@@ -337,7 +334,7 @@ Partial Public Class File
 
                     Dim description, username, password As String
                     Dim autoCompleteMode As Zalnezo.AutoComplete.AutoCompleteMode
-                    Dim i1, i2 As Integer
+                    Dim delimiterIndex, fieldStart As Integer
 
                     Dim newPasswordItem As List.ListItem.Password = Nothing
 
@@ -347,48 +344,48 @@ Partial Public Class File
                     If decryptedData.Substring(0, 1).Equals(Chr(167), StringComparison.Ordinal) = False Then
                         Do
                             Try
-                                ' i2 starts at 0, so the first record is parsed from the start of
-                                ' the decrypted text. After each record, i2 points just past its
+                                ' fieldStart starts at 0, so the first record is parsed from the start of
+                                ' the decrypted text. After each record, fieldStart points just past its
                                 ' last delimiter.
-                                i1 = decryptedData.IndexOf(Chr(166), i2)
-                                If i1 = -1 Then
+                                delimiterIndex = decryptedData.IndexOf(Chr(166), fieldStart)
+                                If delimiterIndex = -1 Then
                                     ' There must be then name.
                                     Throw New IncompleteVersion2VaultFileException()
                                 Else
-                                    description = decryptedData.Substring(i2, i1 - i2)
+                                    description = decryptedData.Substring(fieldStart, delimiterIndex - fieldStart)
 
-                                    i2 = i1 + 1
-                                    i1 = decryptedData.IndexOf(Chr(166), i2)
-                                    If i1 = -1 Then
+                                    fieldStart = delimiterIndex + 1
+                                    delimiterIndex = decryptedData.IndexOf(Chr(166), fieldStart)
+                                    If delimiterIndex = -1 Then
                                         ' There must be then username.
                                         Throw New IncompleteVersion2VaultFileException()
                                     Else
-                                        username = decryptedData.Substring(i2, i1 - i2)
+                                        username = decryptedData.Substring(fieldStart, delimiterIndex - fieldStart)
 
-                                        i2 = i1 + 1
-                                        i1 = decryptedData.IndexOf(Chr(166), i2)
-                                        If i1 = -1 Then
+                                        fieldStart = delimiterIndex + 1
+                                        delimiterIndex = decryptedData.IndexOf(Chr(166), fieldStart)
+                                        If delimiterIndex = -1 Then
                                             ' There must be then password.
                                             Throw New IncompleteVersion2VaultFileException()
                                         Else
-                                            password = decryptedData.Substring(i2, i1 - i2)
+                                            password = decryptedData.Substring(fieldStart, delimiterIndex - fieldStart)
 
-                                            i2 = i1 + 1
-                                            i1 = decryptedData.IndexOf(Chr(166), i2)
-                                            If i1 = -1 Then
+                                            fieldStart = delimiterIndex + 1
+                                            delimiterIndex = decryptedData.IndexOf(Chr(166), fieldStart)
+                                            If delimiterIndex = -1 Then
                                                 ' There must be then AutoComplete mode.
                                                 Throw New IncompleteVersion2VaultFileException()
                                             Else
-                                                Select Case decryptedData.Substring(i2, i1 - i2)
+                                                Select Case decryptedData.Substring(fieldStart, delimiterIndex - fieldStart)
                                                     Case "2"
                                                         autoCompleteMode = AutoComplete.AutoCompleteMode.Simple
                                                     Case Else
                                                         autoCompleteMode = AutoComplete.AutoCompleteMode.Smart
                                                 End Select
 
-                                                i2 = i1 + 1
-                                                i1 = decryptedData.IndexOf(Chr(166), i2)
-                                                If i1 = -1 Then
+                                                fieldStart = delimiterIndex + 1
+                                                delimiterIndex = decryptedData.IndexOf(Chr(166), fieldStart)
+                                                If delimiterIndex = -1 Then
                                                     ' There must be then the old AutoComplete delay.
                                                     Throw New IncompleteVersion2VaultFileException()
                                                 Else
@@ -396,13 +393,13 @@ Partial Public Class File
                                                     ' so the value from the last record is the one kept.
                                                     ' CInt throws on a non-numeric field, and the catch
                                                     ' below wraps that as a plain Exception.
-                                                    user.AutoCompleteSimpleMenuDelay = CInt(decryptedData.Substring(i2, i1 - i2))
+                                                    user.AutoCompleteSimpleMenuDelay = CInt(decryptedData.Substring(fieldStart, delimiterIndex - fieldStart))
 
-                                                    i2 = i1 + 1
+                                                    fieldStart = delimiterIndex + 1
                                                     ' The sixth field is required to be present, but its
                                                     ' content is not read.
-                                                    i1 = decryptedData.IndexOf(Chr(166), i2)
-                                                    If i1 = -1 Then
+                                                    delimiterIndex = decryptedData.IndexOf(Chr(166), fieldStart)
+                                                    If delimiterIndex = -1 Then
                                                         ' There must be then another field.
                                                         Throw New IncompleteVersion2VaultFileException()
                                                     Else
@@ -436,53 +433,53 @@ Partial Public Class File
                                                             Options.DefaultOptions.MRUFile, _
                                                             file)
 
-                                                        i2 = i1 + 1
-                                                        i1 = decryptedData.IndexOf(Chr(166), i2)
-                                                        If i1 = -1 Then
+                                                        fieldStart = delimiterIndex + 1
+                                                        delimiterIndex = decryptedData.IndexOf(Chr(166), fieldStart)
+                                                        If delimiterIndex = -1 Then
                                                             ' There must be then Username script element.
                                                             Throw New IncompleteVersion2VaultFileException()
                                                         Else
                                                             ' Check if we need to type the username.
 
-                                                            If decryptedData.Substring(i2, 1).Equals("1", StringComparison.InvariantCultureIgnoreCase) Then
+                                                            If decryptedData.Substring(fieldStart, 1).Equals("1", StringComparison.InvariantCultureIgnoreCase) Then
                                                                 ' Script elements are added in field order:
                                                                 ' Username, Tab, Password, Enter. Only the first
                                                                 ' character of each flag field is compared with "1".
                                                                 newPasswordItem.SimpleAutoCompleteScript.Add(New AutoComplete.SimpleAutoComplete.AutoCompleteScriptElement(AutoComplete.SimpleAutoComplete.AutoCompleteScriptElementTypes.Username))
                                                             End If
 
-                                                            i2 = i1 + 1
-                                                            i1 = decryptedData.IndexOf(Chr(166), i2)
-                                                            If i1 = -1 Then
+                                                            fieldStart = delimiterIndex + 1
+                                                            delimiterIndex = decryptedData.IndexOf(Chr(166), fieldStart)
+                                                            If delimiterIndex = -1 Then
                                                                 ' There must be then Tab script element.
                                                                 Throw New IncompleteVersion2VaultFileException()
                                                             Else
                                                                 ' Check if we need to press tab.
 
-                                                                If decryptedData.Substring(i2, 1).Equals("1", StringComparison.InvariantCultureIgnoreCase) Then
+                                                                If decryptedData.Substring(fieldStart, 1).Equals("1", StringComparison.InvariantCultureIgnoreCase) Then
                                                                     newPasswordItem.SimpleAutoCompleteScript.Add(New AutoComplete.SimpleAutoComplete.AutoCompleteScriptElement(AutoComplete.SimpleAutoComplete.AutoCompleteScriptElementTypes.Tab))
                                                                 End If
 
-                                                                i2 = i1 + 1
-                                                                i1 = decryptedData.IndexOf(Chr(166), i2)
-                                                                If i1 = -1 Then
+                                                                fieldStart = delimiterIndex + 1
+                                                                delimiterIndex = decryptedData.IndexOf(Chr(166), fieldStart)
+                                                                If delimiterIndex = -1 Then
                                                                     ' There must be then Password script element.
                                                                     Throw New IncompleteVersion2VaultFileException()
                                                                 Else
                                                                     ' Check if we need to type the password.
 
-                                                                    If decryptedData.Substring(i2, 1).Equals("1", StringComparison.InvariantCultureIgnoreCase) Then
+                                                                    If decryptedData.Substring(fieldStart, 1).Equals("1", StringComparison.InvariantCultureIgnoreCase) Then
                                                                         newPasswordItem.SimpleAutoCompleteScript.Add(New AutoComplete.SimpleAutoComplete.AutoCompleteScriptElement(AutoComplete.SimpleAutoComplete.AutoCompleteScriptElementTypes.Password))
                                                                     End If
 
-                                                                    i2 = i1 + 1
-                                                                    i1 = decryptedData.IndexOf(Chr(166), i2)
-                                                                    If i1 = -1 Then
+                                                                    fieldStart = delimiterIndex + 1
+                                                                    delimiterIndex = decryptedData.IndexOf(Chr(166), fieldStart)
+                                                                    If delimiterIndex = -1 Then
                                                                         ' There must be then Enter script element.
                                                                         Throw New IncompleteVersion2VaultFileException()
                                                                     Else
                                                                         ' Check if we need to press enter.
-                                                                        If decryptedData.Substring(i2, 1).Equals("1", StringComparison.InvariantCultureIgnoreCase) Then
+                                                                        If decryptedData.Substring(fieldStart, 1).Equals("1", StringComparison.InvariantCultureIgnoreCase) Then
                                                                             newPasswordItem.SimpleAutoCompleteScript.Add(New AutoComplete.SimpleAutoComplete.AutoCompleteScriptElement(AutoComplete.SimpleAutoComplete.AutoCompleteScriptElementTypes.Enter))
                                                                         End If
                                                                     End If
@@ -512,13 +509,13 @@ Partial Public Class File
                             OnFileOpenProgress(curProgress / maxProgress)
 
                             ' If we've read the entire vault inner text, exit the loop.
-                            If i1 = decryptedData.Length - 1 Then Exit Do
+                            If delimiterIndex = decryptedData.Length - 1 Then Exit Do
 
-                            i2 = i1 + 1
+                            fieldStart = delimiterIndex + 1
 
                             ' Chr(167) after a record's last delimiter marks the end of the entry
                             ' list.
-                            If decryptedData.Substring(i2, 1).Equals(Chr(167), StringComparison.Ordinal) Then
+                            If decryptedData.Substring(fieldStart, 1).Equals(Chr(167), StringComparison.Ordinal) Then
                                 Exit Do
                             End If
                         Loop

@@ -49,30 +49,30 @@ Partial Public Class File
                 OnFileOpenProgress(0)
                 Dim rm As New Resources.ResourceManager("Zalnezo.Strings", Assembly.GetExecutingAssembly)
 
-                Dim Bfs As FileStream = Nothing
-                Dim br, br1 As BinaryReader
+                Dim vaultStream As FileStream = Nothing
+                Dim br, fileReader As BinaryReader
                 br = Nothing
-                br1 = Nothing
+                fileReader = Nothing
 
                 Try
-                    Bfs = New FileStream(Path, FileMode.Open, FileAccess.Read)
-                    br1 = New BinaryReader(Bfs, Encoding.Unicode)
+                    vaultStream = New FileStream(Path, FileMode.Open, FileAccess.Read)
+                    fileReader = New BinaryReader(vaultStream, Encoding.Unicode)
 
-                    br1.ReadInt16()
-                    br1.ReadInt32()
-                    br1.ReadInt32()
-                    br1.ReadInt32()
-                    br1.ReadInt32()
-                    br1.ReadInt32()
-                    br1.ReadString()
-                    br1.ReadString()
-                    br1.ReadInt32()
-                    If Parameters.Version < New System.Version(3, 0, 1, 0) Then br1.ReadBoolean()
+                    fileReader.ReadInt16()
+                    fileReader.ReadInt32()
+                    fileReader.ReadInt32()
+                    fileReader.ReadInt32()
+                    fileReader.ReadInt32()
+                    fileReader.ReadInt32()
+                    fileReader.ReadString()
+                    fileReader.ReadString()
+                    fileReader.ReadInt32()
+                    If Parameters.Version < New System.Version(3, 0, 1, 0) Then fileReader.ReadBoolean()
                     Dim ms As MemoryStream = Nothing
                     Dim bm As Bitmap = Nothing
                     Dim ImageCollection As New List(Of Image)
-                    For imageCounter = 1 To br1.ReadInt32()
-                        ms = New MemoryStream(ReadBoundedBytes(br1, br1.ReadInt64()))
+                    For imageCounter = 1 To fileReader.ReadInt32()
+                        ms = New MemoryStream(ReadBoundedBytes(fileReader, fileReader.ReadInt64()))
                         bm = New Bitmap(ms)
 
                         bm.MakeTransparent(Color.HotPink)
@@ -81,23 +81,23 @@ Partial Public Class File
                         ms.Close()
                     Next
 
-                    ReadBoundedBytes(br1, br1.ReadInt32())
-                    ReadBoundedBytes(br1, br1.ReadInt32())
+                    ReadBoundedBytes(fileReader, fileReader.ReadInt32())
+                    ReadBoundedBytes(fileReader, fileReader.ReadInt32())
 
-                    Dim oStream As MemoryStream
+                    Dim encryptedStream As MemoryStream
                     Dim oCryptoStream As CryptoStream
                     Dim bBuffer() As Byte
                     Dim rijndael As RijndaelManaged
-                    Dim Dtor As ICryptoTransform
+                    Dim decryptor As ICryptoTransform
                     rijndael = New RijndaelManaged
-                    Dtor = rijndael.CreateDecryptor(New Byte(31) {}, New Byte(15) {})
-                    oStream = New IO.MemoryStream(br1.ReadBytes(br1.BaseStream.Length))
-                    oCryptoStream = New CryptoStream(oStream, Dtor, CryptoStreamMode.Read)
-                    ReDim bBuffer(oStream.Length)
-                    oCryptoStream.Read(bBuffer, 0, CType(oStream.Length, Integer))
+                    decryptor = rijndael.CreateDecryptor(New Byte(31) {}, New Byte(15) {})
+                    encryptedStream = New IO.MemoryStream(fileReader.ReadBytes(fileReader.BaseStream.Length))
+                    oCryptoStream = New CryptoStream(encryptedStream, decryptor, CryptoStreamMode.Read)
+                    ReDim bBuffer(encryptedStream.Length)
+                    oCryptoStream.Read(bBuffer, 0, CType(encryptedStream.Length, Integer))
                     rijndael.Clear()
-                    Dtor.Dispose()
-                    oStream.Close()
+                    decryptor.Dispose()
+                    encryptedStream.Close()
                     oCryptoStream.Clear()
 
                     br = New BinaryReader(New MemoryStream(bBuffer), Encoding.Unicode)
@@ -136,32 +136,32 @@ Partial Public Class File
                     End If
 
                     Dim ParentItemCount, LoadCounter, ChildItemCount, LoadCounter2 As Integer
-                    Dim gr As List.ListItem.Group = Nothing
-                    Dim i As List.ListItem.Password = Nothing
+                    Dim group As List.ListItem.Group = Nothing
+                    Dim passwordRecord As List.ListItem.Password = Nothing
                     Dim img As Image = Nothing
-                    Dim gp, g, l1, gd1, uname, buffer, u, buffer2 As String
-                    Dim icg As Char
+                    Dim description, username, password, email, url, organization, custom1Descriptor, comments As String
+                    Dim customCharacter As Char
                     Dim num5, num6 As Integer
-                    Dim num32 As Integer
-                    Dim b, h, ib, ign As Boolean
+                    Dim imageIndex As Integer
+                    Dim useUppercase, useLowercase, useNumbers, useSpecialCharacters As Boolean
                     Dim [type] As PasswordVault3.PasswordGenerator.ConstraintType
                     ParentItemCount = br.ReadInt32()
                     For LoadCounter = 1 To ParentItemCount
-                        gr = New List.ListItem.Group([file])
-                        With gr
-                            num32 = br.ReadInt32()
-                            If (num32 >= 9) Then
-                                num32 -= 9
-                                If (num32 < ImageCollection.Count) Then
-                                    .Image = CType(ImageCollection(num32).Clone, Image)
+                        group = New List.ListItem.Group([file])
+                        With group
+                            imageIndex = br.ReadInt32()
+                            If (imageIndex >= PasswordVault3.Icons.DefaultIconCount) Then
+                                imageIndex -= PasswordVault3.Icons.DefaultIconCount
+                                If (imageIndex < ImageCollection.Count) Then
+                                    .Image = CType(ImageCollection(imageIndex).Clone, Image)
                                     .ImageIndex = -1
                                 Else
                                     .Image = Nothing
-                                    .ImageIndex = 3
+                                    .ImageIndex = Zalnezo.Icons.DefaultGroupImageIndex
                                 End If
                             Else
                                 .Image = Nothing
-                                .ImageIndex = 3
+                                .ImageIndex = Zalnezo.Icons.DefaultGroupImageIndex
                             End If
                             .Description = br.ReadString()
                             If (Parameters.Version >= New System.Version(3, 7, 0, 0)) Then .Expanded = br.ReadBoolean
@@ -170,53 +170,53 @@ Partial Public Class File
                         ChildItemCount = br.ReadInt32()
 
                         For LoadCounter2 = 1 To ChildItemCount
-                            num32 = br.ReadInt32()
+                            imageIndex = br.ReadInt32()
 
-                            If (num32 >= 9) Then
-                                num32 -= 9
-                                If (num32 < ImageCollection.Count) Then
-                                    img = CType(ImageCollection(num32).Clone, Image)
-                                    num32 = -1
+                            If (imageIndex >= PasswordVault3.Icons.DefaultIconCount) Then
+                                imageIndex -= PasswordVault3.Icons.DefaultIconCount
+                                If (imageIndex < ImageCollection.Count) Then
+                                    img = CType(ImageCollection(imageIndex).Clone, Image)
+                                    imageIndex = -1
                                 Else
                                     img = Nothing
-                                    num32 = 4
+                                    imageIndex = Zalnezo.Icons.DefaultPasswordImageIndex
                                 End If
                             Else
                                 img = Nothing
-                                num32 = 4
+                                imageIndex = Zalnezo.Icons.DefaultPasswordImageIndex
                             End If
 
-                            gp = br.ReadString()
-                            g = PasswordVault3.Marshal.UnsecureString(ReadBoundedBytes(br, br.ReadInt32()), Parameters.Key, Parameters.IV)
-                            buffer = PasswordVault3.Marshal.UnsecureString(ReadBoundedBytes(br, br.ReadInt32()), Parameters.Key, Parameters.IV)
-                            l1 = PasswordVault3.Marshal.UnsecureString(ReadBoundedBytes(br, br.ReadInt32()), Parameters.Key, Parameters.IV)
+                            description = br.ReadString()
+                            username = PasswordVault3.Marshal.UnsecureString(ReadBoundedBytes(br, br.ReadInt32()), Parameters.Key, Parameters.IV)
+                            organization = PasswordVault3.Marshal.UnsecureString(ReadBoundedBytes(br, br.ReadInt32()), Parameters.Key, Parameters.IV)
+                            password = PasswordVault3.Marshal.UnsecureString(ReadBoundedBytes(br, br.ReadInt32()), Parameters.Key, Parameters.IV)
                             If (Parameters.Version >= New System.Version(3, 0, 1, 0)) Then
-                                gd1 = PasswordVault3.Marshal.UnsecureString(ReadBoundedBytes(br, br.ReadInt32()), Parameters.Key, Parameters.IV)
+                                email = PasswordVault3.Marshal.UnsecureString(ReadBoundedBytes(br, br.ReadInt32()), Parameters.Key, Parameters.IV)
                             Else
-                                gd1 = String.Empty
+                                email = String.Empty
                             End If
-                            uname = br.ReadString()
-                            buffer2 = PasswordVault3.Marshal.UnsecureString(ReadBoundedBytes(br, br.ReadInt32()), Parameters.Key, Parameters.IV)
+                            url = br.ReadString()
+                            comments = PasswordVault3.Marshal.UnsecureString(ReadBoundedBytes(br, br.ReadInt32()), Parameters.Key, Parameters.IV)
 
-                            If String.IsNullOrEmpty(buffer) = False Then
-                                u = rm.GetString("OrganizationFieldDescriptor")
+                            If String.IsNullOrEmpty(organization) = False Then
+                                custom1Descriptor = rm.GetString("OrganizationFieldDescriptor")
                             Else
-                                u = String.Empty
+                                custom1Descriptor = String.Empty
                             End If
 
-                            i = New List.ListItem.Password(user, gp, g, gd1, l1, uname, u, buffer, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, _
-                                String.Empty, buffer2, AutoComplete.AutoCompleteMode.Smart, False, 0, 0, 0, Options.DefaultOptions.PasswordGeneratorPasswordLength, _
+                            passwordRecord = New List.ListItem.Password(user, description, username, email, password, url, custom1Descriptor, organization, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, _
+                                String.Empty, comments, AutoComplete.AutoCompleteMode.Smart, False, 0, 0, 0, Options.DefaultOptions.PasswordGeneratorPasswordLength, _
                                 Options.DefaultOptions.PasswordGeneratorMinimumUppercaseLetters, Options.DefaultOptions.PasswordGeneratorMinimumLowercaseLetters, _
                                 Options.DefaultOptions.PasswordGeneratorMinimumNumbers, Options.DefaultOptions.PasswordGeneratorMinimumSpecialCharacters, _
                                 Options.DefaultOptions.PasswordGeneratorMinimumCustomCharacters, Options.DefaultOptions.PasswordGeneratorCustomCharacters, [file])
-                            i.ImageIndex = num32
-                            i.Image = img
+                            passwordRecord.ImageIndex = imageIndex
+                            passwordRecord.Image = img
                             Select Case CType(br.ReadInt32(), PasswordVault3.AutoComplete.AutoCompleteMode)
                                 Case Zalnezo.PasswordVault3.AutoComplete.AutoCompleteMode.Wait
-                                    i.AutoCompleteMode = Zalnezo.AutoComplete.AutoCompleteMode.Simple
+                                    passwordRecord.AutoCompleteMode = Zalnezo.AutoComplete.AutoCompleteMode.Simple
 
                                 Case Else
-                                    i.AutoCompleteMode = Zalnezo.AutoComplete.AutoCompleteMode.Smart
+                                    passwordRecord.AutoCompleteMode = Zalnezo.AutoComplete.AutoCompleteMode.Smart
 
                             End Select
 
@@ -224,51 +224,51 @@ Partial Public Class File
                             For num31 As Integer = 1 To br.ReadInt32()
                                 Select Case br.ReadInt32()
                                     Case 0
-                                        i.SimpleAutoCompleteScript.Add(New AutoComplete.SimpleAutoComplete.AutoCompleteScriptElement(AutoComplete.SimpleAutoComplete.AutoCompleteScriptElementTypes.Username))
+                                        passwordRecord.SimpleAutoCompleteScript.Add(New AutoComplete.SimpleAutoComplete.AutoCompleteScriptElement(AutoComplete.SimpleAutoComplete.AutoCompleteScriptElementTypes.Username))
                                     Case 1
-                                        i.SimpleAutoCompleteScript.Add(New AutoComplete.SimpleAutoComplete.AutoCompleteScriptElement(AutoComplete.SimpleAutoComplete.AutoCompleteScriptElementTypes.Custom1))
+                                        passwordRecord.SimpleAutoCompleteScript.Add(New AutoComplete.SimpleAutoComplete.AutoCompleteScriptElement(AutoComplete.SimpleAutoComplete.AutoCompleteScriptElementTypes.Custom1))
                                     Case 2
-                                        i.SimpleAutoCompleteScript.Add(New AutoComplete.SimpleAutoComplete.AutoCompleteScriptElement(AutoComplete.SimpleAutoComplete.AutoCompleteScriptElementTypes.Password))
+                                        passwordRecord.SimpleAutoCompleteScript.Add(New AutoComplete.SimpleAutoComplete.AutoCompleteScriptElement(AutoComplete.SimpleAutoComplete.AutoCompleteScriptElementTypes.Password))
                                     Case 5
-                                        i.SimpleAutoCompleteScript.Add(New AutoComplete.SimpleAutoComplete.AutoCompleteScriptElement(AutoComplete.SimpleAutoComplete.AutoCompleteScriptElementTypes.Email))
+                                        passwordRecord.SimpleAutoCompleteScript.Add(New AutoComplete.SimpleAutoComplete.AutoCompleteScriptElement(AutoComplete.SimpleAutoComplete.AutoCompleteScriptElementTypes.Email))
                                     Case 3
-                                        i.SimpleAutoCompleteScript.Add(New AutoComplete.SimpleAutoComplete.AutoCompleteScriptElement(AutoComplete.SimpleAutoComplete.AutoCompleteScriptElementTypes.Tab))
+                                        passwordRecord.SimpleAutoCompleteScript.Add(New AutoComplete.SimpleAutoComplete.AutoCompleteScriptElement(AutoComplete.SimpleAutoComplete.AutoCompleteScriptElementTypes.Tab))
                                     Case 4
-                                        i.SimpleAutoCompleteScript.Add(New AutoComplete.SimpleAutoComplete.AutoCompleteScriptElement(AutoComplete.SimpleAutoComplete.AutoCompleteScriptElementTypes.Enter))
+                                        passwordRecord.SimpleAutoCompleteScript.Add(New AutoComplete.SimpleAutoComplete.AutoCompleteScriptElement(AutoComplete.SimpleAutoComplete.AutoCompleteScriptElementTypes.Enter))
                                 End Select
                             Next
 
                             br.ReadInt32()
                             br.ReadInt32()
                             br.ReadBoolean()
-                            i.AutoCompletes = br.ReadInt32()
-                            i.GeneratorPasswordLength = br.ReadInt32()
+                            passwordRecord.AutoCompletes = br.ReadInt32()
+                            passwordRecord.GeneratorPasswordLength = br.ReadInt32()
                             For num31 As Integer = 1 To br.ReadInt32()
                                 num5 = br.ReadInt32()
                                 num6 = br.ReadInt32()
                                 [type] = br.ReadInt32()
-                                b = br.ReadBoolean()
-                                h = br.ReadBoolean()
-                                ib = br.ReadBoolean()
-                                ign = br.ReadBoolean()
-                                icg = br.ReadChar()
+                                useUppercase = br.ReadBoolean()
+                                useLowercase = br.ReadBoolean()
+                                useNumbers = br.ReadBoolean()
+                                useSpecialCharacters = br.ReadBoolean()
+                                customCharacter = br.ReadChar()
 
                                 If num5 = 1 AndAlso num6 = -1 Then
                                     Select Case [type]
                                         Case PasswordVault3.PasswordGenerator.ConstraintType.CharacterSet
-                                            i.GeneratorMinimumUppercaseLetters = CInt(IIf(b, 0, -1))
-                                            i.GeneratorMinimumLowercaseLetters = CInt(IIf(h, 0, -1))
-                                            i.GeneratorMinimumNumbers = CInt(IIf(ib, 0, -1))
-                                            i.GeneratorMinimumSpecialCharacters = CInt(IIf(ign, 0, -1))
-                                            i.GeneratorMinimumCustomCharacters = -1
+                                            passwordRecord.GeneratorMinimumUppercaseLetters = CInt(IIf(useUppercase, 0, -1))
+                                            passwordRecord.GeneratorMinimumLowercaseLetters = CInt(IIf(useLowercase, 0, -1))
+                                            passwordRecord.GeneratorMinimumNumbers = CInt(IIf(useNumbers, 0, -1))
+                                            passwordRecord.GeneratorMinimumSpecialCharacters = CInt(IIf(useSpecialCharacters, 0, -1))
+                                            passwordRecord.GeneratorMinimumCustomCharacters = -1
 
                                         Case PasswordVault3.PasswordGenerator.ConstraintType.CharacterSpecific
-                                            i.GeneratorMinimumUppercaseLetters = -1
-                                            i.GeneratorMinimumLowercaseLetters = -1
-                                            i.GeneratorMinimumNumbers = -1
-                                            i.GeneratorMinimumSpecialCharacters = -1
-                                            i.GeneratorMinimumCustomCharacters = 0
-                                            i.GeneratorCustomCharacters = icg.ToString
+                                            passwordRecord.GeneratorMinimumUppercaseLetters = -1
+                                            passwordRecord.GeneratorMinimumLowercaseLetters = -1
+                                            passwordRecord.GeneratorMinimumNumbers = -1
+                                            passwordRecord.GeneratorMinimumSpecialCharacters = -1
+                                            passwordRecord.GeneratorMinimumCustomCharacters = 0
+                                            passwordRecord.GeneratorCustomCharacters = customCharacter.ToString
                                     End Select
                                 End If
                             Next
@@ -276,17 +276,17 @@ Partial Public Class File
                             If Parameters.Version >= New System.Version(3, 0, 1, 0) Then br.ReadString()
                             If Parameters.Version >= New System.Version(3, 3, 0, 0) Then
                                 Try
-                                    i.DatePasswordLastModified = New DateTime(br.ReadInt64).ToFileTime
+                                    passwordRecord.DatePasswordLastModified = New DateTime(br.ReadInt64).ToFileTime
                                 Catch
 
                                 End Try
-                                i.PasswordExpirationEnabled = br.ReadBoolean
-                                i.PasswordExpirationDate = br.ReadInt64
-                                i.PasswordExpirationDaysDefault = br.ReadInt32
-                                i.PasswordExpirationReminder = br.ReadInt32
+                                passwordRecord.PasswordExpirationEnabled = br.ReadBoolean
+                                passwordRecord.PasswordExpirationDate = br.ReadInt64
+                                passwordRecord.PasswordExpirationDaysDefault = br.ReadInt32
+                                passwordRecord.PasswordExpirationReminder = br.ReadInt32
                             End If
 
-                            gr.Items.Add(i)
+                            group.Items.Add(passwordRecord)
                             Dim OverallLoadProgress As Double = CDbl(LoadCounter - 1) / CDbl(ParentItemCount) + _
                               CDbl(LoadCounter2 - 1) / CDbl(ChildItemCount) * (1 / ParentItemCount)
 
@@ -294,7 +294,7 @@ Partial Public Class File
                             OnFileOpenProgress(OverallLoadProgress)
                         Next
 
-                        [file].Items.Items.Add(gr)
+                        [file].Items.Items.Add(group)
                     Next
 
                     [file].Modified = True
@@ -305,8 +305,8 @@ Partial Public Class File
                 Finally
                     If br IsNot Nothing Then br.Close()
 
-                    If br1 IsNot Nothing Then
-                        br1.Close()
+                    If fileReader IsNot Nothing Then
+                        fileReader.Close()
                     End If
                 End Try
             End Function
@@ -457,55 +457,55 @@ Partial Public Class File
                         user.WipeKeyIVOnLockWorkstation = br.ReadBoolean
                         user.WipeKeyIVTimerInterval = br.ReadInt32
 
-                        Dim m, k As Integer
-                        Dim isKeyDown As Boolean
-                        m = br.ReadInt32
-                        Select Case m
+                        Dim modifiers, key As Integer
+                        Dim extendedFlag As Boolean
+                        modifiers = br.ReadInt32
+                        Select Case modifiers
                             Case -1
                                 br.ReadInt32() 'key
-                                br.ReadBoolean() 'is key down
+                                br.ReadBoolean() 'extended flag
 
                             Case Else
-                                k = br.ReadInt32
-                                isKeyDown = br.ReadBoolean
+                                key = br.ReadInt32
+                                extendedFlag = br.ReadBoolean
 
-                                user.GlobalPasswordAutoHotKey = New UI.HotKeys.HotKey(m, k, isKeyDown, UI.HotKeys.HotKeyMode.GlobalPasswordAutoSelect, Nothing)
+                                user.GlobalPasswordAutoHotKey = New UI.HotKeys.HotKey(modifiers, key, extendedFlag, UI.HotKeys.HotKeyMode.GlobalPasswordAutoSelect, Nothing)
                         End Select
-                        m = br.ReadInt32
-                        Select Case m
+                        modifiers = br.ReadInt32
+                        Select Case modifiers
                             Case -1
                                 br.ReadInt32() 'key
-                                br.ReadBoolean() 'is key down
+                                br.ReadBoolean() 'extended flag
 
                             Case Else
-                                k = br.ReadInt32
-                                isKeyDown = br.ReadBoolean
+                                key = br.ReadInt32
+                                extendedFlag = br.ReadBoolean
 
-                                user.GlobalPasswordManualHotKey = New UI.HotKeys.HotKey(m, k, isKeyDown, UI.HotKeys.HotKeyMode.GlobalPasswordManualSelect, Nothing)
+                                user.GlobalPasswordManualHotKey = New UI.HotKeys.HotKey(modifiers, key, extendedFlag, UI.HotKeys.HotKeyMode.GlobalPasswordManualSelect, Nothing)
                         End Select
-                        m = br.ReadInt32
-                        Select Case m
+                        modifiers = br.ReadInt32
+                        Select Case modifiers
                             Case -1
                                 br.ReadInt32() 'key
-                                br.ReadBoolean() 'is key down
+                                br.ReadBoolean() 'extended flag
 
                             Case Else
-                                k = br.ReadInt32
-                                isKeyDown = br.ReadBoolean
+                                key = br.ReadInt32
+                                extendedFlag = br.ReadBoolean
 
-                                user.LaunchUrlHotKey = New UI.HotKeys.HotKey(m, k, isKeyDown, UI.HotKeys.HotKeyMode.LaunchUrl, Nothing)
+                                user.LaunchUrlHotKey = New UI.HotKeys.HotKey(modifiers, key, extendedFlag, UI.HotKeys.HotKeyMode.LaunchUrl, Nothing)
                         End Select
-                        m = br.ReadInt32
-                        Select Case m
+                        modifiers = br.ReadInt32
+                        Select Case modifiers
                             Case -1
                                 br.ReadInt32() 'key
-                                br.ReadBoolean() 'is key down
+                                br.ReadBoolean() 'extended flag
 
                             Case Else
-                                k = br.ReadInt32
-                                isKeyDown = br.ReadBoolean
+                                key = br.ReadInt32
+                                extendedFlag = br.ReadBoolean
 
-                                user.CreatePasswordHotKey = New UI.HotKeys.HotKey(m, k, isKeyDown, UI.HotKeys.HotKeyMode.CreatePassword, Nothing)
+                                user.CreatePasswordHotKey = New UI.HotKeys.HotKey(modifiers, key, extendedFlag, UI.HotKeys.HotKeyMode.CreatePassword, Nothing)
                         End Select
 
                         file.Users.Add(user)
@@ -514,8 +514,8 @@ Partial Public Class File
                     br.ReadInt32()
                     file.Items.Description = br.ReadString
 
-                    Dim iicg As Integer = br.ReadInt32
-                    If iicg < 0 Then file.Items.ImageIndex = -iicg - 7 Else file.Items.ImageIndex = -1 : file.Items.Image = Parameters.Icons.Images(iicg)
+                    Dim iconCode As Integer = br.ReadInt32
+                    If iconCode < 0 Then file.Items.ImageIndex = -iconCode - 7 Else file.Items.ImageIndex = -1 : file.Items.Image = Parameters.Icons.Images(iconCode)
                     file.Items.Expanded = br.ReadBoolean
 
                     ImportVaultFileIterateChildren(file, file.Items, br)
@@ -546,8 +546,8 @@ Partial Public Class File
                         Case 0
                             Dim childGroup As New List.ListItem.Group(file)
                             childGroup.Description = br.ReadString
-                            Dim iicg As Integer = br.ReadInt32
-                            If iicg < 0 Then childGroup.ImageIndex = -iicg - 7 Else childGroup.ImageIndex = -1 : childGroup.Image = Parameters.Icons.Images(iicg)
+                            Dim iconCode As Integer = br.ReadInt32
+                            If iconCode < 0 Then childGroup.ImageIndex = -iconCode - 7 Else childGroup.ImageIndex = -1 : childGroup.Image = Parameters.Icons.Images(iconCode)
                             childGroup.Expanded = br.ReadBoolean
                             group.Items.Add(childGroup)
                             ImportVaultFileIterateChildren(file, childGroup, br)

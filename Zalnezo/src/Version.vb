@@ -242,41 +242,40 @@ Public Class Version
                     Throw New Exception(ex.Message, ex)
                 End Try
 
-                Dim xr2 As StringReader = Nothing
-                Dim xr3 As XmlReader = Nothing
-                Dim xr3Subtree As XmlReader = Nothing
-                Dim xrSettings2 As XmlReaderSettings = Nothing
+                Dim feedText As StringReader = Nothing
+                Dim feedReader As XmlReader = Nothing
+                Dim updateReader As XmlReader = Nothing
                 Dim name As String = String.Empty, description As String = String.Empty, version As System.Version = Nothing, location As String = String.Empty, hash As String = String.Empty, size As Integer
                 Dim updates As New List(Of UpdateInfo)
 
                 Try
-                    xr2 = New StringReader(xmlSigned)
-                    xr3 = XmlReader.Create(xr2)
-                    With xr3
+                    feedText = New StringReader(xmlSigned)
+                    feedReader = XmlReader.Create(feedText)
+                    With feedReader
                         Do While .Read()
                             If .NodeType = XmlNodeType.Element AndAlso .Name.ToLowerInvariant = "update" Then
-                                xr3Subtree = .ReadSubtree()
-                                Do While xr3Subtree.Read()
-                                    If xr3Subtree.NodeType = XmlNodeType.Element Then
-                                        Select Case xr3Subtree.Name.ToLowerInvariant
+                                updateReader = .ReadSubtree()
+                                Do While updateReader.Read()
+                                    If updateReader.NodeType = XmlNodeType.Element Then
+                                        Select Case updateReader.Name.ToLowerInvariant
                                             Case "name"
-                                                xr3Subtree.Read()
-                                                name = xr3Subtree.Value
+                                                updateReader.Read()
+                                                name = updateReader.Value
                                             Case "description"
-                                                xr3Subtree.Read()
-                                                description = xr3Subtree.Value
+                                                updateReader.Read()
+                                                description = updateReader.Value
                                             Case "version"
-                                                xr3Subtree.Read()
-                                                version = New System.Version(xr3Subtree.Value)
+                                                updateReader.Read()
+                                                version = New System.Version(updateReader.Value)
                                             Case "location"
-                                                xr3Subtree.Read()
-                                                location = xr3Subtree.Value
+                                                updateReader.Read()
+                                                location = updateReader.Value
                                             Case "size"
-                                                xr3Subtree.Read()
-                                                size = Integer.Parse(xr3Subtree.Value)
+                                                updateReader.Read()
+                                                size = Integer.Parse(updateReader.Value)
                                             Case "hash"
-                                                xr3Subtree.Read()
-                                                hash = xr3Subtree.Value
+                                                updateReader.Read()
+                                                hash = updateReader.Value
                                         End Select
                                     End If
                                 Loop
@@ -293,10 +292,10 @@ Public Class Version
                 Catch ex As Exception
                     Throw New MalformedXmlException
                 Finally
-                    If (Not xr3 Is Nothing) AndAlso (xr3.ReadState <> ReadState.Closed) Then xr3.Close()
-                    If (Not xr2 Is Nothing) Then
-                        xr2.Close()
-                        xr2.Dispose()
+                    If (Not feedReader Is Nothing) AndAlso (feedReader.ReadState <> ReadState.Closed) Then feedReader.Close()
+                    If (Not feedText Is Nothing) Then
+                        feedText.Close()
+                        feedText.Dispose()
                     End If
                 End Try
 
@@ -728,9 +727,9 @@ Public Class Version
             Private CheckUpdatesThread As Thread
 
             Private Sub CheckUpdatesOuter()
-                Dim cui As List(Of UpdateInfo) = CheckUpdates()
+                Dim updates As List(Of UpdateInfo) = CheckUpdates()
 
-                If Not cui Is Nothing Then OnUpdatesAvailable(cui)
+                If Not updates Is Nothing Then OnUpdatesAvailable(updates)
             End Sub
 
             Public Sub Start()

@@ -215,10 +215,10 @@ Public Class Marshal
 
             'Set up some variables
             Dim codeArray() As Byte = Nothing
-            Dim hasher1 As Security.Cryptography.SHA1Managed = Nothing
+            Dim codeHasher As Security.Cryptography.SHA1Managed = Nothing
             Dim points(3) As Integer
             Dim hashIdx As Integer = 0
-            Dim write As Boolean = False
+            Dim skip As Boolean = False
             Dim idx1, idx2, idx3 As Integer
 
             Try
@@ -230,7 +230,7 @@ Public Class Marshal
                 codeArray = CodeFromString(code)
 
                 'Get an instance of the SHA-1 algorithm
-                hasher1 = New Security.Cryptography.SHA1Managed
+                codeHasher = New Security.Cryptography.SHA1Managed
 
                 'Pick 4 hash indexes from the code array that are left out of the iv
                 For idx1 = 0 To 3
@@ -241,11 +241,11 @@ Public Class Marshal
                 Next
 
                 'Compute code hash for hashing
-                hasher1.ComputeHash(codeArray)
+                codeHasher.ComputeHash(codeArray)
 
                 ' Calculate hash to increase time it takes to brute force
                 For idx2 = 1 To 99
-                    hasher1.ComputeHash(hasher1.Hash)
+                    codeHasher.ComputeHash(codeHasher.Hash)
                 Next
 
                 'Now we can construct our initialization vector from the hash of our hash
@@ -255,15 +255,15 @@ Public Class Marshal
                     'Figure out if the current hash index is one of the skipped points
                     For idx3 = 0 To 3
                         If hashIdx = points(idx3) Then
-                            write = True
+                            skip = True
                             Exit For
                         End If
                     Next
 
-                    If Not write Then
+                    If Not skip Then
 
                         'Write the iv
-                        iv(idx2) = hasher1.Hash(hashIdx)
+                        iv(idx2) = codeHasher.Hash(hashIdx)
 
                         'increment the iv index
                         idx2 += 1
@@ -273,8 +273,8 @@ Public Class Marshal
                     'increment the hash index
                     hashIdx += 1
 
-                    'reset the write variable
-                    write = False
+                    'reset the skip variable
+                    skip = False
 
                 Loop
 
@@ -289,7 +289,7 @@ Public Class Marshal
             Finally
 
                 'Clear everything just to be safe.
-                If Not hasher1 Is Nothing Then hasher1.Clear()
+                If Not codeHasher Is Nothing Then codeHasher.Clear()
                 If Not codeArray Is Nothing Then
                     Array.Clear(codeArray, 0, codeArray.Length)
                     codeArray = Nothing
@@ -302,7 +302,7 @@ Public Class Marshal
         End If
 
         'Set up some variables
-        Dim hasher2 As Security.Cryptography.SHA256Managed = Nothing
+        Dim passwordHasher As Security.Cryptography.SHA256Managed = Nothing
         Dim passwordArray() As Byte = Nothing
         Dim keyHash() As Byte
         Dim verifyArray() As Byte
@@ -310,17 +310,17 @@ Public Class Marshal
         Try
 
             'Generate a hash key from the specified password
-            hasher2 = New Security.Cryptography.SHA256Managed
+            passwordHasher = New Security.Cryptography.SHA256Managed
             passwordArray = Text.Encoding.Unicode.GetBytes(password)
-            hasher2.ComputeHash(passwordArray)
+            passwordHasher.ComputeHash(passwordArray)
 
             ' Calculate hash to increase time it takes to brute force
             For idx As Integer = 1 To 99
-                hasher2.ComputeHash(hasher2.Hash)
+                passwordHasher.ComputeHash(passwordHasher.Hash)
             Next
 
             'Get the final hash
-            keyHash = hasher2.Hash
+            keyHash = passwordHasher.Hash
 
         Catch ex As Exception
 
@@ -336,14 +336,14 @@ Public Class Marshal
         Finally
 
             'Clear what we have left
-            If Not hasher2 Is Nothing Then hasher2.Clear()
+            If Not passwordHasher Is Nothing Then passwordHasher.Clear()
 
         End Try
 
         'Set up some variables
         Dim rManagedSeed As Security.Cryptography.RijndaelManaged = Nothing
         Dim decryptorSeed As Security.Cryptography.ICryptoTransform = Nothing
-        Dim ms1 As System.IO.MemoryStream = Nothing
+        Dim saltStream As System.IO.MemoryStream = Nothing
         Dim readerStream As Security.Cryptography.CryptoStream = Nothing
         Dim data() As Byte = New Byte(salt.GetUpperBound(0)) {}
 
@@ -354,10 +354,10 @@ Public Class Marshal
             decryptorSeed = rManagedSeed.CreateDecryptor(keyHash, iv)
 
             'Create a memory stream
-            ms1 = New System.IO.MemoryStream(salt)
+            saltStream = New System.IO.MemoryStream(salt)
 
             'Create a Crypto stream that is attached to the memory stream
-            readerStream = New Security.Cryptography.CryptoStream(ms1, decryptorSeed, Security.Cryptography.CryptoStreamMode.Read)
+            readerStream = New Security.Cryptography.CryptoStream(saltStream, decryptorSeed, Security.Cryptography.CryptoStreamMode.Read)
 
             'Decrypt the contents of the Crypto stream into our byte array
             readerStream.Read(data, 0, data.Length)
@@ -373,7 +373,7 @@ Public Class Marshal
             'Clear everything just to be safe
             If Not rManagedSeed Is Nothing Then rManagedSeed.Clear()
             If Not decryptorSeed Is Nothing Then decryptorSeed.Dispose()
-            If Not ms1 Is Nothing Then ms1.Close()
+            If Not saltStream Is Nothing Then saltStream.Close()
             If Not readerStream Is Nothing Then
                 Try
                     readerStream.Clear()
@@ -385,23 +385,23 @@ Public Class Marshal
 
         'Set up some variables
         Dim hasher As Security.Cryptography.SHA256Managed = New Security.Cryptography.SHA256Managed
-        Dim array3(passwordArray.GetUpperBound(0) + data.Length) As Byte
+        Dim passwordAndSeed(passwordArray.GetUpperBound(0) + data.Length) As Byte
 
         'Generate a key to encrypt the stored verification array
         Try
 
             'copy the password array into the new array
             For idx1 As Integer = 0 To passwordArray.GetUpperBound(0)
-                array3(idx1) = passwordArray(idx1)
+                passwordAndSeed(idx1) = passwordArray(idx1)
             Next
 
             'copy the seed to then end of the new array
             For idx1 As Integer = 0 To 31
-                array3(passwordArray.Length + idx1) = data(idx1)
+                passwordAndSeed(passwordArray.Length + idx1) = data(idx1)
             Next
 
             'Create a hash from the new array for the stored binary information
-            hasher.ComputeHash(array3)
+            hasher.ComputeHash(passwordAndSeed)
 
             ' Calculate hash to increase time it takes to brute force
             For idx2 As Integer = 1 To 99
@@ -420,16 +420,16 @@ Public Class Marshal
 
             'Clean up
             If Not hasher Is Nothing Then hasher.Clear()
-            Array.Clear(array3, 0, array3.Length)
-            array3 = Nothing
+            Array.Clear(passwordAndSeed, 0, passwordAndSeed.Length)
+            passwordAndSeed = Nothing
 
         End Try
 
         'Set up some variables
         Dim rManagedWord As Security.Cryptography.RijndaelManaged = Nothing
         Dim decryptorWord As Security.Cryptography.ICryptoTransform = Nothing
-        Dim ms2 As System.IO.MemoryStream = Nothing
-        Dim readerStream2 As Security.Cryptography.CryptoStream = Nothing
+        Dim verificationStream As System.IO.MemoryStream = Nothing
+        Dim verificationReaderStream As Security.Cryptography.CryptoStream = Nothing
         ReDim verifyArray(verification.GetUpperBound(0))
 
         ' Decrypt the verification array with the new key
@@ -439,13 +439,13 @@ Public Class Marshal
             decryptorWord = rManagedWord.CreateDecryptor(key, iv)
 
             'Create a memory stream
-            ms2 = New System.IO.MemoryStream(verification)
+            verificationStream = New System.IO.MemoryStream(verification)
 
             'Create a Crypto stream that is attached to the memory stream
-            readerStream2 = New Security.Cryptography.CryptoStream(ms2, decryptorWord, Security.Cryptography.CryptoStreamMode.Read)
+            verificationReaderStream = New Security.Cryptography.CryptoStream(verificationStream, decryptorWord, Security.Cryptography.CryptoStreamMode.Read)
 
             'Decrypt the contents of the Crypto stream into our byte array
-            readerStream2.Read(verifyArray, 0, verifyArray.Length)
+            verificationReaderStream.Read(verifyArray, 0, verifyArray.Length)
 
             ReDim Preserve verifyArray(15)
 
@@ -461,10 +461,10 @@ Public Class Marshal
             'Clear everything just to be safe
             If Not rManagedWord Is Nothing Then rManagedWord.Clear()
             If Not decryptorWord Is Nothing Then decryptorWord.Dispose()
-            If Not ms2 Is Nothing Then ms2.Close()
-            If Not readerStream2 Is Nothing Then
+            If Not verificationStream Is Nothing Then verificationStream.Close()
+            If Not verificationReaderStream Is Nothing Then
                 Try
-                    readerStream2.Clear()
+                    verificationReaderStream.Clear()
                 Catch
                 End Try
             End If
