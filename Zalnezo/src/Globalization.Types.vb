@@ -108,19 +108,19 @@ Partial Public Class Globalization
             Dim pair As KeyValuePair(Of String, String)
             Dim index As Integer
 
-            Dim aLength As Integer
+            Dim alternateNameCount As Integer
             ' Splitting an empty string yields one empty element, so an empty AlternateNames
             ' must count as zero or the result would carry a blank name.
             If String.IsNullOrEmpty(AlternateNames) Then
-                aLength = 0
+                alternateNameCount = 0
             Else
-                aLength = names.Length
+                alternateNameCount = names.Length
             End If
 
             ' VB declares the upper bound here, so the array holds DisplayNames.Count +
-            ' aLength items. With no names at all the bound is -1 and the result is an empty
-            ' array.
-            Dim allCountryNames(DisplayNames.Count + aLength - 1) As String
+            ' alternateNameCount items. With no names at all the bound is -1 and the result
+            ' is an empty array.
+            Dim allCountryNames(DisplayNames.Count + alternateNameCount - 1) As String
 
             ' A missing language falls back to ApplicationDefaultLanguage, whose code decides
             ' which display name leads.
@@ -150,7 +150,7 @@ Partial Public Class Globalization
                 Next
             End If
 
-            If aLength > 0 Then
+            If alternateNameCount > 0 Then
                 Dim name As String
                 For Each name In names
                     allCountryNames(index) = name
@@ -196,8 +196,8 @@ Partial Public Class Globalization
         End Function
 
         Public Function GetAllNames(Optional ByVal language As Language = Nothing) As String()
-            Dim aBreviations() As String
-            aBreviations = Abbreviations.Split(CChar(","))
+            Dim abbreviationList() As String
+            abbreviationList = Abbreviations.Split(CChar(","))
 
             Dim names() As String
             names = AlternateNames.Split(CChar(","))
@@ -205,26 +205,26 @@ Partial Public Class Globalization
             Dim pair As KeyValuePair(Of String, String)
             Dim index As Integer
 
-            Dim abLength As Integer
+            Dim abbreviationCount As Integer
             ' As with alternate names, an empty string would split into one blank entry, so it
             ' counts as zero.
             If String.IsNullOrEmpty(Abbreviations) Then
-                abLength = 0
+                abbreviationCount = 0
             Else
-                abLength = aBreviations.Length
+                abbreviationCount = abbreviationList.Length
             End If
 
-            Dim aLength As Integer
+            Dim alternateNameCount As Integer
             If String.IsNullOrEmpty(AlternateNames) Then
-                aLength = 0
+                alternateNameCount = 0
             Else
-                aLength = names.Length
+                alternateNameCount = names.Length
             End If
 
             ' Slots hold the display names, then the abbreviations, then the alternate names.
             ' For example, one display name "Bavaria", abbreviations "BY" and no alternates
             ' give a two-element array.
-            Dim allRegionNames(DisplayNames.Count + abLength + aLength - 1) As String
+            Dim allRegionNames(DisplayNames.Count + abbreviationCount + alternateNameCount - 1) As String
 
             If language Is Nothing Then language = ApplicationDefaultLanguage
 
@@ -246,15 +246,15 @@ Partial Public Class Globalization
                 Next
             End If
 
-            If abLength > 0 Then
+            If abbreviationCount > 0 Then
                 Dim name As String
-                For Each name In aBreviations
+                For Each name In abbreviationList
                     allRegionNames(index) = name
                     index += 1
                 Next
             End If
 
-            If aLength > 0 Then
+            If alternateNameCount > 0 Then
                 Dim name As String
                 For Each name In names
                     allRegionNames(index) = name

@@ -54,26 +54,26 @@ Public Class GroupHierarchyComboBox
 
     ' Refresh all the Groups in ComboBox
     Public Sub RefreshGroups()
-        Dim afolders As New List(Of Zalnezo.List.ListItem.Group)
+        Dim rootGroups As New List(Of Zalnezo.List.ListItem.Group)
         ' Refresh rebuilds from scratch, so the current selection is lost.
         Me.Items.Clear()
 
         ' 1. Iterate over files, adding their root folders to array
-        For Each File As Zalnezo.File.VaultFile In Zalnezo.File.Files
-            afolders.Add(File.Items)
-        Next File
+        For Each vaultFile As Zalnezo.File.VaultFile In Zalnezo.File.Files
+            rootGroups.Add(vaultFile.Items)
+        Next vaultFile
 
         ' Sorting needs both Sorted and a comparer. With Sorted on but no GroupSorter, files keep
         ' their own order.
         If Sorted AndAlso Not GroupSorter Is Nothing Then
-            afolders.Sort(GroupSorter)
+            rootGroups.Sort(GroupSorter)
         End If
 
         ' 2. Add the root folders to the ComboBox 
-        Me.Items.AddRange(afolders.ToArray)
+        Me.Items.AddRange(rootGroups.ToArray)
 
         ' 3. Iterate over each root folder, adding its children
-        For Each GroupParent As Zalnezo.List.ListItem.Group In afolders
+        For Each GroupParent As Zalnezo.List.ListItem.Group In rootGroups
             RefreshGroupsIterateChildren(GroupParent)
         Next GroupParent
     End Sub

@@ -181,11 +181,11 @@ Public Class HotKeyCompositeControl
         ' turn it off to avoid probing half-set combinations.
         If ValidateHotKey AndAlso Not Me.DesignMode Then
             Dim hWnd As IntPtr
-            Dim x As Boolean
+            Dim isExtended As Boolean
             ' hWnd is never assigned, so it stays IntPtr.Zero. The combination is registered under
             ' id &HBFFF only as a probe and released at once, so success means it is free right
             ' now.
-            If Win32.RegisterHotKey(hWnd, &HBFFF, Win32.GetRegisterHotKeyModifiers(Me.HotKeyModifiers, x), Me.Key) Then
+            If Win32.RegisterHotKey(hWnd, &HBFFF, Win32.GetRegisterHotKeyModifiers(Me.HotKeyModifiers, isExtended), Me.Key) Then
                 ' ValidHotKey is raised while the probe id is still registered, before
                 ' UnregisterHotKey runs.
                 OnValidHotKey()

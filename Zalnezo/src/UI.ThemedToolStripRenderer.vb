@@ -287,32 +287,32 @@ Partial Public Class UI
 				End If
 
 				Dim button As ToolStripSplitButton = DirectCast(e.Item, ToolStripSplitButton)
-				Dim topBegin As Color = Color.Empty
-				Dim bottomBegin As Color = Color.Empty
-				Dim topBorder As Color = Color.Empty
-				Dim bottomBorder As Color = Color.Empty
-				Dim isTopPressed As Boolean = False
-				Dim isBottomPressed As Boolean = False
+				Dim buttonBack As Color = Color.Empty
+				Dim dropDownBack As Color = Color.Empty
+				Dim buttonBorder As Color = Color.Empty
+				Dim dropDownBorder As Color = Color.Empty
+				Dim isButtonPressed As Boolean = False
+				Dim isDropDownPressed As Boolean = False
 
 				If button.ButtonSelected OrElse button.DropDownButtonSelected Then
-					topBegin = ColorTable.ButtonSelectedGradientMiddle
-					bottomBegin = ColorTable.ButtonSelectedGradientMiddle
-					topBorder = ColorTable.ButtonSelectedBorder
-					bottomBorder = ColorTable.ButtonSelectedBorder
+					buttonBack = ColorTable.ButtonSelectedGradientMiddle
+					dropDownBack = ColorTable.ButtonSelectedGradientMiddle
+					buttonBorder = ColorTable.ButtonSelectedBorder
+					dropDownBorder = ColorTable.ButtonSelectedBorder
 				End If
 
 				' Pressed overrides selected. The button part always turns pressed, even when only
 				' the drop-down is pressed. The drop-down part turns pressed only when it is
 				' pressed itself.
 				If button.ButtonPressed OrElse button.DropDownButtonPressed Then
-					topBegin = ColorTable.ButtonPressedGradientMiddle
-					topBorder = ColorTable.ButtonPressedBorder
-					isTopPressed = True
+					buttonBack = ColorTable.ButtonPressedGradientMiddle
+					buttonBorder = ColorTable.ButtonPressedBorder
+					isButtonPressed = True
 
 					If button.DropDownButtonPressed Then
-						bottomBegin = ColorTable.ButtonPressedGradientMiddle
-						bottomBorder = ColorTable.ButtonPressedBorder
-						isBottomPressed = True
+						dropDownBack = ColorTable.ButtonPressedGradientMiddle
+						dropDownBorder = ColorTable.ButtonPressedBorder
+						isDropDownPressed = True
 					End If
 				End If
 
@@ -320,30 +320,30 @@ Partial Public Class UI
 				Dim top As New Rectangle(bounds.X, bounds.Y, bounds.Width, bounds.Height \ 2)
 				Dim bottom As New Rectangle(bounds.X, bounds.Y + bounds.Height - top.Height, bounds.Width, bounds.Height - top.Height)
 
-				Dim top1 As Rectangle
-				Dim bottom1 As Rectangle
+				Dim buttonPart As Rectangle
+				Dim dropDownPart As Rectangle
 				' The 1-pixel inset goes on the outer edge of each part, whichever side the
 				' drop-down part sits on.
 				If button.ButtonBounds.X < button.DropDownButtonBounds.X Then
-					top1 = New Rectangle(button.ButtonBounds.X + 1, button.ButtonBounds.Y + 1, button.ButtonBounds.Width - 1, button.ButtonBounds.Height - 2)
-					bottom1 = New Rectangle(button.DropDownButtonBounds.X, button.DropDownButtonBounds.Y + 1, button.DropDownButtonBounds.Width - 1, button.DropDownButtonBounds.Height - 2)
+					buttonPart = New Rectangle(button.ButtonBounds.X + 1, button.ButtonBounds.Y + 1, button.ButtonBounds.Width - 1, button.ButtonBounds.Height - 2)
+					dropDownPart = New Rectangle(button.DropDownButtonBounds.X, button.DropDownButtonBounds.Y + 1, button.DropDownButtonBounds.Width - 1, button.DropDownButtonBounds.Height - 2)
 				Else
-					top1 = New Rectangle(button.ButtonBounds.X, button.ButtonBounds.Y + 1, button.ButtonBounds.Width - 1, button.ButtonBounds.Height - 2)
-					bottom1 = New Rectangle(button.DropDownButtonBounds.X + 1, button.DropDownButtonBounds.Y + 1, button.DropDownButtonBounds.Width - 1, button.DropDownButtonBounds.Height - 2)
+					buttonPart = New Rectangle(button.ButtonBounds.X, button.ButtonBounds.Y + 1, button.ButtonBounds.Width - 1, button.ButtonBounds.Height - 2)
+					dropDownPart = New Rectangle(button.DropDownButtonBounds.X + 1, button.DropDownButtonBounds.Y + 1, button.DropDownButtonBounds.Width - 1, button.DropDownButtonBounds.Height - 2)
 				End If
-				If Not topBegin.IsEmpty Then
-					Using back As New SolidBrush(topBegin)
-						e.Graphics.FillRectangle(back, top1)
+				If Not buttonBack.IsEmpty Then
+					Using back As New SolidBrush(buttonBack)
+						e.Graphics.FillRectangle(back, buttonPart)
 					End Using
 				End If
-				If Not bottomBegin.IsEmpty Then
-					Using back As New SolidBrush(bottomBegin)
-						e.Graphics.FillRectangle(back, bottom1)
+				If Not dropDownBack.IsEmpty Then
+					Using back As New SolidBrush(dropDownBack)
+						e.Graphics.FillRectangle(back, dropDownPart)
 					End Using
 				End If
 				' The glass spans both halves of the whole button whenever it is selected or
 				' pressed.
-				If Not topBegin.IsEmpty Then
+				If Not buttonBack.IsEmpty Then
 					Using glass As New LinearGradientBrush(New Point(top.X, top.Y - 1), New Point(top.X, top.Bottom), Color.FromArgb(&HE1, Color.White), Color.FromArgb(&H6E, Color.White))
 						e.Graphics.FillRectangle(glass, top)
 					End Using
@@ -354,36 +354,36 @@ Partial Public Class UI
 				End If
 				' A 4-pixel band fading from black at alpha 70 to transparent shades the top of
 				' each pressed part.
-				If isTopPressed Then
+				If isButtonPressed Then
 					Dim shadow As New Rectangle(bounds.X, bounds.Y, bounds.Width, 4)
 					Using brush As New LinearGradientBrush(New Point(shadow.X, shadow.Y), New Point(shadow.X, shadow.Bottom), Color.FromArgb(&H46, Color.Black), Color.Transparent)
-						e.Graphics.FillRectangle(brush, top1.X, top1.Y, top1.Width, shadow.Height)
-						If isBottomPressed Then
-							e.Graphics.FillRectangle(brush, bottom1.X, bottom1.Y, bottom1.Width, shadow.Height)
+						e.Graphics.FillRectangle(brush, buttonPart.X, buttonPart.Y, buttonPart.Width, shadow.Height)
+						If isDropDownPressed Then
+							e.Graphics.FillRectangle(brush, dropDownPart.X, dropDownPart.Y, dropDownPart.Width, shadow.Height)
 						End If
 					End Using
 				End If
 
 				' Borders lie one pixel outside each part. The button border is drawn last, so it
 				' wins on the shared edge.
-				If Not bottomBorder.IsEmpty Then
-					Using bdr As New Pen(bottomBorder, 1)
-						e.Graphics.DrawLine(bdr, bottom1.Left, bottom1.Top - 1, bottom1.Right - 1, bottom1.Top - 1)
-						e.Graphics.DrawLine(bdr, bottom1.Left, bottom1.Bottom, bottom1.Right - 1, bottom1.Bottom)
-						e.Graphics.DrawLine(bdr, bottom1.Left - 1, bottom1.Top, bottom1.Left - 1, bottom1.Bottom - 1)
-						e.Graphics.DrawLine(bdr, bottom1.Right, bottom1.Top, bottom1.Right, bottom1.Bottom - 1)
+				If Not dropDownBorder.IsEmpty Then
+					Using bdr As New Pen(dropDownBorder, 1)
+						e.Graphics.DrawLine(bdr, dropDownPart.Left, dropDownPart.Top - 1, dropDownPart.Right - 1, dropDownPart.Top - 1)
+						e.Graphics.DrawLine(bdr, dropDownPart.Left, dropDownPart.Bottom, dropDownPart.Right - 1, dropDownPart.Bottom)
+						e.Graphics.DrawLine(bdr, dropDownPart.Left - 1, dropDownPart.Top, dropDownPart.Left - 1, dropDownPart.Bottom - 1)
+						e.Graphics.DrawLine(bdr, dropDownPart.Right, dropDownPart.Top, dropDownPart.Right, dropDownPart.Bottom - 1)
 					End Using
 				End If
-				If Not topBorder.IsEmpty Then
-					Using bdr As New Pen(topBorder, 1)
-						e.Graphics.DrawLine(bdr, top1.Left, top1.Top - 1, top1.Right - 1, top1.Top - 1)
-						e.Graphics.DrawLine(bdr, top1.Left, top1.Bottom, top1.Right - 1, top1.Bottom)
-						e.Graphics.DrawLine(bdr, top1.Left - 1, top1.Top, top1.Left - 1, top1.Bottom - 1)
-						e.Graphics.DrawLine(bdr, top1.Right, top1.Top, top1.Right, top1.Bottom - 1)
+				If Not buttonBorder.IsEmpty Then
+					Using bdr As New Pen(buttonBorder, 1)
+						e.Graphics.DrawLine(bdr, buttonPart.Left, buttonPart.Top - 1, buttonPart.Right - 1, buttonPart.Top - 1)
+						e.Graphics.DrawLine(bdr, buttonPart.Left, buttonPart.Bottom, buttonPart.Right - 1, buttonPart.Bottom)
+						e.Graphics.DrawLine(bdr, buttonPart.Left - 1, buttonPart.Top, buttonPart.Left - 1, buttonPart.Bottom - 1)
+						e.Graphics.DrawLine(bdr, buttonPart.Right, buttonPart.Top, buttonPart.Right, buttonPart.Bottom - 1)
 					End Using
 				End If
 
-				If Not topBorder.IsEmpty Then
+				If Not buttonBorder.IsEmpty Then
 					' The pen is as wide as the splitter, so one line shades the whole splitter.
 					' Like the borders, it appears only when the button is hovered or pressed.
 					Using bdr As New Pen(Color.FromArgb(60, Color.Black), CSng(button.SplitterBounds.Width))

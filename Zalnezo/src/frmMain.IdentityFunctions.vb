@@ -1,12 +1,9 @@
 Imports System.Threading
-Imports zalnezo.XML
 Imports zalnezo.AutoComplete
 Imports zalnezo.List
 Imports zalnezo.UI.HotKeys
 Imports zalnezo.Logging
-Imports zalnezo.Settings
 Imports zalnezo.Win32
-Imports zalnezo.IO
 Imports System.Resources
 
 
@@ -69,9 +66,9 @@ Partial Public Class frmMain
             Catch
             End Try
 
-            ' Index 5 is not -1, so unless the user picks a custom image the record stores this
-            ' list index and no image.
-            .btnIcon.ImageIndex = 5
+            ' DefaultIdentityImageIndex is not -1, so unless the user picks a custom image the
+            ' record stores this list index and no image.
+            .btnIcon.ImageIndex = Icons.DefaultIdentityImageIndex
             .comParentGroup.SelectedItem = groupParent
 
             ' The access list starts with the current user. The user can still change it in the
@@ -134,9 +131,9 @@ Partial Public Class frmMain
                             If .hkcAutoComplete.Key <> Keys.None Then
                                 ' A hot key is registered only when a key was chosen. It is bound
                                 ' to the new identity in application mode.
-                                Dim override As Boolean
-                                Dim modifier As RegisterHotKeyModifier = GetRegisterHotKeyModifiers(.hkcAutoComplete.HotKeyModifiers, override)
-                                AutoComplete.HotKey.HotKeys.Add(modifier, .hkcAutoComplete.Key, override, HotKeyMode.DedicatedRecord, newIdentity)
+                                Dim extendedFlag As Boolean
+                                Dim modifier As RegisterHotKeyModifier = GetRegisterHotKeyModifiers(.hkcAutoComplete.HotKeyModifiers, extendedFlag)
+                                AutoComplete.HotKey.HotKeys.Add(modifier, .hkcAutoComplete.Key, extendedFlag, HotKeyMode.DedicatedRecord, newIdentity)
                             End If
 
                         End With
@@ -439,9 +436,9 @@ Partial Public Class frmMain
                             ' chosen, if any.
                             AutoComplete.HotKey.HotKeys.RemoveDedicatedHotKeys(identity)
                             If .hkcAutoComplete.Key <> Keys.None Then
-                                Dim override As Boolean
-                                Dim modifier As RegisterHotKeyModifier = GetRegisterHotKeyModifiers(.hkcAutoComplete.HotKeyModifiers, override)
-                                AutoComplete.HotKey.HotKeys.Add(modifier, .hkcAutoComplete.Key, override, HotKeyMode.DedicatedRecord, identity)
+                                Dim extendedFlag As Boolean
+                                Dim modifier As RegisterHotKeyModifier = GetRegisterHotKeyModifiers(.hkcAutoComplete.HotKeyModifiers, extendedFlag)
+                                AutoComplete.HotKey.HotKeys.Add(modifier, .hkcAutoComplete.Key, extendedFlag, HotKeyMode.DedicatedRecord, identity)
                             End If
 
                             ' Set ACL: every listed user is granted access, then the removals
@@ -493,7 +490,7 @@ Partial Public Class frmMain
             ' properties such as DisplayNameForm and the default selections are
             ' set without it.
             Dim keyIV As New Marshal.Security.RecordKeyIVCache(identity, Users.CurrentUser)
-            identity(keyIV) = CType(.txtDescription, TextBox).Text
+            identity(keyIV) = .txtDescription.Text
 
             identity.Comments(keyIV) = .txtNotes.Text
 
@@ -507,11 +504,11 @@ Partial Public Class frmMain
             identity.Custom4(keyIV) = .txtCustom4.GetText
 
             ' Set names
-            identity.NameTitle(keyIV) = CStr(.comNameTitle.Text)
+            identity.NameTitle(keyIV) = .comNameTitle.Text
             identity.NameFirst(keyIV) = .txtNameFirst.Text
             identity.NameMiddle(keyIV) = .txtNameMiddle.Text
             identity.NameLast(keyIV) = .txtNameLast.Text
-            identity.NameSuffix(keyIV) = CStr(.comNameSuffix.Text)
+            identity.NameSuffix(keyIV) = .comNameSuffix.Text
             identity.DisplayNameForm = .comDisplayName.SelectedIndex
             identity.CompanyName(keyIV) = .txtCompanyName.Text
             identity.TaxId(keyIV) = .txtTaxId.Text
@@ -519,7 +516,7 @@ Partial Public Class frmMain
 
             ' Set identification
             identity.Birthdate(keyIV) = .dateBirthdate.Value.Ticks.ToString
-            identity.Gender(keyIV) = CStr(.comGender.Text)
+            identity.Gender(keyIV) = .comGender.Text
 
             ' Set telephone and email
             identity.TelephoneHomeCallingCode(keyIV) = .lblTelephoneHomeCountryCode.Text
@@ -597,7 +594,7 @@ Partial Public Class frmMain
 
 
             ' Set credit card information
-            identity.CreditCard1Type(keyIV) = CStr(.comCreditCard1Type.Text)
+            identity.CreditCard1Type(keyIV) = .comCreditCard1Type.Text
             identity.CreditCard1Number(keyIV) = .txtCreditCard1Number.Text
 
             identity.CreditCard1Chv(keyIV) = .txtCreditCard1Chv.Text
@@ -605,13 +602,13 @@ Partial Public Class frmMain
             ' "7", not "07".
             identity.CreditCard1ExpiryMonth(keyIV) = .numCreditCard1ExpiryMonth.Value.ToString
             identity.CreditCard1ExpiryYear(keyIV) = .numCreditCard1ExpiryYear.Value.ToString
-            identity.CreditCard2Type(keyIV) = CStr(.comCreditCard2Type.Text)
+            identity.CreditCard2Type(keyIV) = .comCreditCard2Type.Text
             identity.CreditCard2Number(keyIV) = .txtCreditCard2Number.Text
 
             identity.CreditCard2Chv(keyIV) = .txtCreditCard2Chv.Text
             identity.CreditCard2ExpiryMonth(keyIV) = .numCreditCard2ExpiryMonth.Value.ToString
             identity.CreditCard2ExpiryYear(keyIV) = .numCreditCard2ExpiryYear.Value.ToString
-            identity.CreditCard3Type(keyIV) = CStr(.comCreditCard3Type.Text)
+            identity.CreditCard3Type(keyIV) = .comCreditCard3Type.Text
             identity.CreditCard3Number(keyIV) = .txtCreditCard3Number.Text
 
             identity.CreditCard3Chv(keyIV) = .txtCreditCard3Chv.Text

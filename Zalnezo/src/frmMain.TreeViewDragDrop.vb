@@ -225,24 +225,24 @@ Partial Public Class frmMain
 
             ' check group recursion
             If e.Effect = DragDropEffects.Move AndAlso DragItemSource IsNot Nothing AndAlso TypeOf DragItemSource Is List.ListItem.Group Then
-                Dim pp As List.ListItem.Group = Nothing
+                Dim ancestor As List.ListItem.Group = Nothing
                 If n IsNot Nothing AndAlso TypeOf n.Tag Is List.ListItem.Group Then
-                    pp = DirectCast(n.Tag, List.ListItem.Group)
+                    ancestor = DirectCast(n.Tag, List.ListItem.Group)
                 ElseIf n IsNot Nothing AndAlso TypeOf n.Tag Is List.ListItem.Record Then
-                    pp = DirectCast(n.Tag, List.ListItem.Record).Parent
+                    ancestor = DirectCast(n.Tag, List.ListItem.Record).Parent
                 End If
                 ' This walks from the drop target up through its parents. If the dragged group
                 ' appears on that path, it would be moved into itself or one of its descendants.
-                ' Dropping on a file node leaves pp as Nothing and always passes.
-                Do While pp IsNot Nothing
-                    If pp.Equals(DirectCast(DragItemSource, List.ListItem.Group)) Then
+                ' Dropping on a file node leaves ancestor as Nothing and always passes.
+                Do While ancestor IsNot Nothing
+                    If ancestor.Equals(DirectCast(DragItemSource, List.ListItem.Group)) Then
                         Dim localization As New System.Resources.ResourceManager("Zalnezo.frmMain.Strings", GetType(frmMain).Assembly)
                         MsgBox(localization.GetString("DropGroupRecursionMessage").Replace("{0}", DirectCast(DragItemSource, List.ListItem.Group).Description), MsgBoxStyle.Exclamation, Application.ProductName)
                         e.Effect = DragDropEffects.None
                         ResetDragState()
                         Exit Sub
                     End If
-                    pp = pp.Parent
+                    ancestor = ancestor.Parent
                 Loop
             End If
 
@@ -348,10 +348,10 @@ Partial Public Class frmMain
                 ' Only copies and drops from outside the tree are selected here. Moves are
                 ' selected later in MouseMove.
                 If DragItemSource Is Nothing OrElse e.Effect = DragDropEffects.Copy Then
-                    Dim fn As TreeNode = FindNodeByTag(it, Nothing)
-                    If fn IsNot Nothing Then
-                        TreeView.SelectedNode = fn
-                        fn.EnsureVisible()
+                    Dim droppedNode As TreeNode = FindNodeByTag(it, Nothing)
+                    If droppedNode IsNot Nothing Then
+                        TreeView.SelectedNode = droppedNode
+                        droppedNode.EnsureVisible()
                     End If
                 Else
                     ' For a move inside this tree the new item can only be selected once MouseMove
@@ -516,11 +516,11 @@ Partial Public Class frmMain
                     ' it against the target file and collects any users and hotkeys it brings
                     ' along.
                     Dim d As New DataObject(Marshal.Clipboard.DataFormats.PasswordVault5ListItem, Marshal.Serialization.SerializeListItem(DirectCast(DragNode.Tag, List.ListItem), Users.CurrentUser))
-                    Dim e2 As DragDropEffects = UI.DoDragDropDisableMinimize(DirectCast(sender, TreeView), d, DragDropEffects.Copy Or DragDropEffects.Move)
+                    Dim dropEffect As DragDropEffects = UI.DoDragDropDisableMinimize(DirectCast(sender, TreeView), d, DragDropEffects.Copy Or DragDropEffects.Move)
                     ' A move is done in two steps. The drop target has already added a
                     ' deserialized copy, and only after DoDragDrop returns Move is the original
                     ' removed here. Any failure before this point leaves the source untouched.
-                    If e2 = DragDropEffects.Move Then
+                    If dropEffect = DragDropEffects.Move Then
 
                         ' remove from original location
                         If TypeOf DragNode.Tag Is List.ListItem.Group Then

@@ -60,10 +60,10 @@ Namespace AutoComplete
                     Return
                 End If
 
-                Dim selectedto As ListItem.Password = SmartAutoComplete.DetermineAutoCompletePassword(String.Empty, user)
+                Dim selectedPassword As ListItem.Password = SmartAutoComplete.DetermineAutoCompletePassword(String.Empty, user)
                 ' Nothing selected means no fill and no message.
-                If Not selectedto Is Nothing Then
-                    Select Case selectedto.AutoCompleteMode
+                If Not selectedPassword Is Nothing Then
+                    Select Case selectedPassword.AutoCompleteMode
                         Case AutoCompleteMode.Smart
                             If user.AutoCompleteSwitchWindows Then
                                 If Win32.IsApplicationWindow(foregroundWindowHandle) Then
@@ -71,10 +71,10 @@ Namespace AutoComplete
                                 End If
                             End If
 
-                            SmartAutoComplete.AutoCompleteRecord(user, selectedto, False, foregroundWindowHandle, False)
+                            SmartAutoComplete.AutoCompleteRecord(user, selectedPassword, False, foregroundWindowHandle, False)
                         ' Simple mode is given neither the captured window nor the window switch.
                         Case AutoCompleteMode.Simple
-                            SimpleAutoComplete.AutoCompletePassword(user, selectedto)
+                            SimpleAutoComplete.AutoCompletePassword(user, selectedPassword)
                     End Select
                 End If
 
@@ -106,15 +106,15 @@ Namespace AutoComplete
                     Return
                 End If
 
-                Dim selectedto As ListItem.Identity = SmartAutoComplete.DetermineAutoCompleteIdentity(user)
-                If Not selectedto Is Nothing Then
+                Dim selectedIdentity As ListItem.Identity = SmartAutoComplete.DetermineAutoCompleteIdentity(user)
+                If Not selectedIdentity Is Nothing Then
                     If user.AutoCompleteSwitchWindows Then
                         If Win32.IsApplicationWindow(foregroundWindowHandle) Then
                             foregroundWindowHandle = Win32.SwitchToNextWindow(foregroundWindowHandle)
                         End If
                     End If
 
-                    SmartAutoComplete.AutoCompleteRecord(user, selectedto, False, foregroundWindowHandle, False)
+                    SmartAutoComplete.AutoCompleteRecord(user, selectedIdentity, False, foregroundWindowHandle, False)
                 End If
             End SyncLock
         End Sub

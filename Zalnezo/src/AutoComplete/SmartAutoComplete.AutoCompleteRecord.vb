@@ -20,7 +20,7 @@ Partial Public Class SmartAutoComplete
     ''' </summary>
     Public Shared Sub AutoCompleteRecord(user As Users.User, record As Zalnezo.List.ListItem.Record, manualPasswordSelect As Boolean, hWndTop As IntPtr, Optional waitForReady As Boolean = False)
         Dim processID As Integer
-        Dim ho As Integer
+        Dim lResult As Integer
 
         Dim documents As New System.Collections.Generic.List(Of IHTMLDocument)
 
@@ -157,13 +157,13 @@ Partial Public Class SmartAutoComplete
                                         ' fill credentials
                                         If Not String.IsNullOrEmpty(username) Then
                                             ' username
-                                            Win32.SendMessage(Win32.GetDlgItem(window, &H3EB), &HC, 0, username)
+                                            Win32.SendMessage(Win32.GetDlgItem(window, &H3EB), Win32.Messages.SetText, 0, username)
                                         Else
                                             ' email address
-                                            Win32.SendMessage(Win32.GetDlgItem(window, &H3EB), &HC, 0, email)
+                                            Win32.SendMessage(Win32.GetDlgItem(window, &H3EB), Win32.Messages.SetText, 0, email)
                                         End If
                                         ' password
-                                        Win32.SendMessage(Win32.GetDlgItem(window, &H3ED), &HC, 0, userPassword)
+                                        Win32.SendMessage(Win32.GetDlgItem(window, &H3ED), Win32.Messages.SetText, 0, userPassword)
                                     Catch ex As Exception
                                         Dim rm As New Resources.ResourceManager("Zalnezo.Strings", System.Reflection.Assembly.GetExecutingAssembly())
                                         MsgBox(rm.GetString("AutoCompleteGeneralErrorMessage").Replace("{0}", ex.Message), MsgBoxStyle.SystemModal Or MsgBoxStyle.Critical, Application.ProductName)
@@ -207,8 +207,8 @@ Partial Public Class SmartAutoComplete
                             If processName.ToLowerInvariant = "zalnezo" _
                                 OrElse processName.ToLowerInvariant = "zalnezo.vshost" Then
                                 Dim fm As New frmAutoCompleteWindowSwitchMessage(frmAutoCompleteWindowSwitchMessage.Modes.SmartAutoComplete, user.AutoCompleteSmartMenuDelay)
-                                CType(fm, frmAutoCompleteWindowSwitchMessage).ShowDialog()
-                                CType(fm, frmAutoCompleteWindowSwitchMessage).Dispose()
+                                fm.ShowDialog()
+                                fm.Dispose()
                             Else
                                 ' Without a browser document, a simple-mode password can still be
                                 ' typed by SimpleAutoComplete. Smart mode needs a document, so the
@@ -247,15 +247,16 @@ Partial Public Class SmartAutoComplete
                     '-----------------------
                     Dim document As mshtml.IHTMLDocument2 = Nothing
                     ' SMTO_ABORTIFHUNG (&H2) with a 1000 ms timeout keeps a hung window from
-                    ' blocking. ho receives the LRESULT.
-                    Win32.SendMessageTimeout(window, Win32.RegisterWindowMessage("WM_HTML_GETOBJECT"), 0, 0, &H2, 1000, ho)
+                    ' blocking. lResult receives the LRESULT.
+                    Win32.SendMessageTimeout(window, Win32.RegisterWindowMessage("WM_HTML_GETOBJECT"), 0, 0, Win32.SendMessageTimeoutFlag.AbortIfHung, 1000, lResult)
 
                     ' A zero result leaves documents empty, and the record is then picked without
                     ' a URL.
-                    If ho > 0 Then
-                        Dim am As Guid = New Guid("332C4425-26CB-11D0-B483-00C04FD90119")
-                        ' am is the interface ID under which ObjectFromLresult returns document.
-                        Win32.ObjectFromLresult(ho, am, 0, document)
+                    If lResult > 0 Then
+                        Dim htmlDocument2InterfaceId As Guid = New Guid("332C4425-26CB-11D0-B483-00C04FD90119")
+                        ' htmlDocument2InterfaceId is the interface ID under which
+                        ' ObjectFromLresult returns document.
+                        Win32.ObjectFromLresult(lResult, htmlDocument2InterfaceId, 0, document)
                     End If
 
                     If Not document Is Nothing Then

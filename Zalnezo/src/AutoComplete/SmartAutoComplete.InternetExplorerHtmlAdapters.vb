@@ -3,10 +3,8 @@ Option Explicit On
 Option Infer Off
 
 Imports System.Web
-Imports Zalnezo.SerializeWS
 Imports mshtml
 Imports System.Security.Cryptography
-Imports Zalnezo.RestApi
 Imports System.Xml.Serialization
 Imports sw = System.Web
 Imports sd = System.Diagnostics
@@ -855,13 +853,13 @@ Partial Public Class SmartAutoComplete
                     ' Nothing, so callers get Nothing rather than an exception for frames that
                     ' cannot be reached.
                     Try
-                        Dim ClsID As New System.Guid("0002DF05-0000-0000-C000-000000000046")
-                        Dim IID As New System.Guid("D30C1661-CDAF-11D0-8A3E-00C04FC9E26E")
-                        Dim swp As IServiceProvider = CType(CType(Me.m_Frames.item(CObj(index)), IHTMLWindow2), IServiceProvider)
-                        Dim vObj As Object = Nothing
-                        swp.QueryService(ClsID, IID, vObj)
-                        Dim tmpDoc As SHDocVw.WebBrowser = CType(vObj, SHDocVw.WebBrowser)
-                        Return New InternetExplorerHTMLDocument(CType(tmpDoc.Document, IHTMLDocument2))
+                        Dim webBrowserAppServiceId As New System.Guid("0002DF05-0000-0000-C000-000000000046")
+                        Dim webBrowser2InterfaceId As New System.Guid("D30C1661-CDAF-11D0-8A3E-00C04FC9E26E")
+                        Dim serviceProvider As IServiceProvider = CType(CType(Me.m_Frames.item(CObj(index)), IHTMLWindow2), IServiceProvider)
+                        Dim browserObject As Object = Nothing
+                        serviceProvider.QueryService(webBrowserAppServiceId, webBrowser2InterfaceId, browserObject)
+                        Dim browser As SHDocVw.WebBrowser = CType(browserObject, SHDocVw.WebBrowser)
+                        Return New InternetExplorerHTMLDocument(CType(browser.Document, IHTMLDocument2))
                     Catch iex As Exception
                         Return Nothing
                     End Try

@@ -241,20 +241,20 @@ Partial Public Class SmartAutoComplete
                 Catch ex As UnauthorizedAccessException
                     Try
                         'The following code deals with cross-domain frames:
-                        Dim g0 As New Guid("0002DF05-0000-0000-C000-000000000046")
-                        Dim g1 As New Guid("D30C1661-CDAF-11D0-8A3E-00C04FC9E26E")
+                        Dim webBrowserAppServiceId As New Guid("0002DF05-0000-0000-C000-000000000046")
+                        Dim webBrowser2InterfaceId As New Guid("D30C1661-CDAF-11D0-8A3E-00C04FC9E26E")
                         ' Casting the frame window to this COM interface queries the same native
                         ' object for IServiceProvider. It does not convert the window.
-                        Dim o0 As IServiceProvider = DirectCast(m_Collection.item(index), IHTMLWindow2)
+                        Dim serviceProvider As IServiceProvider = DirectCast(m_Collection.item(index), IHTMLWindow2)
 
-                        Dim o1 As Object = Nothing
+                        Dim browserObject As Object = Nothing
 
-                        ' The returned HRESULT is not checked. If the call fails, o1 stays
-                        ' Nothing, the next two lines throw, and the handler above returns
+                        ' The returned HRESULT is not checked. If the call fails, browserObject
+                        ' stays Nothing, the next two lines throw, and the handler above returns
                         ' Nothing.
-                        o0.QueryService(g0, g1, o1)
+                        serviceProvider.QueryService(webBrowserAppServiceId, webBrowser2InterfaceId, browserObject)
 
-                        Dim browser As WebBrowser = DirectCast(o1, WebBrowser)
+                        Dim browser As WebBrowser = DirectCast(browserObject, WebBrowser)
                         Return New InternetExplorerHTMLDocument(DirectCast(browser.Document, IHTMLDocument2))
                     Catch ex2 As Exception
                         ' Any failure in the fallback yields Nothing instead of an exception, so
