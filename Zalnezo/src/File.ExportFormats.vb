@@ -4,7 +4,6 @@ Imports System.Runtime.InteropServices
 Imports System.ComponentModel
 Imports Zalnezo.List.ListItem
 Imports System.Text
-Imports Zalnezo.Users.User.PasswordStrengthEnforcement
 Imports System.Windows
 
 Partial Public Class File

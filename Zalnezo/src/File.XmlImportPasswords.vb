@@ -1,5 +1,4 @@
 Imports System.Xml
-Imports Zalnezo.Utilities
 Imports Zalnezo.Marshal.Security
 Imports Zalnezo.List.ListItem
 Imports Zalnezo.List

@@ -1,6 +1,5 @@
 Imports System.Drawing.Printing
 Imports Zalnezo.Users
-Imports Zalnezo.Configuration.Versioning
 
 Public Class Printing
     Public Const HundredthsPerInch As Single = 100

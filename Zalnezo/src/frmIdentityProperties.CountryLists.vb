@@ -1,4 +1,3 @@
-Imports Zalnezo.IO
 Imports Zalnezo.Globalization
 Imports Zalnezo.UI
 Imports System.IO

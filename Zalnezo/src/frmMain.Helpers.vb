@@ -1,15 +1,9 @@
-Imports Zalnezo.Dialogs
-Imports Zalnezo.DiskIO.VaultFileWriteProperties
 Imports System.Resources
 Imports System.Runtime.InteropServices
 Imports System.IO
 Imports System.Xml.XPath
 Imports System.Windows
-Imports pvc = Zalnezo.Constants
 Imports Microsoft.Win32
-Imports Zalnezo.UI.Wizards.ControlUtilities
-Imports Zalnezo.UI.Wizards
-Imports Zalnezo.Logic
 
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
@@ -623,7 +617,7 @@ ShowIdentity:
         Dim grp As List.ListItem.Group = New List.ListItem.Group(groupParent.File)
         With frm
             .Group = grp
-            .btnIcon.ImageIndex = 3
+            .btnIcon.ImageIndex = Icons.DefaultGroupImageIndex
             .comParentGroup.SelectedItem = groupParent
         End With
         If frm.ShowDialog = Windows.Forms.DialogResult.OK Then

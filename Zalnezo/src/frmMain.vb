@@ -2,19 +2,13 @@ Option Strict On
 Option Explicit On
 Option Infer Off
 
-Imports Zalnezo.PasswordList
-Imports Zalnezo.CoreFramework
 Imports Zalnezo.My.Resources
 Imports Zalnezo.List
 Imports System.Deployment.Application
 Imports System.Web
 Imports Zalnezo.Win32
-Imports Zalnezo.Dialogs
 Imports System.Runtime.Serialization.Formatters.Binary
 Imports System.ServiceModel
-Imports Zalnezo.Test
-Imports Zalnezo.Security
-Imports Zalnezo.CoreFramework.Extensions
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class frmMain

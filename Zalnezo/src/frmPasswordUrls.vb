@@ -1,5 +1,3 @@
-Imports UI = Zalnezo.Classes.UserInterface
-
 Partial Public Class frmPasswordUrls
     Public Sub New()
         ' This call is required by the Windows Form Designer.

@@ -1,5 +1,3 @@
-Imports Zalnezo.Core
-Imports Zalnezo.Interop
 Imports System.Text
 
 Partial Public Class pnlIdentityDetail

@@ -1,7 +1,4 @@
 Imports System.Security
-Imports Zalnezo.Constants.Database
-Imports Zalnezo.Core
-Imports Zalnezo.Utility
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class pnlIdentityDetail

@@ -5,12 +5,8 @@ Imports System.Runtime.InteropServices
 Imports System.Text.RegularExpressions
 Imports System.Linq
 Imports SHDocVw
-Imports Zalnezo.Core.AddressDoctor
-Imports Zalnezo.WS.AddressDoctor.PhoneValidationWebService
 Imports mshtml
-Imports Zalnezo.Core
 Imports System.ComponentModel
-Imports Zalnezo.AutoComplete.HTMLFormParser
 
 Namespace AutoComplete
 Partial Public Class SmartAutoComplete

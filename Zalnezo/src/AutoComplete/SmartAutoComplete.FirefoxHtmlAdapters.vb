@@ -7,9 +7,6 @@ Imports System.IO
 
 Imports SHDocVw
 
-Imports Zalnezo.Core
-Imports Zalnezo.Core.Web
-
 Namespace AutoComplete
     Partial Public Class SmartAutoComplete
 

@@ -1,5 +1,4 @@
 Imports Zalnezo.Marshal
-Imports Zalnezo.Marshal.Cryptography
 Imports System.Collections
 Imports System.Collections.Generic
 
