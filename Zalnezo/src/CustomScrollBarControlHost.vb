@@ -83,7 +83,7 @@ Public Class CustomScrollBarControlHost
         Select Case m.Msg
             ' &H20A is WM_MOUSEWHEEL. It is forwarded to the hosted control so the wheel scrolls
             ' its content even when the pointer is over a custom bar or this panel.
-            Case &H20A
+            Case Win32.Messages.MouseWheel
                 ' Mouse wheel message
 
                 If Control IsNot Nothing Then
@@ -262,7 +262,7 @@ Public Class CustomScrollBarControlHost
 
             ' &H115 is WM_VSCROLL. The message carries the scroll type, plus the new position for
             ' thumb events and 0 otherwise.
-            Win32.SendMessage(.Handle, &H115, Win32.MakeDword(CType(e.Type, Short), IIf(e.Type = ScrollEventType.ThumbPosition OrElse e.Type = ScrollEventType.ThumbTrack, e.NewValue, 0)), 0)
+            Win32.SendMessage(.Handle, Win32.Messages.VScroll, Win32.MakeDword(CType(e.Type, Short), IIf(e.Type = ScrollEventType.ThumbPosition OrElse e.Type = ScrollEventType.ThumbTrack, e.NewValue, 0)), 0)
 
             ' Some apps (like 'Tree View' control) don't consume WM_VSCROLL SB_PAGEUP/SB_PAGEDOWN
             ' messages but increase/decrease scroll position themselves.
@@ -291,7 +291,7 @@ Public Class CustomScrollBarControlHost
             Win32.SetScrollInfo(.Handle, Win32.ScrollInfoBar.HScroll, hsi, True)
 
             ' &H114 is WM_HSCROLL, built the same way as the vertical case.
-            Win32.SendMessage(.Handle, &H114, Win32.MakeDword(CType(e.Type, Short), IIf(e.Type = ScrollEventType.ThumbPosition OrElse e.Type = ScrollEventType.ThumbTrack, e.NewValue, 0)), 0)
+            Win32.SendMessage(.Handle, Win32.Messages.HScroll, Win32.MakeDword(CType(e.Type, Short), IIf(e.Type = ScrollEventType.ThumbPosition OrElse e.Type = ScrollEventType.ThumbTrack, e.NewValue, 0)), 0)
 
             ' Some apps (like 'Tree View' control) don't consume WM_HSCROLL SB_LINEUP/SB_LINEDOWN
             ' messages but increase/decrease scroll position themselves.

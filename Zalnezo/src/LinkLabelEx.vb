@@ -2,14 +2,13 @@ Public Class LinkLabelEx
     Inherits LinkLabel
 
     Private Declare Auto Function LoadCursor Lib "user32.dll" (ByVal hInstance As IntPtr, ByVal lpCursorName As Integer) As IntPtr
-    Private Const IDC_HAND As Integer = 32649
 
     Protected Overrides Sub OnMouseMove(ByVal e As System.Windows.Forms.MouseEventArgs)
         MyBase.OnMouseMove(e)
         ' The standard Hand cursor is swapped for the system hand cursor; a zero instance handle
         ' loads a predefined system cursor.
         If OverrideCursor IsNot Nothing AndAlso OverrideCursor = Cursors.Hand Then
-            OverrideCursor = New Cursor(LoadCursor(IntPtr.Zero, LinkLabelEx.IDC_HAND))
+            OverrideCursor = New Cursor(LoadCursor(IntPtr.Zero, Win32.Cursor.Hand))
         End If
     End Sub
 

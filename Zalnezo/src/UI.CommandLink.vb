@@ -234,12 +234,12 @@ Partial Public Class UI
                 If Version.OperatingSystem.IsWindowsVistaOrGreater Then
                     ' Reading Me.Handle creates the window if needed, so CreateParams has applied
                     ' the command-link style before the message is sent.
-                    Dim Length As Integer = Win32.SendMessage(Me.Handle, 5643, 0, 0) ' BCM_GETNOTELENGTH
+                    Dim Length As Integer = Win32.SendMessage(Me.Handle, Win32.Messages.GetNoteLength, 0, 0)
                     ' One extra character for the terminating null, which the buffer size passed
                     ' to BCM_GETNOTE must include.
                     Length += 1
                     Dim Buffer As New System.Text.StringBuilder(Length)
-                    Win32.SendMessage(Me.Handle, 5642, Length, Buffer) ' BCM_GETNOTE
+                    Win32.SendMessage(Me.Handle, Win32.Messages.GetNote, Length, Buffer)
                     Return Buffer.ToString
                 Else
                     Return m_Note
@@ -249,7 +249,7 @@ Partial Public Class UI
                 ' On Vista and later the note lives in the native control, which the getter reads
                 ' back; m_Note holds it only on older systems.
                 If Version.OperatingSystem.IsWindowsVistaOrGreater Then _
-                  Win32.SendMessage(Me.Handle, 5641, 0, value) Else _
+                  Win32.SendMessage(Me.Handle, Win32.Messages.SetNote, 0, value) Else _
                   m_Note = value
                 ' A Nothing value also equals String.Empty here, so clearing the note shrinks the
                 ' button.
@@ -269,7 +269,7 @@ Partial Public Class UI
             End Get
             Set(value As Boolean)
                 If Version.OperatingSystem.IsWindowsVistaOrGreater Then _
-                    Win32.SendMessage(Me.Handle, 5644, 0, CInt(value)) ' BCM_SETSHIELD
+                    Win32.SendMessage(Me.Handle, Win32.Messages.SetShield, 0, CInt(value))
                 ' The value is kept on every system because the getter and the hand-drawn paint
                 ' path both read m_ShieldIcon.
                 m_ShieldIcon = value

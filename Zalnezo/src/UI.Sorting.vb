@@ -26,7 +26,7 @@ Partial Public Class UI
             ' Every message except the wheel falls through to Return False.
             Select Case m.Msg
 
-                Case &H20A ' WM_MOUSEWHEEL
+                Case Win32.Messages.MouseWheel
 
                     ' WM_MOUSEWHEEL carries the pointer position in screen coordinates in lParam,
                     ' with x in the low 16 bits and y in the high 16 bits.
@@ -443,7 +443,6 @@ Partial Public Class UI
                         ' Format32bppArgb pixels are 4 bytes in memory order B, G, R, A. The step
                         ' of 4 keeps each pass on one pixel's blue byte.
                         For x2 As Integer = 0 To byteCount - 1 Step 4
-                            Dim a As Byte = buf(x2 + 3)
                             Dim r2 As Byte = buf(x2 + 2)
                             Dim g2 As Byte = buf(x2 + 1)
                             Dim b2 As Byte = buf(x2)

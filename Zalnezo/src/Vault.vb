@@ -24,7 +24,7 @@ Partial Public Class File
             Items = New List.ListItem.Group(Me)
 
             Me.Items.Description = IO.Path.GetFileName(filePath)
-            Me.Items.ImageIndex = 1
+            Me.Items.ImageIndex = Global.Zalnezo.Icons.DefaultFileImageIndex
             Me.Items.Image = Nothing
 
             'options
@@ -61,7 +61,7 @@ Partial Public Class File
             Items = New List.ListItem.Group(Me)
 
             Me.Items.Description = vaultName
-            Me.Items.ImageIndex = 1
+            Me.Items.ImageIndex = Global.Zalnezo.Icons.DefaultFileImageIndex
             Me.Items.Image = Nothing
 
             'options

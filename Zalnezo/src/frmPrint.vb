@@ -71,17 +71,17 @@ Public Class frmPrint
                 grpMargins.Text = rm.GetString("MarginsCentimetersHeaderText")
                 ' Each value must lie within the control range of 0.1 to 999.9, or the assignment
                 ' throws. A zero margin on the document therefore makes the constructor fail.
-                numMarginLeft.Value = pdMargins.Left / 39.37F
-                numMarginRight.Value = pdMargins.Right / 39.37F
-                numMarginTop.Value = pdMargins.Top / 39.37F
-                numMarginBottom.Value = pdMargins.Bottom / 39.37F
+                numMarginLeft.Value = pdMargins.Left / Printing.HundredthsPerCentimeter
+                numMarginRight.Value = pdMargins.Right / Printing.HundredthsPerCentimeter
+                numMarginTop.Value = pdMargins.Top / Printing.HundredthsPerCentimeter
+                numMarginBottom.Value = pdMargins.Bottom / Printing.HundredthsPerCentimeter
             Else
                 'otherwise set it in inches
                 grpMargins.Text = rm.GetString("MarginsInchesHeaderText")
-                numMarginLeft.Value = pdMargins.Left / 100.0F
-                numMarginRight.Value = pdMargins.Right / 100.0F
-                numMarginTop.Value = pdMargins.Top / 100.0F
-                numMarginBottom.Value = pdMargins.Bottom / 100.0F
+                numMarginLeft.Value = pdMargins.Left / Printing.HundredthsPerInch
+                numMarginRight.Value = pdMargins.Right / Printing.HundredthsPerInch
+                numMarginTop.Value = pdMargins.Top / Printing.HundredthsPerInch
+                numMarginBottom.Value = pdMargins.Bottom / Printing.HundredthsPerInch
             End If
             pdMargins = Nothing 'clear
 
@@ -199,11 +199,11 @@ Public Class frmPrint
         ' zero or less is refused below.
         If Printing.IsMetric() Then
             'metric needs to be converted to inches
-            printableHeight -= CInt(CType(CSng(CSng(numMarginLeft.Value) * 39.37F), Single)) + CInt(CType(CSng(CSng(numMarginRight.Value) * 39.37F), Single))
-            printableWidth -= CInt(CType(CSng(CSng(numMarginTop.Value) * 39.37F), Single)) + CInt(CType(CSng(CSng(numMarginBottom.Value) * 39.37F), Single))
+            printableHeight -= CInt(CSng(CSng(numMarginLeft.Value) * Printing.HundredthsPerCentimeter)) + CInt(CSng(CSng(numMarginRight.Value) * Printing.HundredthsPerCentimeter))
+            printableWidth -= CInt(CSng(CSng(numMarginTop.Value) * Printing.HundredthsPerCentimeter)) + CInt(CSng(CSng(numMarginBottom.Value) * Printing.HundredthsPerCentimeter))
         Else
-            printableHeight -= CInt(CType(CSng(CSng(numMarginLeft.Value) * 100), Single)) + CInt(CType(CSng(CSng(numMarginRight.Value) * 100), Single))
-            printableWidth -= CInt(CType(CSng(CSng(numMarginTop.Value) * 100), Single)) + CInt(CType(CSng(CSng(numMarginBottom.Value) * 100), Single))
+            printableHeight -= CInt(CSng(CSng(numMarginLeft.Value) * Printing.HundredthsPerInch)) + CInt(CSng(CSng(numMarginRight.Value) * Printing.HundredthsPerInch))
+            printableWidth -= CInt(CSng(CSng(numMarginTop.Value) * Printing.HundredthsPerInch)) + CInt(CSng(CSng(numMarginBottom.Value) * Printing.HundredthsPerInch))
         End If
 
         'check to make sure the top/left/bottom/right margins don't overlap
@@ -257,15 +257,15 @@ Public Class frmPrint
             If Printing.IsMetric() Then
                 'metric needs to be converted to inches
                 '  ...and because hundredths are used, a call to CInt is made in order to round to the nearest 1/100
-                .DefaultPageSettings.Margins = New Margins(CInt(CType(CSng(CSng(numMarginLeft.Value) * 39.37F), Single)), _
-                                                           CInt(CType(CSng(CSng(numMarginRight.Value) * 39.37F), Single)), _
-                                                           CInt(CType(CSng(CSng(numMarginTop.Value) * 39.37F), Single)), _
-                                                           CInt(CType(CSng(CSng(numMarginBottom.Value) * 39.37F), Single)))
+                .DefaultPageSettings.Margins = New Margins(CInt(CSng(CSng(numMarginLeft.Value) * Printing.HundredthsPerCentimeter)), _
+                                                           CInt(CSng(CSng(numMarginRight.Value) * Printing.HundredthsPerCentimeter)), _
+                                                           CInt(CSng(CSng(numMarginTop.Value) * Printing.HundredthsPerCentimeter)), _
+                                                           CInt(CSng(CSng(numMarginBottom.Value) * Printing.HundredthsPerCentimeter)))
             Else
-                .DefaultPageSettings.Margins = New Margins(CInt(CType(CSng(CSng(numMarginLeft.Value) * 100), Single)), _
-                                                           CInt(CType(CSng(CSng(numMarginRight.Value) * 100), Single)), _
-                                                           CInt(CType(CSng(CSng(numMarginTop.Value) * 100), Single)), _
-                                                           CInt(CType(CSng(CSng(numMarginBottom.Value) * 100), Single)))
+                .DefaultPageSettings.Margins = New Margins(CInt(CSng(CSng(numMarginLeft.Value) * Printing.HundredthsPerInch)), _
+                                                           CInt(CSng(CSng(numMarginRight.Value) * Printing.HundredthsPerInch)), _
+                                                           CInt(CSng(CSng(numMarginTop.Value) * Printing.HundredthsPerInch)), _
+                                                           CInt(CSng(CSng(numMarginBottom.Value) * Printing.HundredthsPerInch)))
             End If
             ' CShort cannot overflow here because numCopies is capped at the printer's
             ' MaximumCopies.

@@ -110,9 +110,9 @@ Module modMain
 
         'Enable auto-lock
         Win32.MessageListener = New frmMessageListener
-        ' Reading Handle creates the listener window. Flag 0 asks for session-change notifications
-        ' for this session only.
-        Win32.WTSRegisterSessionNotification(Win32.MessageListener.Handle, 0)
+        ' Reading Handle creates the listener window. The flag asks for session-change
+        ' notifications for this session only.
+        Win32.WTSRegisterSessionNotification(Win32.MessageListener.Handle, Win32.WtsRegisterSessionNotificationFlag.NotifyForThisSession)
 
         'Import preferences
         Options.ApplicationOptions.ImportApplicationOptions()

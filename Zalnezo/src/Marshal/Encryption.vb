@@ -136,7 +136,7 @@ Public Class Encryption
 
         Try
 
-            If Not Win32.CryptAcquireContext(ProvHandle, String.Empty, "Microsoft Enhanced Cryptographic Provider v1.0", Win32.CryptographicProviderType.RSAFull, Win32.CryptAcquireContextFlag.VerifyContext) Then
+            If Not Win32.CryptAcquireContext(ProvHandle, String.Empty, Win32.CryptographicProviderName.MicrosoftEnhancedProvider, Win32.CryptographicProviderType.RSAFull, Win32.CryptAcquireContextFlag.VerifyContext) Then
                 Throw New CryptographicException("CryptAcquireContext failed with error code {0}.".Replace("{0}", Win32.GetLastError().ToString()))
             End If
 
@@ -210,7 +210,7 @@ Public Class Encryption
 
         Try
 
-            If Not Win32.CryptAcquireContext(ProvHandle, String.Empty, "Microsoft Enhanced Cryptographic Provider v1.0", Win32.CryptographicProviderType.RSAFull, Win32.CryptAcquireContextFlag.VerifyContext) Then
+            If Not Win32.CryptAcquireContext(ProvHandle, String.Empty, Win32.CryptographicProviderName.MicrosoftEnhancedProvider, Win32.CryptographicProviderType.RSAFull, Win32.CryptAcquireContextFlag.VerifyContext) Then
                 Throw New CryptographicException("CryptAcquireContext failed with error code {0}.".Replace("{0}", Win32.GetLastError().ToString()))
             End If
 
@@ -278,8 +278,6 @@ Public Class Encryption
         Dim marshalIV() As Byte
         Dim result As RSAParameters
         Dim rsaParameters As New RSAParameters
-        Dim pBytes(31) As Byte
-        Dim pIVBytes(15) As Byte
 
 
         Try

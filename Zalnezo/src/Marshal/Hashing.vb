@@ -19,7 +19,7 @@ Public Class Hashing
 
         Try
 
-            If Not Win32.CryptAcquireContext(ProvHandle, String.Empty, "Microsoft Enhanced Cryptographic Provider v1.0", Win32.CryptographicProviderType.RSAFull, Win32.CryptAcquireContextFlag.VerifyContext) Then
+            If Not Win32.CryptAcquireContext(ProvHandle, String.Empty, Win32.CryptographicProviderName.MicrosoftEnhancedProvider, Win32.CryptographicProviderType.RSAFull, Win32.CryptAcquireContextFlag.VerifyContext) Then
                 Throw New CryptographicException("CryptAcquireContext failed with error code {0}.".Replace("{0}", Win32.GetLastError().ToString()))
             End If
 

@@ -158,11 +158,11 @@ Public Class KeyGeneration
 
         Try
 
-            If Not Win32.CryptAcquireContext(ProvHandle, String.Empty, "Microsoft Enhanced Cryptographic Provider v1.0", Win32.CryptographicProviderType.RSAFull, Win32.CryptAcquireContextFlag.VerifyContext) Then
+            If Not Win32.CryptAcquireContext(ProvHandle, String.Empty, Win32.CryptographicProviderName.MicrosoftEnhancedProvider, Win32.CryptographicProviderType.RSAFull, Win32.CryptAcquireContextFlag.VerifyContext) Then
                 Throw New CryptographicException("CryptAcquireContext failed with error code {0}.".Replace("{0}", Win32.GetLastError().ToString()))
             End If
 
-            If Not Win32.CryptGenKey(ProvHandle, Win32.CryptographicProviderAlgorithm.RSAKeyExchange, &H4000001, KeyHandle) Then
+            If Not Win32.CryptGenKey(ProvHandle, Win32.CryptographicProviderAlgorithm.RSAKeyExchange, Win32.CryptGenKeyFlag.RSA1024BitKey Or Win32.CryptGenKeyFlag.Exportable, KeyHandle) Then
                 Throw New CryptographicException("CryptGenKey failed with error code {0}.".Replace("{0}", Win32.GetLastError().ToString()))
             End If
 
