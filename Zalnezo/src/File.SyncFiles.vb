@@ -287,7 +287,7 @@ Partial Public Class File
                 ' into it.
                 For Each item As ListItem In groupPrimary.Items
                     If TypeOf item Is ListItem.Group Then
-                        Dim itemSecondary As ListItem.Group = CType(CType(groupSecondary.Items(ListItemType.Group, CType(item, ListItem.Group).Description, Nothing), Object), ListItem.Group)
+                        Dim itemSecondary As ListItem.Group = CType(groupSecondary.Items(ListItemType.Group, CType(item, ListItem.Group).Description, Nothing), ListItem.Group)
                         If itemSecondary Is Nothing Then
                             itemSecondary = New ListItem.Group(groupSecondary.File)
                             With itemSecondary
@@ -402,7 +402,7 @@ Partial Public Class File
                             Dim itemGroup As ListItem.Group = CType(item, ListItem.Group)
                             ' The counterpart is found by description with no user, because groups
                             ' are not per user. SyncGroups has already created it.
-                            Dim itemGroupSecondary As ListItem.Group = CType(CType(groupSecondary.Items(ListItemType.Group, CType(item, ListItem.Group).Description, Nothing), Object), ListItem.Group)
+                            Dim itemGroupSecondary As ListItem.Group = CType(groupSecondary.Items(ListItemType.Group, CType(item, ListItem.Group).Description, Nothing), ListItem.Group)
                             SyncChildRecords(itemGroup, itemGroupSecondary, user, processedRecords, syncConflicts)
                         Else
                             'Ignore other types

@@ -112,8 +112,6 @@ Partial Public Class File
 
                 Dim bodyComment As String = String.Empty
 
-                Dim rm As New Resources.ResourceManager("Zalnezo.Strings", Reflection.Assembly.GetExecutingAssembly())
-
                 Try
                     With xr
                         ' Moves off the position xr has on entry, so the loop never examines

@@ -93,7 +93,7 @@ Partial Public Class HotKeys
       MyBase.New()
       Me.Parent = parent
       Me.Bounds = bounds
-      Me.m_InnerHandle = Win32.CreateWindowEx(0, "msctls_hotkey32", "Hot Key Control", Win32.WindowStyle.Child, 0, 0, CInt(Me.Width), CInt(Me.Height), Me.Handle, 0, 0, 0)
+      Me.m_InnerHandle = Win32.CreateWindowEx(0, "msctls_hotkey32", "Hot Key Control", Win32.WindowStyle.Child, 0, 0, Me.Width, Me.Height, Me.Handle, 0, 0, 0)
 
       If IsNothing(Me.m_InnerHandle) Then
         Dim rscmgr As ResourceManager = New ResourceManager("Zalnezo.Strings", Reflection.Assembly.GetExecutingAssembly)

@@ -140,8 +140,6 @@ Partial Public Class File
                 Dim strCustom4 As String = String.Empty
                 Dim strComments As String = String.Empty
 
-                Dim rmPasswordVault As New System.Resources.ResourceManager("Zalnezo.Strings", System.Reflection.Assembly.GetExecutingAssembly())
-
                 Try : With tfp
                         If .EndOfData = False Then
                             Dim fieldValues() As String = tfp.ReadFields
@@ -505,8 +503,6 @@ Partial Public Class File
                 Dim blnHasExpiryDate As Boolean = False
                 Dim strAttachmentDescription As String = String.Empty
                 Dim attachmentData() As Byte = Nothing
-
-                Dim rmPasswordVault As New System.Resources.ResourceManager("Zalnezo.Strings", System.Reflection.Assembly.GetExecutingAssembly())
 
                 Try
                     With xr

@@ -262,9 +262,9 @@ Class Options
                     .lblPurgeBackupsNote.Enabled = backupParams.BackupOnSave
 
                     ' Set control values
-                    .chkEnableBackup.Checked = CType(backupParams.BackupOnSave, Boolean)
-                    .txtBackupDir.Text = CType(backupParams.BackupDir, String)
-                    .chkPurgeBackups.Checked = CType(backupParams.PurgeBackups, Boolean)
+                    .chkEnableBackup.Checked = backupParams.BackupOnSave
+                    .txtBackupDir.Text = backupParams.BackupDir
+                    .chkPurgeBackups.Checked = backupParams.PurgeBackups
                     Try
                         .numPurgeBackupsValue.Value = CType(backupParams.MonthsToKeep, Decimal)
                     Catch ex As ArgumentOutOfRangeException

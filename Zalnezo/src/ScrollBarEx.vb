@@ -273,7 +273,7 @@ Public MustInherit Class ScrollBarEx
         If e.Button = Windows.Forms.MouseButtons.Left Then
             Me.m_ScrollMode = Me.HitTest(e.Location)
 
-            Select Case CType(Me.m_ScrollMode, ScrollArea)
+            Select Case Me.m_ScrollMode
                 Case ScrollArea.UpArrow
                     Me.PerformLineUp()
 

@@ -90,10 +90,8 @@ Partial Public Class UI
         ''' without regard to case.
         ''' </summary>
         Public Shared Function DoesFontExist(ByVal fontName As String) As Boolean
-            Dim f2 As Font
             Using f1 As New Font(fontName, 8.0F)
-                f2 = f1
-                Return (String.Compare(fontName, f2.Name, StringComparison.InvariantCultureIgnoreCase) = 0)
+                Return (String.Compare(fontName, f1.Name, StringComparison.InvariantCultureIgnoreCase) = 0)
             End Using
         End Function
 
@@ -573,8 +571,6 @@ Partial Public Class UI
                     Return
                 End If
 
-                Dim gradientBegin As Color = Color.Empty
-                Dim gradientEnd As Color = Color.Empty
                 Dim gradientMiddle As Color = Color.Empty
 
                 Dim borderColor As Color = Color.Empty

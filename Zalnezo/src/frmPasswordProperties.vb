@@ -401,7 +401,6 @@ Public Class frmPasswordProperties
                 Try
                     Me.Files.Save(Users.CurrentUser, lvFiles.SelectedItems(0).Text, sfd.FileName)
                 Catch ex As Exception
-                    Dim strings2 As New ResourceManager("Zalnezo.frmPasswordProperties.Strings", GetType(frmPasswordProperties).Assembly)
                     MsgBox(strings.GetString("SaveFileGeneralErrorMessage").Replace("{0}", ex.Message), MsgBoxStyle.Critical, Application.ProductName)
                 End Try
             End SyncLock

@@ -248,8 +248,8 @@ Partial Public Class pnlIdentityDetail
         End With
 
         'HANDLE EVENT HANDLERS
-        AddHandler CType(Users.CurrentUser, Users.User).SensitiveFieldsMasked, AddressOf MaskSensitiveFields
-        AddHandler CType(Users.CurrentUser, Users.User).SensitiveFieldsUnmasked, AddressOf UnmaskSensitiveFields
+        AddHandler Users.CurrentUser.SensitiveFieldsMasked, AddressOf MaskSensitiveFields
+        AddHandler Users.CurrentUser.SensitiveFieldsUnmasked, AddressOf UnmaskSensitiveFields
     End Sub
 
     Private Sub pnlIdentityDetail_FontChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.FontChanged

@@ -119,8 +119,6 @@ Public Class pnlPasswordDetail : Inherits Zalnezo.TransparentUserControl
                 End Try
 
                 ' Decrypt some fields
-                Dim resources As New Resources.ResourceManager("Zalnezo.frmMain.Strings", GetType(frmMain).Assembly)
-
                 Dim cache As New Zalnezo.Marshal.Security.RecordKeyIVCache(password, Users.CurrentUser)
 
                 Me.lblDescription.Text = password.DescriptionCached(Users.CurrentUser)

@@ -87,7 +87,7 @@ namespace gpedit
 
 				// Only stored lengths above 8 are shown. A missing value, or one of 8 or less,
 				// shows 8, which is the control's Minimum.
-				if ((value != null) && (Convert.ToInt32(value) > 8)) numMasterPasswordMinLength.Value = (decimal)Convert.ToInt32(value); 
+				if ((value != null) && (Convert.ToInt32(value) > 8)) numMasterPasswordMinLength.Value = Convert.ToInt32(value); 
 				else numMasterPasswordMinLength.Value = 8;
 
 				value = key.GetValue("PasswordComplexityEnforced");

@@ -78,8 +78,7 @@ Namespace Marshal
             Dim buff() As Byte = Nothing
             Try
                 buff = System.Text.Encoding.Unicode.GetBytes(str)
-                Dim length As Integer = buff.Length
-                EncryptData(user, buff, length)
+                EncryptData(user, buff, buff.Length)
             Catch ex As Exception
                 Throw New Exception(ex.Message, ex)
             Finally
@@ -93,8 +92,7 @@ Namespace Marshal
             Dim buff() As Byte = Nothing
             Try
                 buff = System.Text.Encoding.Unicode.GetBytes(str)
-                Dim length As Integer = buff.Length
-                EncryptData(cache, buff, length)
+                EncryptData(cache, buff, buff.Length)
             Catch ex As Exception
                 Throw New Exception(ex.Message, ex)
             Finally
@@ -156,8 +154,7 @@ Namespace Marshal
             End If
             m_DataLength = Nothing
             Dim dataBytes() As Byte = System.Text.Encoding.Unicode.GetBytes(str)
-            Dim length As Integer = dataBytes.Length
-            EncryptData(user, dataBytes, length)
+            EncryptData(user, dataBytes, dataBytes.Length)
         End Sub
         Public Sub ModifyData(ByRef cache As Security.RecordKeyIVCache, ByRef str As String)
             ' zero out the data and data length
@@ -167,8 +164,7 @@ Namespace Marshal
             End If
             m_DataLength = Nothing
             Dim dataBytes() As Byte = System.Text.Encoding.Unicode.GetBytes(str)
-            Dim length As Integer = dataBytes.Length
-            EncryptData(cache, dataBytes, length)
+            EncryptData(cache, dataBytes, dataBytes.Length)
         End Sub
         Public Sub ModifyData(ByRef user As Users.User, ByRef dataBytes() As Byte, ByVal length As Integer)
             ' zero out the data and data length
