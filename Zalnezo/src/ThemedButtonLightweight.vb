@@ -224,16 +224,16 @@ Public Class ThemedButtonLightweight
 
     End Sub
 
-    Private hookedStrip As ContextMenuStrip
+    Private m_HookedContextMenuStrip As ContextMenuStrip
 
     Protected Overrides Sub OnContextMenuStripChanged(ByVal e As System.EventArgs)
 
         MyBase.OnContextMenuStripChanged(e)
 
-        If hookedStrip IsNot Nothing Then
-            RemoveHandler hookedStrip.Closed, AddressOf OnContextMenuStripClosed
+        If m_HookedContextMenuStrip IsNot Nothing Then
+            RemoveHandler m_HookedContextMenuStrip.Closed, AddressOf OnContextMenuStripClosed
         End If
-        hookedStrip = Me.ContextMenuStrip
+        m_HookedContextMenuStrip = Me.ContextMenuStrip
 
         ' The Try covers the strip being set to Nothing.
         Try
