@@ -246,9 +246,7 @@ Public Class InformationBar
         End If
 
         If m_FlashCounter >= MaxFlashes Then
-            m_FlashTimer.Stop()
-            m_FlashTimer.Dispose()
-            m_FlashTimer = Nothing
+            StopFlashTimer()
         End If
     End Sub
 
