@@ -533,7 +533,6 @@ Partial Public Class SmartAutoComplete
             networkStream = stateObject.Client.GetStream()
             Dim bytesRead As Integer
             readDataLength = stateObject.Buffer.Length
-            readBufferOffset = 0
 
             Try
                 readBufferOffset = networkStream.EndRead(ar)
