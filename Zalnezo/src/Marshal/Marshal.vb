@@ -116,15 +116,15 @@ Namespace Marshal
             Catch ex As Exception
                 Throw New Exception(ex.Message, ex)
             Finally
-                If Not IsNothing(params) Then
-                    If Not params.D Is Nothing Then Array.Clear(params.D, 0, params.D.Length)
-                    If Not params.DP Is Nothing Then Array.Clear(params.DP, 0, params.DP.Length)
-                    If Not params.DQ Is Nothing Then Array.Clear(params.DQ, 0, params.DQ.Length)
-                    If Not params.Exponent Is Nothing Then Array.Clear(params.Exponent, 0, params.Exponent.Length)
-                    If Not params.InverseQ Is Nothing Then Array.Clear(params.InverseQ, 0, params.InverseQ.Length)
-                    If Not params.Modulus Is Nothing Then Array.Clear(params.Modulus, 0, params.Modulus.Length)
-                    If Not params.P Is Nothing Then Array.Clear(params.P, 0, params.P.Length)
-                    If Not params.Q Is Nothing Then Array.Clear(params.Q, 0, params.Q.Length)
+                If params.D IsNot Nothing Then
+                    Array.Clear(params.D, 0, params.D.Length)
+                    Array.Clear(params.DP, 0, params.DP.Length)
+                    Array.Clear(params.DQ, 0, params.DQ.Length)
+                    Array.Clear(params.Exponent, 0, params.Exponent.Length)
+                    Array.Clear(params.InverseQ, 0, params.InverseQ.Length)
+                    Array.Clear(params.Modulus, 0, params.Modulus.Length)
+                    Array.Clear(params.P, 0, params.P.Length)
+                    Array.Clear(params.Q, 0, params.Q.Length)
                     params.D = Nothing
                     params.DP = Nothing
                     params.DQ = Nothing
@@ -230,15 +230,15 @@ Namespace Marshal
             Catch ex As Exception
                 Throw New Exception(ex.Message, ex)
             Finally
-                If Not IsNothing(params) Then
-                    If Not params.D Is Nothing Then Array.Clear(params.D, 0, params.D.Length)
-                    If Not params.DP Is Nothing Then Array.Clear(params.DP, 0, params.DP.Length)
-                    If Not params.DQ Is Nothing Then Array.Clear(params.DQ, 0, params.DQ.Length)
-                    If Not params.Exponent Is Nothing Then Array.Clear(params.Exponent, 0, params.Exponent.Length)
-                    If Not params.InverseQ Is Nothing Then Array.Clear(params.InverseQ, 0, params.InverseQ.Length)
-                    If Not params.Modulus Is Nothing Then Array.Clear(params.Modulus, 0, params.Modulus.Length)
-                    If Not params.P Is Nothing Then Array.Clear(params.P, 0, params.P.Length)
-                    If Not params.Q Is Nothing Then Array.Clear(params.Q, 0, params.Q.Length)
+                If params.D IsNot Nothing Then
+                    Array.Clear(params.D, 0, params.D.Length)
+                    Array.Clear(params.DP, 0, params.DP.Length)
+                    Array.Clear(params.DQ, 0, params.DQ.Length)
+                    Array.Clear(params.Exponent, 0, params.Exponent.Length)
+                    Array.Clear(params.InverseQ, 0, params.InverseQ.Length)
+                    Array.Clear(params.Modulus, 0, params.Modulus.Length)
+                    Array.Clear(params.P, 0, params.P.Length)
+                    Array.Clear(params.Q, 0, params.Q.Length)
                     params.D = Nothing
                     params.DP = Nothing
                     params.DQ = Nothing
