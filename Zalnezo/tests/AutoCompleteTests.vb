@@ -106,6 +106,18 @@ Public Class AutoCompleteTests
     End Sub
 
     <Fact>
+    Public Sub IdentityAutoCompleteTakesTheOneIdentityTheUserMayUse()
+        OpenVaultWithPassword()
+        Dim bob As New Users.User("bob", "Battery-Staple-7")
+        File.CurrentFile.Users.Add(bob)
+        File.CurrentFile.Items.Items.Add(New List.ListItem.Identity(bob, File.CurrentFile))
+        Dim own As New List.ListItem.Identity(Users.CurrentUser, File.CurrentFile)
+        File.CurrentFile.Items.Items.Add(own)
+
+        Assert.Same(own, SmartAutoComplete.DetermineAutoCompleteIdentity(Users.CurrentUser))
+    End Sub
+
+    <Fact>
     Public Sub TrayMenuAutoCompletesIntoTheProgramInTheForeground()
         Win32.MessageListener = New frmMessageListener
         Options.UserOptions.ImportUserOptions()

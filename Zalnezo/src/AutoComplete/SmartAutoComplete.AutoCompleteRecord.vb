@@ -495,13 +495,13 @@ Partial Public Class SmartAutoComplete
     End Function
 
     ''' <summary>
-    ''' Pre-order, depth-first search that returns the first identity in item order. The user is
-    ''' only checked for Nothing.
+    ''' Pre-order, depth-first search that returns the first identity in item order that the user
+    ''' may access, as CountUserRecordAccess counts them.
     ''' </summary>
     Private Shared Function DetermineAutoCompleteIdentityIterateChildren(ByVal user As Users.User, ByVal group As ListItem.Group) As ListItem.Identity
         If user Is Nothing OrElse group Is Nothing Then Return Nothing
         For Each item As ListItem In group.Items
-            If TypeOf item Is ListItem.Identity Then Return CType(item, ListItem.Identity)
+            If TypeOf item Is ListItem.Identity AndAlso CType(item, ListItem.Identity)(user) Then Return CType(item, ListItem.Identity)
             If TypeOf item Is ListItem.Group Then
                 Dim found As ListItem.Identity = DetermineAutoCompleteIdentityIterateChildren(user, CType(item, ListItem.Group))
                 If found IsNot Nothing Then Return found
