@@ -886,7 +886,11 @@ Partial Public Class frmMain
                 If GetTreeNodeRecordCount(node) = 0 Then
                     Dim nodeToDelete As TreeNode = node
 
-                    node = node.NextVisibleNode
+                    ' Steps past the node's children, which are removed with it.
+                    Do While node.NextNode Is Nothing AndAlso node.Parent IsNot Nothing
+                        node = node.Parent
+                    Loop
+                    node = node.NextNode
 
                     If nodeToDelete.Parent Is Nothing Then
                         TreeView.Nodes.Remove(nodeToDelete)

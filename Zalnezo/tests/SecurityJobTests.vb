@@ -93,6 +93,15 @@ Public Class SecurityJobTests
         Click(Field(main, "SearchResultsHeader"), "btnCancelSearch")
         Assert.False(DirectCast(Field(main, "SearchResultsHeader"), Control).Visible)
         Assert.Equal(5, Shown(main).Length)
+
+        ' A group emptied by a narrower query goes with its subgroup, and the groups after it go too.
+        AddPassword(AddGroup(AddGroup(vault.Items, "Alpha"), "Inner"), "Cart")
+        AddPassword(AddGroup(vault.Items, "Beta"), "Car wash")
+        AddPassword(vault.Items, "Cargo")
+        Refresh(main)
+        text.SetText("ca")
+        text.SetText("carg")
+        Assert.Equal({"vault.pvf", "Cargo"}, Shown(main))
     End Sub
 
     <Fact>
