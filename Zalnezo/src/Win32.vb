@@ -712,14 +712,22 @@ Public Class Win32
 	End Structure
 
 	''' <summary>
-	''' mi, ki and hi overlap as in the native INPUT union, and only the member matching type is
-	''' meaningful. cbSize for SendInput is the marshalled size of this structure.
+	''' The union follows type at its own alignment, as in the native INPUT: offset 4 in a 32-bit
+	''' process and 8 in a 64-bit one. cbSize for SendInput is the marshalled size of this structure.
 	''' </summary>
-	<StructLayout(LayoutKind.Explicit)> Public Structure Input
-		<FieldOffset(0)> Public type As InputType
-		<FieldOffset(4)> Public mi As MouseInput
-		<FieldOffset(4)> Public ki As KeybdInput
-		<FieldOffset(4)> Public hi As HardwareInput
+	Public Structure Input
+		Public type As InputType
+		Public union As InputUnion
+	End Structure
+
+	''' <summary>
+	''' mi, ki and hi overlap as in the native INPUT union, and only the member matching type is
+	''' meaningful.
+	''' </summary>
+	<StructLayout(LayoutKind.Explicit)> Public Structure InputUnion
+		<FieldOffset(0)> Public mi As MouseInput
+		<FieldOffset(0)> Public ki As KeybdInput
+		<FieldOffset(0)> Public hi As HardwareInput
 	End Structure
 
 	Public Structure KeybdInput

@@ -570,11 +570,11 @@ Public Class SimpleAutoComplete
                                     Dim inputs(1) As Win32.Input
                                     With inputs(0)
                                         .type = Win32.InputType.InputKeyboard
-                                        .ki.wVk = 9
-                                        .ki.wScan = 0
+                                        .union.ki.wVk = 9
+                                        .union.ki.wScan = 0
                                     End With
                                     inputs(1) = inputs(0)
-                                    inputs(1).ki.dwFlags = Win32.KeyEvent.KeyUp
+                                    inputs(1).union.ki.dwFlags = Win32.KeyEvent.KeyUp
                                     Win32.SendInput(inputs.Length, inputs, Runtime.InteropServices.Marshal.SizeOf(inputs(0)))
                             End Select
                         Case AutoCompleteScriptElementTypes.Enter
@@ -587,11 +587,11 @@ Public Class SimpleAutoComplete
                                     Dim inputs(1) As Win32.Input
                                     With inputs(0)
                                         .type = Win32.InputType.InputKeyboard
-                                        .ki.wVk = 13
-                                        .ki.wScan = 0
+                                        .union.ki.wVk = 13
+                                        .union.ki.wScan = 0
                                     End With
                                     inputs(1) = inputs(0)
-                                    inputs(1).ki.dwFlags = Win32.KeyEvent.KeyUp
+                                    inputs(1).union.ki.dwFlags = Win32.KeyEvent.KeyUp
                                     Win32.SendInput(inputs.Length, inputs, Runtime.InteropServices.Marshal.SizeOf(inputs(0)))
                             End Select
                         Case AutoCompleteScriptElementTypes.OneSecondDelay
@@ -657,22 +657,22 @@ Public Class SimpleAutoComplete
                                         Dim inputs(1) As Win32.Input
                                         With inputs(0)
                                             .type = Win32.InputType.InputKeyboard
-                                            .ki.wVk = 0
+                                            .union.ki.wVk = 0
                                             Try
                                                 ' With the Unicode flag set and wVk 0, wScan carries
                                                 ' the UTF-16 code unit itself rather than a hardware
                                                 ' scan code. AscW takes only the first code unit of
                                                 ' the text element.
-                                                .ki.wScan = AscW(CStr(te.Current))
+                                                .union.ki.wScan = AscW(CStr(te.Current))
                                             Catch ex As OverflowException
-                                                .ki.wScan = 42
+                                                .union.ki.wScan = 42
                                             End Try
-                                            .ki.dwFlags = Win32.KeyEvent.Unicode
+                                            .union.ki.dwFlags = Win32.KeyEvent.Unicode
                                         End With
                                         inputs(1) = inputs(0)
                                         ' The key-up event must keep the Unicode flag as well, or
                                         ' it will not pair with the Unicode key-down.
-                                        inputs(1).ki.dwFlags = Win32.KeyEvent.KeyUp Or Win32.KeyEvent.Unicode
+                                        inputs(1).union.ki.dwFlags = Win32.KeyEvent.KeyUp Or Win32.KeyEvent.Unicode
                                         Win32.SendInput(inputs.Length, inputs, Runtime.InteropServices.Marshal.SizeOf(inputs(0)))
                                 End Select
                             End While
