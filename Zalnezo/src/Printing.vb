@@ -416,6 +416,7 @@ Public Class Printing
                      Date.FromFileTime(.DateLastModified).ToString, indents))
                 End With
                 PrintElements.Enqueue(New RecordFooterPrintElement(indents))
+                rkiv.Dispose()
             End If
         Next item
     End Sub
