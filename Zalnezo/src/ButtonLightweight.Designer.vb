@@ -9,6 +9,8 @@ Partial Class ButtonLightweight
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
             End If
+            ' The loading graphic's timer is not in components, so it is stopped here.
+            If disposing Then StopTimer()
         Finally
             MyBase.Dispose(disposing)
         End Try
